@@ -1,0 +1,34 @@
+using System;
+using System.Collections.Generic;
+using System.Net.Sockets;
+
+namespace PriviZo.Platform.Android.AndroidInterface {
+    /// <summary>
+    /// Serialized as an Int32 count followed by each element's own data.
+    /// </summary>
+    public class StreamDataList<T> : List<T>, IStreamData where T:IStreamData {
+        public void ToStream(ByteWriter writer) {
+            writer.Write(Count);
+            // Elements are written from the last index down to index 0.
+            for (int i = Count - 1; i >= 0; i--) {
+                this[i].ToStream(writer);
+            }
+        }
+
+        public void FromStream(ByteReader reader) {
+            this.Clear();
+            // A count of zero or less leaves the list empty.
+            int len = reader.ReadInt32();
+            for(int i=0; i < len; i++) {
+              // T must have a public parameterless constructor, or this throws
+              // MissingMethodException.
+              IStreamData data = Activator.CreateInstance<T>();
+              if ( data != null) {
+                  data.FromStream(reader);
+                  this.Add( (T) data);
+              }
+              
+            }
+        }
+    }
+}

@@ -1,0 +1,26 @@
+using System.Windows;
+using System.Windows.Controls;
+using WPFUILib;
+
+namespace PriviZo.Platform.Android.AndroidUI.CallHistory
+{
+    /// <summary>
+    /// TestDialog.xaml 的交互逻辑
+    /// </summary>
+    public partial class TestDialogForm : WPFBaseForm
+    {
+        public TestDialogForm()
+        {
+            InitializeComponent();
+        }
+
+        /// <summary>
+        /// Runs PriviZo.Startup once per process, before the first instance is built or any static
+        /// member is used.
+        /// </summary>
+        static TestDialogForm()
+        {
+            global::PriviZo.Startup();
+        }
+    }
+}

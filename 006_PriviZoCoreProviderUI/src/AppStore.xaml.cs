@@ -1,0 +1,293 @@
+using System;
+using System.Windows;
+using System.Windows.Controls;
+using System.Windows.Media.Animation;
+using System.Windows.Forms;
+using ParsingModel.MainUI;
+using ParsingModel.Provider.Repository;
+using ParsingModel.Provider.Service;
+using System.Threading;
+using System.IO;
+using PriviZo.Core.Provider.Context;
+using PriviZo.Core.Provider.Web;
+using ParsingModel.Locale;
+using ParsingModel;
+using System.Diagnostics;
+using ParsingModel.ProtocolManage;
+using WPFUILib;
+using ParsingModel.ProtocolManage.XmlProtocol;
+using PriviZo.Core.Provider.UI.ImageEditor;
+namespace PriviZo.Core.Provider.UI
+{
+    /// <summary>
+    /// AppStore.xaml 的交互逻辑
+    /// </summary>
+    public partial class AppStore : System.Windows.Controls.UserControl
+    {
+        #region Windows
+
+        /// <summary>
+        /// An empty context menu strip replaces the browser's own menu, and browser shortcuts are
+        /// turned off. Script errors are suppressed instead of being shown as dialogs. The local
+        /// page is shown before the store data is posted.
+        /// </summary>
+        public AppStore()
+        {
+            InitializeComponent();
+            webAppCategory = new WebAppCategory();
+            this.wbWebSite.ContextMenuStrip = new ContextMenuStrip();
+            this.wbWebSite.WebBrowserShortcutsEnabled = false;
+            this.wbWebSite.ScriptErrorsSuppressed = true;
+            ShowHtmlCode();
+
+            PostInfomation();
+        }
+
+        private System.Windows.Forms.WebBrowser wbWebSite
+        {
+            // Content is cast on every read, so the control's Content must stay a
+            // SimpleWebBrowser.
+            get { return ((SimpleWebBrowser)Content).Browser; }
+        }
+
+        #endregion
+
+        private bool m_updated;
+        private string _NetworkErrorHtml;
+        private ApplicationControl _ApplicationControl;
+
+
+        /// <summary>
+        /// 创建下载文件夹
+        /// </summary>
+        /// <param name="path"></param>
+        private void CreateFolder(string path)
+        {
+            DirectoryInfo directoryInfo = new DirectoryInfo(path);
+            if (!directoryInfo.Exists)
+            {
+                Directory.CreateDirectory(path);
+            }
+        }
+
+        private string _headers;
+
+        void wbWebSite_Navigating(object sender, System.Windows.Forms.WebBrowserNavigatingEventArgs e)
+        {
+            // When _headers is set, only URLs with that scheme are handled here. All others
+            // navigate normally.
+            if (_headers != null)
+            {
+                if (_headers != e.Url.Scheme)
+                {
+                    return;
+                }
+            }
+
+            string url = string.Format("{0}", e.Url);
+
+            // The URL must be at least six characters long, or Substring throws. file:/ links are
+            // cancelled and handed to indentityOfCut instead of being loaded.
+            if (url.Substring(0, 6).Equals("file:/"))
+            {
+                e.Cancel = true;
+                indentityOfCut(url);
+
+            }
+        }
+        //传数据给html网页
+        private void PostInfomation()
+        {
+            PostInfomation(false);
+        }
+
+        private void Window_Error(object sender, System.Windows.Forms.HtmlElementErrorEventArgs e)
+        {
+            e.Handled = true;
+        }
+
+        string IDENTIFY_DOWNLOAD = "downLoad";
+        string IDENTIFY_BATCHDOWNLOAD = "batchDownload";
+
+
+        void XmlReceiver_App(NdXmlElement element)
+        {
+            if (ProtocolActionMacro.Web_AppView == element.Name)
+            {
+                // With no network, the page is blanked and nothing below runs, so no folders are
+                // created.
+                if (!IsLocalNetWork()) return;
+                CreateFolder(PriviZo.Core.Provider.Context.Common.AppStoreDownLoadFilePath);
+                // DelToDateImage runs on its own thread, at the same time as the folder creation
+                // and the post below.
+                Thread t = new Thread(new ThreadStart(DelToDateImage));
+                t.Start();
+                CreateFolder(PriviZo.Core.Provider.Context.Common.AppStoreFilePath);
+                ApplicationOperateParam param = new ApplicationOperateParam();
+                param.StoreID = element.GetAttribute(AttributeMacro.ID);
+                param.ModelName = element.GetAttribute(AttributeMacro.ModelName);
+                param.System = element.GetAttribute(AttributeMacro.System);
+
+                PostInfomation(param);
+                return;
+            }
+            if (ProtocolActionMacro.CancelApp == element.Name)
+            {
+                // The message is shown only when GetCancelApp reports success for that ID.
+                if (webAppCategory.GetCancelApp(element.GetAttribute("ID")))
+                {
+                    System.Windows.MessageBox.Show("取消下载！");
+                }
+                return;
+            }
+        }
+        //判断本地网络是否存在
+        private bool IsLocalNetWork()
+        {
+            if (!PriviZo.Core.Provider.Context.Common.NetWorkIsAvailable())
+            {
+                try
+                {
+                    // Navigation failures are ignored. The offline page is still shown next.
+                    this.wbWebSite.Navigate("about:blank");
+                }
+                catch { }
+
+                PostNullToBrowser();
+                ShowHtmlCode();
+                return false;
+            }
+            return true;
+
+        }
+        //更新应用软件
+        private void SoftWare_Update(NdXmlElement element)
+        {
+            if (!IsLocalNetWork()) return;
+
+            // int.Parse throws on a non-numeric ID attribute.
+            int appID = int.Parse(element.GetAttribute(AttributeMacro.ID));
+            ApplicationItem appItem = new ApplicationService().GetApplicationById(appID);
+            if (appItem == null)
+            {
+                return;
+            }
+            // The file must be copied into the install folder before the service records the
+            // update.
+            if (!UpdateFile(appItem))
+            {
+                return;
+            }
+            ApplicationServiceController.UpdateApplication(appID);
+            ApplicationService service = new ApplicationService();
+            AppUpdateInfo updateInfo = service.CheckUpdate(true);
+
+            // Reports status 1 for the app id, as in <App id="7"><Result status="1"/></App>. The
+            // refreshed update info is posted after it.
+            ResourceService.ResourceServices.SendCommand(new ParsingModel.ProtocolManage.NdXmlElement(ProtocolActionMacro.Web_AppInstall, String.Format("<App id=\"{0}\"><Result status=\"{1}\"/></App>", appID, 1)));
+            PostCheckMessage(updateInfo);
+        }
+        //安装应用软件
+        private void SoftWare_Install(NdXmlElement element)
+        {
+            if (!IsLocalNetWork()) return;
+
+            int id = int.Parse(element.GetAttribute(AttributeMacro.ID));
+            string fileName = element.GetAttribute(AttributeMacro.FileName);
+            string filePath = element.GetAttribute(AttributeMacro.FilePath);
+            // A null item means the install failed. The user is told, and nothing more is
+            // recorded.
+            ApplicationItem appItem = new ApplicationService().SoftWare_Install(id, filePath, fileName);
+            if (appItem == null)
+            {
+                System.Windows.MessageBox.Show(ParsingModel.Language.Resources.Application_Install_Failed);
+                return;
+            }
+
+            if (!UpdateFile(appItem))
+            {
+                return;
+            }
+
+            ApplicationServiceController.AddApplication(appItem.Filepath, false);
+            AppUpdateInfo appUpdateInfo = new ApplicationService().CheckUpdate(true);
+           ResourceService.ResourceServices.SendCommand(new ParsingModel.ProtocolManage.NdXmlElement(ProtocolActionMacro.Web_AppInstall, String.Format("<App id=\"{0}\"><Result status=\"{1}\"/></App>", appItem.Id, 1)));
+            PostCheckMessage(appUpdateInfo);
+        }
+
+        //下载应用软件
+        private void SoftWare_DownLoad(string title, string desc, string apiName, long size, string url, string downloadID)
+        {
+            if (!IsLocalNetWork()) return;
+
+            // Drops one trailing double quote from the title. An empty title makes Substring
+            // throw.
+            if (title.Substring(title.Length - 1) == "\"")
+            {
+                title = title.Substring(0, title.Length - 1);
+            }
+        }
+
+        //文件更新
+        private bool UpdateFile(ApplicationItem app)
+        {
+            PriviZo.Core.Provider.Context.Common.DeleteFile(app.Filename);
+
+            try
+            {
+                // The folder and file name are joined by plain concatenation, so both folder paths
+                // must end with a separator. Copy does not overwrite, so an existing target makes
+                // this return false.
+                File.Copy(PriviZo.Core.Provider.Context.Common.AppStoreDownLoadFilePath + app.Filename, PriviZo.Core.Provider.Context.Common.AppStoreFilePath + app.Filename) ;
+                return true;
+            }
+            catch
+            {
+                return false;
+            }
+        }
+
+
+        private string softwareSavePath;
+        public string SoftWareSavePath
+        {
+            set { softwareSavePath = value; }
+        }
+
+        //供后台访问的方法
+        public void OpenFolder()
+        {
+            if (!string.IsNullOrEmpty(this.softwareSavePath))
+            {
+                // Process.Start on a folder path opens that folder in the shell.
+                Process.Start(this.softwareSavePath);
+            }
+        }
+
+
+        #region function
+        public WebAppCategory WebCategory
+        {
+            set { webAppCategory = value; }
+        }
+
+        WebAppCategory webAppCategory;
+
+        void connection_Disconnetted()
+        {
+            // Invoke runs the page reset on the UI thread and blocks the caller until it is done.
+            this.Dispatcher.Invoke(new ThreadStart(delegate
+            {
+                PostNullToBrowser();
+                ShowHtmlCode();
+            }));
+        }
+
+        void ConnectionReconnected()//重新更新
+        {
+            Reconnect();
+        }
+
+        #endregion
+    }
+}

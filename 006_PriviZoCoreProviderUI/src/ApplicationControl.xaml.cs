@@ -1,0 +1,419 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Windows;
+using System.Windows.Controls;
+using System.Windows.Documents;
+using ParsingModel.MainUI;
+using System.Windows.Media.Animation;
+using WPFUILib;
+using PriviZo.Core.Provider.Context;
+using ParsingModel.Provider.Service;
+using System.IO;
+using System.Windows.Threading;
+using PriviZo.Core.Provider.Web;
+using System.Threading;
+using System.Windows.Media.Effects;
+using PriviZo.Core.Provider.UI.Application;
+
+
+namespace PriviZo.Core.Provider.UI
+{
+    public delegate void ApplicationEventActionDelegate(object sender, ApplicationEventArgs args);
+    public delegate bool ResourceActiveDelegate(ApplicationItem item, ApplicationOperateKind kind);
+    /// <summary>
+    /// ApplicationControl.xaml 的交互逻辑
+    /// </summary>
+    public partial class ApplicationControl : UserControl
+    {
+        private string packbagPath;
+        private InstalledAppList _pnlInstallEdList;
+        private AppStore _appStore;
+
+        public string PackbagPath
+        {
+            set { packbagPath = value; }
+        }
+
+        public void SetUninstallSelectAppEnable(bool able)
+        {
+        }
+
+        public ApplicationControl()
+        {
+            InitializeComponent();
+
+            // The store view is created in code, not declared in XAML.
+            _appStore = new AppStore() { Name = "btnWebApp_Click" };
+        }
+
+        private void ItemCheckBox_Click(object sender, RoutedEventArgs e)
+        {
+            CheckItems();
+        }
+
+        private void pnlInstallEdList_OnItemCheckBoxClick(object sender, RoutedEventArgs e)
+        {
+            ItemCheckBox_Click(sender, e);
+        }
+
+        private void pnlInstallEdList_OnDeleteAppClick(object sender, RoutedEventArgs e)
+        {
+            DeleteApp_Click(sender, e);
+        }
+
+        private void pnlInstallEdList_OnCheckBoxClick(object sender, RoutedEventArgs e)
+        {
+            CheckBox_Click(sender, e);
+        }
+
+        Thread loadAppThread;
+        /// <summary>
+        /// Any earlier refresh thread is aborted before the new one starts, so a new load replaces
+        /// the previous one instead of running beside it. UpdateLocalApp runs off the UI thread, so
+        /// any UI work it does must go through the dispatcher.
+        /// </summary>
+        void _appStore_Loaded(object sender, RoutedEventArgs e)
+        {
+            //更新本地软件分类
+            if (loadAppThread != null)
+            {
+                loadAppThread.Abort();
+            }
+            loadAppThread = new Thread(new ThreadStart(UpdateLocalApp));
+            loadAppThread.Start();
+        }
+
+        public event EventHandler OnAddLocalApp;
+        private void btnAddSoftware_Click(object sender, RoutedEventArgs e)
+        {
+            if (OnAddLocalApp != null)
+            {
+                // The event args are null. Handlers must not read e.
+                OnAddLocalApp(sender, null);
+            }
+        }
+
+        public event ApplicationEventActionDelegate OnAppBackUp;
+        private void btnSavaApp_Click(object sender, RoutedEventArgs e)
+        {
+
+            // The event args are null here too.
+            if (OnAppBackUp != null)
+                OnAppBackUp(sender, null);
+        }
+
+        public event EventHandler OnAppRestore;
+        private void btnRestoreApp_Click(object sender, RoutedEventArgs e)
+        {
+            if (OnAppRestore != null)
+                OnAppRestore(sender, null);
+        }
+
+        public event ResourceActiveDelegate OnResourceActive;
+        void IsSoftExist_PriviZo_UnsafeNativeMethodsByHandle(string application)
+        {
+            if(OnResourceActive!=null)
+            {
+                // Splits on backslash, at sign and dollar sign. The first piece must be a number
+                // in Int16 range, or Convert.ToInt16 throws. For example, "12@name" gives s[0] =
+                // "12".
+                string[] s = application.Split(@"\@$".ToCharArray());
+                ApplicationService service = new ApplicationService();
+                ApplicationItem item = service.GetApplicationById(Convert.ToInt16(s[0]));
+                if(item !=null)
+                {
+                    OnResourceActive(item, ApplicationOperateKind.Run);
+                }
+            }
+        }
+
+
+        public event ApplicationEventActionDelegate OnAppUninstall;
+
+        private void lstInstalledApp_SelectionChanged(object sender, SelectionChangedEventArgs e)
+        {
+            if (pnlUnInstallProgress.Visibility == System.Windows.Visibility.Visible)
+                return;
+        }
+
+        public event ApplicationEventActionDelegate OnAppInstall;
+
+        private void btnReDownload_Click(object sender, RoutedEventArgs e)
+        {
+            // The sender must be the DownLoadList itself, not its button. The list's selected row
+            // supplies the item.
+            DownLoadList list = sender as DownLoadList;
+            ApplicationItem item = list.lstDownload.SelectedItem as ApplicationItem;
+            if (OnResourceActive != null)
+            {
+                // In download-center mode the app is installed straight from its downloaded file.
+                // Otherwise the host is asked to download it again.
+                if (isDownloadCenterInstall == true)
+                {
+                    // InstallApp is a delegate. When it is unset, no install takes place.
+                    if(null!= ResourceServices.InstallApp)
+                    {
+                        ResourceServices.InstallApp(item as ApplicationItem, item.Filepath);
+                    }
+                }
+                else
+                {
+                    OnResourceActive(item as ApplicationItem, ApplicationOperateKind.ReDownload);
+                }
+            }
+        }
+
+        public event EventHandler<WPFUILib.WPFGroupSelectedChangedEventArgs> OnAppClassSelectionChanged;
+
+        public event EventHandler OnSelectPnlChanged;
+
+        #region function
+        public bool BtnSaveAppVisibility
+        {
+            // True shows the button. False collapses it, so it takes no layout space.
+            set { btnSavaApp.Visibility = value == true ? Visibility.Visible : Visibility.Collapsed; }
+        }
+        public bool BtnRestoreAppVisibility
+        {
+            set { btnRestoreApp.Visibility = value == true ? Visibility.Visible : Visibility.Collapsed; }
+        }
+
+        //绑定本地应用程序
+        public void BindingLocalApp()
+        {
+        }
+
+        //绑定网络应用程序
+        public void BindingWebApp()
+        {
+        }
+
+
+        public string MemoryStore { get; set; }
+
+        //显示卸载面板
+        public Visibility UnInstallPanelVisibility{get;set;}
+
+        public double UnInstallProgressValue
+        {
+            set
+            {
+                // The value is written straight to the bar, which WPF clamps to its
+                // Minimum..Maximum range. The bar must be set from the UI thread.
+                this.unInstallProgress.Value = value;
+            }
+        }
+
+        /// <summary>
+        /// 重命名文件
+        /// </summary>
+        private void FileReName()
+        {
+            /****************************************************************************
+             * Eg：1、本地安装
+             *     2、点击下载中心下载已安装的应用程序
+             *     3、进入首页，点击下载中心，去更新图片
+             * 
+             * 说    明：1、本地安装和下载中心安装只能选择一种
+             *          2、下载中心安装包含本地安装
+             * **************************************************************************/
+            try
+            {
+                // targetPath below is downLoadPath with "online" appended, so downLoadPath must
+                // end with a separator. For example, "C:\dl\" gives "C:\dl\online".
+                string downLoadPath = PriviZo.Core.Provider.Context.Common.AppStoreDownLoadFilePath;
+                string installPath = PriviZo.Core.Provider.Context.Common.AppStoreFilePath;
+
+                //不存在目录
+                if (!Directory.Exists(downLoadPath))
+                    return;
+
+                //定制已清空所有图片
+                DirectoryInfo info = new DirectoryInfo(installPath);
+                // Nothing is copied when the install folder is empty. A missing install folder
+                // throws here, and the catch below ends the method.
+                if (info.GetFileSystemInfos().Length == 0) return;
+
+                List<string> fileName = new List<string>();
+                DirectoryInfo theFolder = new DirectoryInfo(downLoadPath);
+
+                //iterate through the files and folders inside our folder
+                foreach (var NextFolder in theFolder.GetFileSystemInfos())
+                {
+                    // Collects the base names of downloaded entries. The full path is cut at its
+                    // first dot and the last path segment is kept: C:\dl\game.apk gives "game".
+                    // The "online" folder is not collected, and repeated names are kept only once.
+                    string[] file = NextFolder.FullName.Split('.');
+                    string[] param = file[0].Split('\\');
+                    if (fileName.Contains(param[param.Length - 1])) continue;
+                    if (NextFolder.Name != "online")
+                        fileName.Add(param[param.Length - 1]);
+                }
+
+
+                string sourcePath = installPath;
+                DirectoryInfo info_Source = new DirectoryInfo(sourcePath);
+
+                string targetPath = downLoadPath.Insert(downLoadPath.Length, "online");
+                List<FileInfo> files = info_Source.GetFiles().ToList();
+
+                if (!Directory.Exists(targetPath))
+                    Directory.CreateDirectory(targetPath);
+
+                List<string> listLnk = new List<string>();
+                List<string> listImage = new List<string>();
+
+                foreach (FileInfo file in files)
+                {
+                    // Names shorter than five characters are skipped so that Substring cannot take
+                    // a negative length. The last five characters are dropped before matching, so
+                    // "game1.lnk" matches "game".
+                    if (file.Name.Length < 5) continue;
+                    string str;
+                    if (fileName.Contains(file.Name.Substring(0, file.Name.Length - 5)))
+                    {
+                        str = targetPath + "\\" + file.Name;
+                        // File.Copy does not overwrite here. If a copy already exists in online,
+                        // it throws and the catch ends the whole pass.
+                        File.Copy(file.FullName, str);
+
+                        // .lnk copies and all other copies go into separate lists, which are
+                        // paired by index below.
+                        if (file.Extension == ".lnk")
+                            listLnk.Add(str);
+                        else
+                            listImage.Add(str);
+                    }
+                }
+
+                // The i-th other copy is renamed after the i-th .lnk minus its last five
+                // characters. For example, "C:\dl\online\game1.lnk" gives "C:\dl\online\game".
+                // listImage needs at least as many entries as listLnk.
+                for (int i = 0; i < listLnk.Count; i++)
+                {
+                    string lnkFile = listLnk[i];
+                    string imageFile = listImage[i];
+                    string lnkFileName = lnkFile.Substring(0, lnkFile.Length - 5);
+                    PriviZo.Core.Provider.Context.Common.FileRename(imageFile, lnkFileName);
+                }
+
+            }
+            catch (Exception) { }
+        }
+
+
+
+        public bool IsDownloadCenterInstall
+        {
+            set { isDownloadCenterInstall = value; }
+        }
+        private bool isDownloadCenterInstall;
+        private bool isSelected;
+
+  
+        //点击检查更新
+        private void btnCheckUpdata_Click(object sender, RoutedEventArgs e)
+        {
+            // An update check starts only when no current-version apps are listed.
+            List<ApplicationItem> applicationItems = _appStore.GetNowVersionApp();
+            if (applicationItems.Count == 0)
+            {
+                _appStore.CheckUpdate(false);
+            }
+        }
+
+        public AppStore AppStore
+        {
+            get { return _appStore; }
+        }
+
+        public System.Windows.Forms.WebBrowser AppStoreWebBrowser
+        {
+            // Content is cast each time. If it is not a SimpleWebBrowser, this throws
+            // InvalidCastException.
+            get { return ((SimpleWebBrowser)_appStore.Content).Browser; }
+        }
+
+        public InstalledAppList InstalledAppList
+        {
+            get { return _pnlInstallEdList; }
+        }
+
+        public System.Windows.Controls.ListView lstTest
+        {
+            get;
+        }
+
+        public System.Windows.Controls.ListView lstDownloading
+        {
+            get;
+        }
+
+        public System.Windows.Controls.ListView lstDownloaded
+        {
+            get;
+        }
+
+        public WPFGroupList GroupLst
+        {
+            get { return lst; }
+        }
+        
+        //视图切换
+
+
+        private void btnLocalApp_Click(object sender, RoutedEventArgs e)
+        {
+            lst.Selected = true;
+        }
+        #endregion
+
+        private void btnUninstallSelectApp_Click(Object sender,RoutedEventArgs e)
+        {
+       
+                // The button is disabled before the worker starts, so a second click cannot start
+                // another uninstall. ThreadUninstallSelectApp runs off the UI thread.
+                Button btn = sender as Button;
+                if (btn != null)
+                    btn.IsEnabled = false;
+                Thread uninstallThread = new Thread(new ThreadStart(ThreadUninstallSelectApp));
+                uninstallThread.Start();
+          
+        }
+
+        public System.Nullable<bool> CheckAll
+        {
+            // Nullable so the select-all box can show a third, mixed state. The default is null.
+            get { return (System.Nullable<bool>)GetValue(CheckAllProperty); }
+            set { SetValue(CheckAllProperty, value); }
+        }
+
+        public static readonly DependencyProperty CheckAllProperty =
+            DependencyProperty.Register("CheckAll", typeof(System.Nullable<bool>), typeof(ApplicationControl), new UIPropertyMetadata(null));
+
+        public event EventHandler OnUpdateImage;
+
+        /// <summary>
+        /// Returns the same list as GroupLst.
+        /// </summary>
+        public WPFGroupList CategoryList
+        {
+            get
+            {
+                return lst;
+            }
+        }
+
+        private void btncliose_Click()//close
+        {
+           // Closes the whole owning form, not just this control.
+           WPFBaseForm.FindOwnerForm(this).Close();
+        }
+
+        private void UpdateSoftwareCategoryCallback()
+        {
+            UpdateSoftwateCategory();
+        }
+    }
+}

@@ -1,0 +1,42 @@
+using System;
+using System.Windows;
+using System.Windows.Controls;
+using WPFUILib;
+
+namespace PriviZo.Core.Provider.UI
+{
+    /// <summary>
+    /// BackupAndRestore.xaml 的交互逻辑
+    /// </summary>
+    public partial class BackupAndRestore : System.Windows.Controls.UserControl
+    {
+        /// <summary>
+        /// The close button is not wired up here, unlike the four action buttons; it must be hooked
+        /// up elsewhere for btnClose_Click to run.
+        /// </summary>
+        public BackupAndRestore()
+        {
+            InitializeComponent();
+            this.btnBackupToLocal.Click += new RoutedEventHandler(btnBackupToLocal_Click);
+            this.btnRestoreToPhone.Click += new RoutedEventHandler(btnRestoreToPhone_Click);
+            this.btnBackupToNet.Click += new RoutedEventHandler(btnBackupToNet_Click);
+            this.btnRestoreFromNetToPhone.Click += new RoutedEventHandler(btnRestoreFromNetToPhone_Click);
+        }
+
+        /// <summary>
+        /// The host does the backup and restore work. These events are null when nobody has
+        /// subscribed.
+        /// </summary>
+        public event EventHandler OnBackup;
+        public event EventHandler OnRestore;
+        public event EventHandler OnNetBackup;
+        public event EventHandler OnNetRestore;
+
+        private void btnClose_Click(object sender, RoutedEventArgs e)
+        {
+            FrameworkElement fm = this as FrameworkElement;
+            // Closes the form that hosts this control; it fails if the control is not inside one.
+            WPFBaseForm.FindOwnerForm(fm).Close();
+        }
+    }
+}

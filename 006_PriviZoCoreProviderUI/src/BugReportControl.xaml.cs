@@ -1,0 +1,59 @@
+using System;
+using System.Windows.Controls;
+using WPFUILib;
+using PriviZo.Core.Framework;
+using PriviZo.Core.UploadLogService;
+using System.Windows;
+using PriviZo.Core.Device;
+using PriviZo.Core.WebReference;
+using PriviZo.Core.Utility;
+using System.Collections.Generic;
+
+namespace PriviZo.Core.Provider.UI
+{
+    public partial class BugReportControl : UserControl
+    {
+        private List<System.Collections.Generic.KeyValuePair<string, string>> formUsrList;
+        private List<string> toUsrList;
+        private string bodyFileName;
+
+        public BugReportControl()
+        {
+            InitializeComponent();
+        }
+
+        private WPFBaseForm mOwnerForm = null;
+
+        /// <summary>
+        /// Found on first access and cached. A null result is looked up again on the next access.
+        /// </summary>
+        protected WPFBaseForm OwnerForm
+        {
+            get
+            {
+                if (null == mOwnerForm)
+                    mOwnerForm = WPFBaseForm.FindOwnerForm(this);
+                return mOwnerForm;
+            }
+        }
+
+        /// <summary>
+        /// A Windows Forms timer ticks on the UI thread, so its handler may touch controls
+        /// directly.
+        /// </summary>
+        private System.Windows.Forms.Timer timer;
+
+        private void Button_Cancel_Click(object sender, RoutedEventArgs e)
+        {
+            // Closes the whole hosting window, not just this control.
+            var window = WPFBaseForm.FindOwnerForm(this) as WPFBaseForm;
+            window.Close();
+        }
+
+        private void mLanguageService_LanguageChanged(object sender, EventArgs e)
+        {
+            // Re-applies interface text after a language switch.
+            SetInterface();
+        }
+    }
+}

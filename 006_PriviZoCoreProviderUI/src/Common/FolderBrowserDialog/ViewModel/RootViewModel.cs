@@ -1,0 +1,37 @@
+using System.Collections.ObjectModel;
+using PriviZo.Core.Device.File;
+using PriviZo.Core.Device;
+
+
+using Source.ServiceRun;
+using Source.Provider;
+using Utility.Extensions;
+
+namespace PriviZo.Core.Provider.UI.Common.FolderBrowserDialog.ViewModel
+{
+    /// <summary>
+    /// 中间件类。
+    /// 用于存储目录树数据。
+    /// </summary>
+    class  RootViewModel
+    {
+        #region Fields
+
+        /// <summary>
+        /// Both fields are readonly, so the tree roots are fixed once the object is built.
+        /// </summary>
+        readonly ReadOnlyCollection<FolderItemViewModel> _firstGeneration;
+        readonly FolderItemViewModel _rootViewModel;
+        
+        #endregion 字段
+
+        #region 属性 Properties
+
+        /// <summary>
+        /// Read-only view of the top-level folders, so callers cannot add or remove nodes.
+        /// </summary>
+        public ReadOnlyCollection<FolderItemViewModel> FirstGeneration { get { return _firstGeneration; } }
+
+        #endregion 属性
+    }
+}

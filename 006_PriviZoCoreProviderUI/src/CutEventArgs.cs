@@ -1,0 +1,27 @@
+using System;
+using System.Drawing;
+
+namespace PriviZo.Core.Provider.UI
+{
+  /// <summary>
+  /// Carries the cut image, or a cancel flag when the cut is aborted. Both properties are
+  /// write-only here.
+  /// </summary>
+  public class CutEventArgs : EventArgs
+  {
+    private Image _ResultImage;
+
+    private bool _IsCutCancel;
+
+
+    public Image ResultImage
+    {
+      set { this._ResultImage = value; }
+    }
+
+    public bool IsCutCancel
+    {
+      set { this._IsCutCancel = value; }
+    }
+  }
+}

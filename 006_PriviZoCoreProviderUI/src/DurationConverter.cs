@@ -1,0 +1,28 @@
+using System;
+using System.Windows.Data;
+using System.Windows;
+
+namespace PriviZo.Core.Provider.UI
+{
+  /// <summary>
+  /// Represents a converter that can convert a <see cref="Int32"/> to a <see cref="String"/> value.
+  /// </summary>
+  [ValueConversion( typeof( int ), typeof( String ) )]
+  public partial class DurationConverter : System.Windows.Data.IValueConverter
+  {
+    /// <summary>
+    /// Shared instance so XAML can reference the converter statically.
+    /// </summary>
+    public static DurationConverter Instance = new DurationConverter();
+
+    /// <summary>
+    /// This method is not supported and will trough an exception.
+    /// </summary>
+    public object ConvertBack( object value, Type targetType, object parameter, System.Globalization.CultureInfo culture )
+    {
+      // Only one-way bindings are supported; a TwoWay binding throws when the target pushes a
+      // value back.
+      throw new NotSupportedException( "ConvertBack not supported" );
+    }
+  }
+}

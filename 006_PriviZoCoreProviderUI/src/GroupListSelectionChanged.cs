@@ -1,0 +1,13 @@
+using System;
+
+using PriviZo.Core.Base;
+
+namespace PriviZo.Core.Provider.UI
+{
+    /// <summary>
+    /// Carries no data; handlers must read the new group selection themselves.
+    /// </summary>
+    public class GroupListSelectionChanged:EventArgs
+    {
+    }
+}

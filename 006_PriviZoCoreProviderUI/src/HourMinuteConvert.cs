@@ -1,0 +1,17 @@
+using System;
+using System.Windows.Data;
+using System.Globalization;
+
+namespace PriviZo.Core.Provider.UI
+{
+    public partial class HourMinuteConvert : IValueConverter
+    {
+        /// <summary>
+        /// One-way only; a binding that writes back throws.
+        /// </summary>
+        public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
+        {
+            throw new NotSupportedException("ConvertBack not supported");
+        }
+    }
+}

@@ -1,0 +1,24 @@
+using System;
+using System.Globalization;
+using System.Windows.Data;
+
+namespace PriviZo.Core.Provider.UI
+{
+    public partial class LocationToStringConverter : IValueConverter
+    {
+        /// <summary>
+        /// Shared instance so XAML can reference the converter statically instead of declaring a
+        /// resource.
+        /// </summary>
+        public static LocationToStringConverter Instance = new LocationToStringConverter();
+
+        /// <summary>
+        /// One-way only: binding a two-way target to this converter throws when the value is
+        /// written back.
+        /// </summary>
+        public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
+        {
+            throw new NotSupportedException("ConvertBack not supported");
+        }
+    }
+}

@@ -1,0 +1,8 @@
+using System.Windows.Data;
+
+namespace PriviZo.Core.Provider.UI
+{
+    public partial class TimeSpanFormatConverter : IValueConverter
+    {
+    }
+}

@@ -1,0 +1,65 @@
+using System;
+using System.Collections;
+
+namespace PriviZo.Core.CoreService
+{
+    /// <summary>
+    /// 广播句柄
+    /// </summary>
+    // BroadCast事件注册时的句柄
+    internal class BroadCastHandlerInvokeList : IEnumerable, IDisposable
+    {
+        /// <summary>
+        /// 异步调用句柄
+        /// </summary>
+        private Hashtable mInvokeTable = new Hashtable();
+
+        #region Properties
+
+        /// <summary>
+        /// Returns null for an unknown token, because a Hashtable indexer yields null for a missing
+        /// key.
+        /// </summary>
+        public BroadCastHandler this[object token]
+        {
+            get { return (BroadCastHandler)mInvokeTable[token]; }
+        }
+
+        public int Count
+        {
+            get { return this.mInvokeTable.Count; }
+        }
+
+        #endregion
+
+        #region IEnumerable Members
+
+        /// <summary>
+        /// Yields only the handler values, in no defined order, since Hashtable keeps none.
+        /// </summary>
+        public IEnumerator GetEnumerator()
+        {
+            foreach (DictionaryEntry en in mInvokeTable)
+            {
+                yield return en.Value;
+            }
+        }
+
+        #endregion
+
+        #region IDisposable Members
+
+        public void Dispose()
+        {
+            // Each handler is disposed before the table is emptied, so no bound delegate survives
+            // in a handler that was removed.
+            foreach (BroadCastHandler en in this)
+            {
+                en.Dispose();
+            }
+            mInvokeTable.Clear();
+        }
+
+        #endregion
+    }
+}

@@ -1,0 +1,37 @@
+using System;
+using System.Collections.Generic;
+
+namespace PriviZo.Platform.Android.AndroidProvider.Bookmark
+{
+    public class BookMarkCategory
+    {
+        private int _id;
+        private string _name;
+
+        List<BookMarksInfo> _bookMarks;
+        public BookMarkCategory()
+        {
+            _id = 0;
+            _name = String.Empty;
+            _bookMarks = new List<BookMarksInfo>();
+        }
+
+        public int ID
+        {
+            set { _id = value; }
+        }
+
+        public string Name
+        {
+            set { _name = value; }
+        }
+
+        public List<BookMarksInfo> BookMarks
+        {
+            set
+            {
+                _bookMarks = value;
+            }
+        }
+    }
+}

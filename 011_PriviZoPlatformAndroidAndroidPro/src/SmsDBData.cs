@@ -1,0 +1,6 @@
+namespace PriviZo.Platform.Android.AndroidProvider
+{
+    class SmsDBData
+    {        
+    }
+}

@@ -1,0 +1,24 @@
+using System.Runtime.CompilerServices;
+using System.Runtime.Remoting.Channels;
+using System.Runtime.Remoting.Channels.Ipc;
+using System.Windows.Forms;
+
+namespace PriviZo.Core.DownloadCenter
+{
+  public static class PathHelper
+  {
+  }
+
+  /// <summary>
+  /// Levels are ordered by numeric value, higher meaning more severe, so comparisons can treat them
+  /// as thresholds.
+  /// </summary>
+  public enum LogLevel
+  {
+    Fatal = 110000, // 0x0001AD38
+    Error = 80000, // 0x00013880
+    Warn = 60000, // 0x0000EA60
+    Info = 40000, // 0x00009C40
+    Debug = 30000, // 0x00007530
+  }
+}

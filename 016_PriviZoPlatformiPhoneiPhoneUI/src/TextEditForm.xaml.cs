@@ -1,0 +1,123 @@
+using System;
+using System.IO;
+using System.Windows;
+using System.Windows.Controls;
+using System.Windows.Input;
+using WPFUILib;
+using System.Windows.Forms;
+using PriviZo.Platform.iPhone.Service;
+using PriviZo.Platform.iPhone.Utility;
+using PriviZo.Platform.iPhone.Utility.ManageProperty;
+using PriviZo.Webkit.Utility;
+namespace PriviZo.Platform.iPhone.iPhoneUI
+{
+    /// <summary>
+    /// TextEditForm.xaml 的交互逻辑
+    /// </summary>
+    public partial class TextEditForm : WPFBaseForm
+    {
+        /// <summary>
+        /// Path is kept as filePath; text becomes the initial fileText.
+        /// </summary>
+        public TextEditForm(string Path, string text)
+        {
+            fileText = string.Empty;
+            filePath = string.Empty;
+            fileTemp = string.Empty;
+            isChange = false;
+            // Text is treated as UTF-8 unless TextCode is changed later.
+            TextCode = System.Text.Encoding.UTF8;
+            FileName = string.Empty;
+            // -1 marks that no start position has been set yet.
+            StartIndex = -1;
+            mnu = new System.Windows.Controls.ContextMenu();
+            mniSave = null;
+            mniCopy = null;
+            mniPaste = null;
+            mniCut = null;
+            mniRestore = null;
+            mniCancel = null;
+            // Every field is reset before InitializeComponent, so the path and text arguments are
+            // applied only after the designer controls exist.
+            InitializeComponent();
+            filePath = Path;
+            fileText = text;
+
+        }
+
+        /// <summary>
+        /// Only the text is kept; filePath stays empty.
+        /// </summary>
+        public TextEditForm(string text)
+        {
+            fileText = string.Empty;
+            filePath = string.Empty;
+            fileTemp = string.Empty;
+            isChange = false;
+            TextCode = System.Text.Encoding.UTF8;
+            FileName = string.Empty;
+            StartIndex = -1;
+            mnu = new System.Windows.Controls.ContextMenu();
+            mniSave = null;
+            mniCopy = null;
+            mniPaste = null;
+            mniCut = null;
+            mniRestore = null;
+            mniCancel = null;
+            InitializeComponent();
+            fileText = text;
+        }
+
+        /// <summary>
+        /// Starts with empty text and no path.
+        /// </summary>
+        public TextEditForm()
+        {
+            fileText = string.Empty;
+            filePath = string.Empty;
+            fileTemp = string.Empty;
+            isChange = false;
+            TextCode = System.Text.Encoding.UTF8;
+            FileName = string.Empty;
+            StartIndex = -1;
+            mnu = new System.Windows.Controls.ContextMenu();
+            mniSave = null;
+            mniCopy = null;
+            mniPaste = null;
+            mniCut = null;
+            mniRestore = null;
+            mniCancel = null;
+            InitializeComponent();
+        }
+
+        /// <summary>
+        /// 查找替换
+        /// </summary>
+        private void btn_FindRepalce_Click(object sender, EventArgs e)
+        {
+        }
+
+        /// <summary>
+        /// 撤销操作
+        /// </summary>
+        private void btnCancel_Click(object sender, EventArgs e)
+        {
+            // Undo acts on the editor's own history, so it covers only edits made in rtbEdit.
+            rtbEdit.Undo();			//执行撤销命令
+        }
+
+        /// <summary>
+        /// 还原撤销操作
+        /// </summary>
+        private void btnRestore_Click(object sender, EventArgs e)
+        {
+            // Redo can only reapply changes that were undone and not yet overwritten by a new
+            // edit.
+            rtbEdit.Redo();		//执行还原撤销命令
+        }
+
+        private void rtbEdit_MouseDown(object sender, System.Windows.Forms.MouseEventArgs e)
+        {
+        }
+    }
+}
