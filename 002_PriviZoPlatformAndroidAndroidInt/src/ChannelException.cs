@@ -29,5 +29,20 @@ namespace PriviZo.Platform.Android.AndroidInterface {
         /// Returns this class's own field, so the base Exception message is never used.
         /// </summary>
         public override string Message { get { return message; } }
+
+        /// <summary>
+        /// Reads an error reply: the TOKEN marker, the Int32 error code, then the message text.
+        /// </summary>
+        public void FromStream(ByteReader reader) {
+            reader.ReadBytes(TOKEN.Length);
+            errorCode = reader.ReadInt32();
+            message = reader.ReadString();
+        }
+
+        public void ToStream(ByteWriter writer) {
+            writer.Write(TOKEN);
+            writer.Write(errorCode);
+            writer.Write(message ?? string.Empty);
+        }
     }
 }

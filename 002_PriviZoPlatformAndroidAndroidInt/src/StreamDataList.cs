@@ -9,8 +9,7 @@ namespace PriviZo.Platform.Android.AndroidInterface {
     public class StreamDataList<T> : List<T>, IStreamData where T:IStreamData {
         public void ToStream(ByteWriter writer) {
             writer.Write(Count);
-            // Elements are written from the last index down to index 0.
-            for (int i = Count - 1; i >= 0; i--) {
+            for (int i = 0; i < Count; i++) {
                 this[i].ToStream(writer);
             }
         }
