@@ -3,7 +3,7 @@
 using System;
 using System.ComponentModel;
 using System.Windows;
-using System.Windows.Media;
+using System.Windows.Controls;
 
 namespace WPFUILib
 {
@@ -12,6 +12,7 @@ namespace WPFUILib
         /// <summary>When false, closing the form only hides it, so a single instance can be shown again.</summary>
         protected bool mBolAllowClose = true;
         private bool mShown;
+        private Window mWaitingForm;
 
         /// <summary>Raised once, after the form is first rendered.</summary>
         public event EventHandler Shown;
@@ -39,12 +40,30 @@ namespace WPFUILib
                 window.Close();
         }
 
+        /// <summary>Shows a small "please wait" window over this form until CloseWaitingForm.</summary>
+        public void ShowWaitingForm(string text)
+        {
+            CloseWaitingForm();
+            mWaitingForm = new Window
+            {
+                Owner = this, Content = new TextBlock { Text = text, Margin = new Thickness(20) },
+                SizeToContent = SizeToContent.WidthAndHeight, WindowStyle = WindowStyle.None,
+                WindowStartupLocation = WindowStartupLocation.CenterOwner, ShowInTaskbar = false
+            };
+            mWaitingForm.Show();
+        }
+
+        public void CloseWaitingForm()
+        {
+            if (mWaitingForm == null) return;
+            mWaitingForm.Close();
+            mWaitingForm = null;
+        }
+
         /// <summary>The form that hosts the element, or null.</summary>
         public static WPFBaseForm FindOwnerForm(DependencyObject element)
         {
-            while (element != null && !(element is WPFBaseForm))
-                element = element is Visual ? VisualTreeHelper.GetParent(element) ?? LogicalTreeHelper.GetParent(element) : LogicalTreeHelper.GetParent(element);
-            return element as WPFBaseForm;
+            return element as WPFBaseForm ?? WPFUILibHelper.FindParentObject<WPFBaseForm>(element);
         }
     }
 }
