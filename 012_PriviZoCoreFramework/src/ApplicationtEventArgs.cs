@@ -1,5 +1,4 @@
 using System;
-using PriviZo.Core.Framework.Language;
 
 namespace PriviZo.Core.Framework {
 

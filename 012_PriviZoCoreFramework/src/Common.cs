@@ -1,8 +1,7 @@
 using System;
 using System.Threading;
+using System.Net;
 using PriviZo.Core.Framework.Service;
-using PriviZo.Core.Framework.Language;
-using PriviZo.Core.Framework.Action;
 using System.Management;
 using System.Net.Sockets;
 using System.Drawing.Imaging;
@@ -27,12 +26,32 @@ namespace PriviZo.Core.Framework {
 			HttpGet(url, false);
 		}
 		/// <summary>
+		/// 执行 HttpGet, the response is read and dropped; wait: on the calling thread, else on a background thread
+		/// </summary>
+		public static void HttpGet(string url, bool wait) {
+			ThreadTask get = delegate (object u) {
+				try {
+					using (var client = new WebClient())
+						client.DownloadData((string)u);
+				} catch (Exception) { }
+				return null;
+			};
+			if (wait) get(url);
+			else StartThreadTask(get, url);
+		}
+		/// <summary>
 		/// 开启一个后台线程执行任务
 		/// </summary>
 		/// <param name="task">任务</param>
 		/// <param name="param">参数</param>
 		public static void StartThreadTask(ThreadTask task, object param) {
 			StartThreadTask(task, param, null);
+		}
+		/// <summary>
+		/// 开启一个后台线程执行任务, its result goes to callback
+		/// </summary>
+		public static void StartThreadTask(ThreadTask task, object param, ThreadCallback callback) {
+			new Thread(m) { IsBackground = true }.Start(new object[] { task, param, callback });
 		}
 
 		/// <summary>

@@ -14,8 +14,8 @@ namespace PriviZo.Core.Framework {
 				Type[] assemblyTypes = assembly.GetTypes();
 				// 遍历程序集中的所有类型
 				foreach (Type type in assemblyTypes) {
-					// 如果一个类型实现了T的接口
-					if (null != type.GetInterface(typeof(T).Name)) {
+					// 如果一个类型实现了T的接口 (and can be created)
+					if (!type.IsAbstract && null != type.GetInterface(typeof(T).Name)) {
 						// args must fit a constructor of that type, or the call throws and falls
 						// through to default.
 						T provider = (T)Activator.CreateInstance(type, args);

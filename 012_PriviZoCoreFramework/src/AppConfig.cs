@@ -1,0 +1,12 @@
+using System;
+
+namespace PriviZo.Core.Framework {
+	/// <summary>
+	/// 程序配置: the program sets StartTickCount when it starts (Common.RunningTicks counts from it)
+	/// </summary>
+	public static class AppConfig {
+		private static int startTickCount = Environment.TickCount;
+
+		public static int StartTickCount { get { return startTickCount; } set { startTickCount = value; } }
+	}
+}

@@ -1,0 +1,9 @@
+namespace PriviZo.Core.Framework
+{
+    /// <summary>
+    /// 窗体接口: what IIcon.Start opens
+    /// </summary>
+    public interface IForm
+    {
+    }
+}
