@@ -111,8 +111,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Name")]
 		public string Name {
-			get;
-			set;
+			get { return (string)this["Name"]; }
+			set { this["Name"] = value; }
 		}
 	}
 
@@ -139,6 +139,7 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Path")]
 		public string Path {
+			get { return (string)this["Path"]; }
 			set{
 				this["Path"] = value;
 			}
@@ -336,8 +337,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Provider")]
 		public string Provider {
-			get;
-			set;
+			get { return (string)this["Provider"]; }
+			set { this["Provider"] = value; }
 		}
 		
 		/// <summary>
@@ -345,8 +346,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("UI")]
 		public string UI {
-			get;
-			set;
+			get { return (string)this["UI"]; }
+			set { this["UI"] = value; }
 		}
 		
 		/// <summary>
@@ -354,8 +355,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Current", DefaultValue="WM")]
 		public string Current {
-			get;
-			set;
+			get { return (string)this["Current"]; }
+			set { this["Current"] = value; }
 		}
 		
 		/// <summary>
@@ -363,6 +364,7 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Default", DefaultValue="WM")]
 		public string Default {
+			get { return (string)this["Default"]; }
 			set{
 				this["Default"] = value;
 			}
@@ -379,48 +381,56 @@ namespace PriviZo.Core.RemotingIpc{
 	public class DownloadTaskEventArgs{
 		#region 属性设置 
 		public int ID {
+			get { return _ID; }
 			set {
 				_ID = value;
 			}
 		}
 		
 		public DownloadPriority Priority {
+			get { return _Priority; }
 			set {
 				_Priority = value;
 			}
 		}
 		
 		public long FileSize {
+			get { return _FileSize; }
 			set {
 				_FileSize = value;
 			}
 		}
 		
 		public DateTime CompletedTime {
+			get { return _CompletedTime; }
 			set {
 				_CompletedTime = value;
 			}
 		}
 		
 		public double Progress {
+			get { return _Progress; }
 			set {
 				_Progress = value;
 			}
 		}
 		
 		public double Rate {
+			get { return _Rate; }
 			set {
 				_Rate = value;
 			}
 		}
 		
 		public DownloadState State {
+			get { return _State; }
 			set {
 				_State = value;
 			}
 		}
 
 		public string SavePath {
+			get { return _SavePath; }
 			set {
 				_SavePath = value;
 			}
@@ -480,12 +490,14 @@ namespace PriviZo.Core.RemotingIpc{
 	public class DeviceActivedEventArgs:EventArgs {
 		#region 属性设置 
 		public int ProcessId {
+			get { return mProcessId; }
 			set {
 				mProcessId = value;
 			}
 		}
 
 		public string SerialNo {
+			get { return mSerialNo; }
 			set {
 				mSerialNo = value;
 			}
@@ -503,6 +515,7 @@ namespace PriviZo.Core.RemotingIpc{
 	public class SuiteActivedEventArgs:EventArgs {
 		#region 属性设置 
 		public int ProcessId {
+			get { return mProcessId; }
 			set {
 				mProcessId = value;
 			}
@@ -527,30 +540,35 @@ namespace PriviZo.Core.RemotingIpc{
 	public class ResourcesActivedEventArgs:EventArgs {
 		#region 属性设置 
 		public int ProcessId {
+			get { return _processId; }
 			set {
 				_processId = value;
 			}
 		}
 		
 		public Catagory ResourceCatagory {
+			get { return _catagory; }
 			set {
 				_catagory = value;
 			}
 		}
 
 		public ResourcesAction ResourceAction {
+			get { return _resourcesAction; }
 			set {
 				_resourcesAction = value;
 			}
 		}
 
 		public string FileName {
+			get { return _filename; }
 			set {
 				_filename = value;
 			}
 		}
 
 		public bool Installed {
+			get { return _installed; }
 			set {
 				_installed = value;
 			}
@@ -774,8 +792,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Visible")]
 		public string Visible {
-			get;
-			set;
+			get { return (string)this["Visible"]; }
+			set { this["Visible"] = value; }
 		}
 		
 		/// <summary>
@@ -783,6 +801,7 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Location")]
 		public string Location {
+			get { return (string)this["Location"]; }
 			set{
 				this["Location"] = value;
 			}
@@ -798,8 +817,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Visible")]
 		public string Visible {
-			get;
-			set;
+			get { return (string)this["Visible"]; }
+			set { this["Visible"] = value; }
 		}
 		
 		/// <summary>
@@ -807,6 +826,7 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Index")]
 		public string Index {
+			get { return (string)this["Index"]; }
 			set{
 				this["Index"] = value;
 			}
@@ -823,8 +843,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Visible")]
 		public string Visible {
-			get;
-			set;
+			get { return (string)this["Visible"]; }
+			set { this["Visible"] = value; }
 		}
 		
 		/// <summary>
@@ -832,6 +852,7 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Index")]
 		public string Index {
+			get { return (string)this["Index"]; }
 			set{
 				this["Index"] = value;
 			}
@@ -865,8 +886,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("LanguageKey")]
 		public string LanguageKey {
-			get;
-			set;
+			get { return (string)this["LanguageKey"]; }
+			set { this["LanguageKey"] = value; }
 		}
 		
 		/// <summary>
@@ -874,8 +895,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("DefaultText")]
 		public string DefaultText {
-			get;
-			set;
+			get { return (string)this["DefaultText"]; }
+			set { this["DefaultText"] = value; }
 		}
 		
 		/// <summary>
@@ -883,8 +904,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("ImageSource")]
 		public string ImageSource {
-			get;
-			set;
+			get { return (string)this["ImageSource"]; }
+			set { this["ImageSource"] = value; }
 		}
 		
 		/// <summary>
@@ -892,8 +913,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("ItemCount")]
 		public string ItemCount {
-			get;
-			set;
+			get { return (string)this["ItemCount"]; }
+			set { this["ItemCount"] = value; }
 		}
 		
 		/// <summary>
@@ -901,8 +922,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Enable")]
 		public string Enable {
-			get;
-			set;
+			get { return (string)this["Enable"]; }
+			set { this["Enable"] = value; }
 		}
 		
 		/// <summary>
@@ -910,8 +931,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Desktop")]
 		public DesktopConfigInfo Desktop {
-			get;
-			set;
+			get { return (DesktopConfigInfo)this["Desktop"]; }
+			set { this["Desktop"] = value; }
 		}
 		
 		/// <summary>
@@ -919,8 +940,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Dock")]
 		public DockConfigInfo Dock {
-			get;
-			set;
+			get { return (DockConfigInfo)this["Dock"]; }
+			set { this["Dock"] = value; }
 		}
 		
 		/// <summary>
@@ -928,6 +949,7 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Menu")]
 		public MenuConfigInfo Menu {
+			get { return (MenuConfigInfo)this["Menu"]; }
 			set{
 				this["Menu"] = value;
 			}
@@ -985,8 +1007,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("LanguageKey")]
 		public string LanguageKey {
-			get;
-			set;
+			get { return (string)this["LanguageKey"]; }
+			set { this["LanguageKey"] = value; }
 		}
 		
 		/// <summary>
@@ -994,8 +1016,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("DefaultText")]
 		public string DefaultText {
-			get;
-			set;
+			get { return (string)this["DefaultText"]; }
+			set { this["DefaultText"] = value; }
 		}
 		
 		/// <summary>
@@ -1003,8 +1025,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Index")]
 		public string Index {
-			get;
-			set;
+			get { return (string)this["Index"]; }
+			set { this["Index"] = value; }
 		}
 		
 		/// <summary>
@@ -1012,6 +1034,7 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Icons")]
 		public IconConfigInfoCollection Icons {
+			get { return (IconConfigInfoCollection)this["Icons"]; }
 			set{
 				this["Icons"] = value;
 			}
@@ -1055,8 +1078,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("For")]
 		public string For {
-			get;
-			set;
+			get { return (string)this["For"]; }
+			set { this["For"] = value; }
 		}
 	    
 		/// <summary>
@@ -1139,6 +1162,7 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("AssemblyBinding")]
 		public AssemblyBinding AssemblyBinding {
+			get { return (AssemblyBinding)this["AssemblyBinding"]; }
 			set{
 				this["AssemblyBinding"] = value;
 			}
@@ -1168,6 +1192,7 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("PrivatePath")]
 		public string PrivatePath {
+			get { return (string)this["PrivatePath"]; }
 			set{
 				this["PrivatePath"] = value;
 			}
@@ -1184,6 +1209,7 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Value")]
 		public string Value {
+			get { return (string)this["Value"]; }
 			set {
 				this["Value"] = value;
 			}
@@ -1244,6 +1270,7 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Path")]
 		public string Path {
+			get { return (string)this["Path"]; }
 			set{
 				this["Path"] = value;
 			}
@@ -1295,6 +1322,7 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Path")]
 		public string Path {
+			get { return (string)this["Path"]; }
 			set{
 				this["Path"] = value;
 			}
@@ -1343,6 +1371,7 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Path")]
 		public string Path {
+			get { return (string)this["Path"]; }
 			set{
 				this["Path"] = value;
 			}
@@ -1383,9 +1412,10 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		/// <param name="name">元素的名称</param>
 		public Device(string name, string inter, string provider, string ui, string wifi, string usb, string deviceconfig):base(name){
-			// Only Interface and CurrentDeviceConfig are stored; the provider, ui, wifi and usb
-			// arguments are accepted but not kept.
+			// The wifi and usb arguments are not kept: no property holds them.
 			Interface          = inter;
+			Provider           = provider;
+			UI                 = ui;
 			CurrentDeviceConfig= deviceconfig; 
 		}
 
@@ -1394,8 +1424,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Interface")]
 		public string Interface {
-			get;
-			set;
+			get { return (string)this["Interface"]; }
+			set { this["Interface"] = value; }
 		}
 
 		/// <summary>
@@ -1403,8 +1433,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Provider")]
 		public string Provider {
-			get;
-			set;
+			get { return (string)this["Provider"]; }
+			set { this["Provider"] = value; }
 		}
 
 		/// <summary>
@@ -1412,8 +1442,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("UI")]
 		public string UI {
-			get;
-			set;
+			get { return (string)this["UI"]; }
+			set { this["UI"] = value; }
 		}
 
 		/// <summary>
@@ -1421,8 +1451,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("CurrentDeviceConfig")]
 		public string CurrentDeviceConfig {
-			get;
-			set;
+			get { return (string)this["CurrentDeviceConfig"]; }
+			set { this["CurrentDeviceConfig"] = value; }
 		}
 
 		/// <summary>
@@ -1430,8 +1460,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("DefaultConnectMode")]
 		public string DefaultConnectMode {
-			get;
-			set;
+			get { return (string)this["DefaultConnectMode"]; }
+			set { this["DefaultConnectMode"] = value; }
 		}
 
 		/// <summary>
@@ -1439,8 +1469,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("DeviceConfigInfos")]
 		public DeviceConfigInfoCollection DeviceConfigInfos {
-			get;
-			set;
+			get { return (DeviceConfigInfoCollection)this["DeviceConfigInfos"]; }
+			set { this["DeviceConfigInfos"] = value; }
 		}
 
 		/// <summary>
@@ -1448,6 +1478,7 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("DeviceConnectModes")]
 		public DeviceConnectModeCollection DeviceConnectModes {
+			get { return (DeviceConnectModeCollection)this["DeviceConnectModes"]; }
 			set{
 				this["DeviceConnectModes"] = value;
 			}
@@ -1482,8 +1513,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Runtime")]
 		public Runtime Runtime {
-			get;
-			set;
+			get { return (Runtime)this["Runtime"]; }
+			set { this["Runtime"] = value; }
 		}
 
 		/// <summary>
@@ -1491,8 +1522,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Platform")]
 		public Platform Platform {
-			get;
-			set;
+			get { return (Platform)this["Platform"]; }
+			set { this["Platform"] = value; }
 		}
 
 		/// <summary>
@@ -1522,8 +1553,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Language")]
 		public Language Language {
-			get;
-			set;
+			get { return (Language)this["Language"]; }
+			set { this["Language"] = value; }
 		}
 
 		/// <summary>
@@ -1541,8 +1572,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("GeneralSettings")]
 		public GeneralSettingCollection GeneralSettings {
-			get;
-			set;
+			get { return (GeneralSettingCollection)this["GeneralSettings"]; }
+			set { this["GeneralSettings"] = value; }
 		}
 		
         /// <summary>
@@ -1550,8 +1581,8 @@ namespace PriviZo.Core.RemotingIpc{
         /// </summary>
 		[ConfigurationProperty("DownloadCenter")]
 		public DownloadCenter DownloadCenter {
-			get;
-			set;
+			get { return (DownloadCenter)this["DownloadCenter"]; }
+			set { this["DownloadCenter"] = value; }
 		}
 		
 		/// <summary>
@@ -1587,8 +1618,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Current", DefaultValue="zh-CN")]
 		public string Current {
-			get;
-			set;
+			get { return (string)this["Current"]; }
+			set { this["Current"] = value; }
 		}
 
 		/// <summary>
@@ -1596,6 +1627,7 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Default", DefaultValue="zh-CN")]
 		public string Default {
+			get { return (string)this["Default"]; }
 			set{
 				this["Default"] = value;
 			}
@@ -1633,6 +1665,7 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("AutoDownload", DefaultValue="true")]
 		public string AutoDownload {
+			get { return (string)this["AutoDownload"]; }
 			set{
 				this["AutoDownload"] = value;
 			}
@@ -1702,6 +1735,9 @@ namespace PriviZo.Core.RemotingIpc{
 		}
 
 		bool IAsyncState.Cancel {
+			get {
+				return this.mCancel;
+			}
 			set {
 				this.mCancel = value;
 			}
@@ -1711,6 +1747,9 @@ namespace PriviZo.Core.RemotingIpc{
 		/// 设置异步操作的描述信息
 		/// </summary>
 		public string Description {
+			get {
+				return this.mDescription;
+			}
 			set {
 				this.mDescription = value;
 			}
@@ -1720,6 +1759,35 @@ namespace PriviZo.Core.RemotingIpc{
 			get {
 				return this.mProgress;
 			}
+		}
+
+		/// <summary>
+		/// 开始异步执行, the method gets this wrapper (parameters, progress, cancel)
+		/// </summary>
+		public IAsyncResult BeginInvoke(params object[] parameters) {
+			this.mParameters = parameters;
+			this.result = m_AsyncMethod.BeginInvoke(this, delegate (IAsyncResult ar) {
+				this.result = ar;
+				if (Completed != null)
+					Completed(this, EventArgs.Empty);
+			}, null);
+			return this;
+		}
+
+		/// <summary>
+		/// 结束异步执行, returns the method's result
+		/// </summary>
+		public object EndInvoke() {
+			return m_AsyncMethod.EndInvoke(result);
+		}
+
+		/// <summary>
+		/// 报告进度 (value / max)
+		/// </summary>
+		public void ReportProgress(double value, double max) {
+			this.mProgress = max == 0 ? 0 : value / max;
+			if (mProgressChanged != null)
+				mProgressChanged(this, EventArgs.Empty);
 		}
 		#endregion
 
@@ -1771,8 +1839,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Name")]
 		public string Name {
-			get;
-			set;
+			get { return (string)this["Name"]; }
+			set { this["Name"] = value; }
 		}
 
 		/// <summary>
@@ -1780,8 +1848,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("LanguageKey")]
 		public string LanguageKey {
-			get;
-			set;
+			get { return (string)this["LanguageKey"]; }
+			set { this["LanguageKey"] = value; }
 		}
 
 		/// <summary>
@@ -1789,8 +1857,8 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Url")]
 		public string Url {
-			get;
-			set;
+			get { return (string)this["Url"]; }
+			set { this["Url"] = value; }
 		}
 		#endregion
 
@@ -1838,33 +1906,36 @@ namespace PriviZo.Core.RemotingIpc{
 	[Serializable]
 	public class DownLoadEventArgs:EventArgs {
 		#region 属性 
-		public string RequestUrl { get; }
+		public string RequestUrl { get { return _requestUrl; } }
 
 		public string FullFilePath {
-			get;
+			get { return _fullFilePath; }
 		}
 
 		public string FileName {
-			get;
+			get { return _fileName; }
 		}
 
 		public long Length { 
-			get;
+			get { return _length; }
 		}
 
 		public long ReceiveLength {
+			get { return _receiveLength; }
 			set {
 				this._receiveLength = value;
 			}
 		}
 
 		public long Speed {
+			get { return _speed; }
 			set {
 				this._speed = value;
 			}
 		}
 		
 		public bool Cancel {
+			get { return _cancel; }
 			set {
 				this._cancel = value;
 			}
