@@ -104,6 +104,72 @@ namespace PriviZo.Core.CoreService
         }
 
         /// <summary>
+        /// 登记句柄; false when there is none to bind
+        /// </summary>
+        public bool BindEventHandler(Delegate handler, bool isAsyncInvoke, AsyncCallback callback)
+        {
+            if (handler == null)
+                return false;
+
+            mSingleInvokeHandler = handler;
+            mIsAsyncInvoke = isAsyncInvoke;
+            mAsyncCallback = callback;
+            mParameterInfoArray = handler.GetType().GetMethod("Invoke").GetParameters();
+            mAsyncInvoke = handler.GetType().GetMethod("BeginInvoke");
+            return true;
+        }
+
+        /// <summary>
+        /// 调用登记的句柄: synchronously returns its result, asynchronously its IAsyncResult
+        /// </summary>
+        public object Invoke(params object[] args)
+        {
+            if (IsEmpty)
+                return null;
+            if (!mIsAsyncInvoke)
+                return mSingleInvokeHandler.DynamicInvoke(args);
+
+            mException = null;
+            object[] asyncArgs = new object[mParameterInfoArray.Length + 2];
+            Array.Copy(args, asyncArgs, args.Length);
+            asyncArgs[mParameterInfoArray.Length] = new AsyncCallback(OnInvokeCompleted);
+            asyncArgs[mParameterInfoArray.Length + 1] = mToken;
+            return mAsyncInvoke.Invoke(mSingleInvokeHandler, asyncArgs);
+        }
+
+        /// <summary>
+        /// 异步调用完成: ends the call, keeps its exception and hands on to the callback
+        /// </summary>
+        private void OnInvokeCompleted(IAsyncResult ar)
+        {
+            Delegate handler = (Delegate)((AsyncResult)ar).AsyncDelegate;
+            MethodInfo endInvoke = handler.GetType().GetMethod("EndInvoke");
+            object[] endArgs = new object[endInvoke.GetParameters().Length];
+            endArgs[endArgs.Length - 1] = ar;
+            try
+            {
+                endInvoke.Invoke(handler, endArgs);
+            }
+            catch (TargetInvocationException e)
+            {
+                mException = e.InnerException;
+            }
+            if (mAsyncCallback != null)
+                mAsyncCallback(ar);
+        }
+
+        /// <summary>
+        /// 清除登记的句柄
+        /// </summary>
+        public void Clear()
+        {
+            mSingleInvokeHandler = null;
+            mAsyncInvoke = null;
+            mParameterInfoArray = null;
+            mAsyncCallback = null;
+        }
+
+        /// <summary>
         /// Dispose only clears the bound handler; the token stays readable afterwards.
         /// </summary>
         public void Dispose()

@@ -32,6 +32,27 @@ namespace PriviZo.Core.CoreService
 
         #endregion
 
+        /// <summary>
+        /// 登记句柄 under its token; a handler already under that token is replaced
+        /// </summary>
+        public void Add(BroadCastHandler handler)
+        {
+            mInvokeTable[handler.Token] = handler;
+        }
+
+        /// <summary>
+        /// 反注册: disposes and removes the handler under the token
+        /// </summary>
+        public void Remove(object token)
+        {
+            BroadCastHandler handler = this[token];
+            if (handler != null)
+            {
+                handler.Dispose();
+                mInvokeTable.Remove(token);
+            }
+        }
+
         #region IEnumerable Members
 
         /// <summary>

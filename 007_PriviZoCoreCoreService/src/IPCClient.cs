@@ -1,4 +1,3 @@
-using PriviZo.Framework;
 using System.Runtime.Remoting;
 using System.Runtime.Remoting.Channels;
 using System.Runtime.Serialization.Formatters;

@@ -1,6 +1,5 @@
 using System;
 using System.Security.Principal;
-using PriviZo.Framework;
 using System.Runtime.Remoting.Activation;
 
 namespace PriviZo.Core.CoreService

@@ -1,3 +1,5 @@
+using System;
+
 namespace PriviZo.Core.CoreService
 {
     /// <summary>
@@ -14,6 +16,14 @@ namespace PriviZo.Core.CoreService
         /// Constructor.
         /// </summary>
         public LogFormater() { }
+
+        /// <summary>
+        /// One line: time, log type and the data (an exception with its stack trace).
+        /// </summary>
+        public string Format(int logType, object data)
+        {
+            return string.Format("{0:yyyy-MM-dd HH:mm:ss} [{1}] {2}", DateTime.Now, (LogType)logType, data);
+        }
 
         #endregion
     }

@@ -1,3 +1,7 @@
+using System;
+using System.Diagnostics;
+using System.IO;
+
 namespace PriviZo.Core.CoreService
 {
     /// <summary>
@@ -44,6 +48,24 @@ namespace PriviZo.Core.CoreService
         public string SavePath
         {
             get { return mSavePath; }
+        }
+
+        /// <summary>
+        /// Writes the formatted entry to the trace listeners.
+        /// </summary>
+        public void DisplayLog(int logType, object data)
+        {
+            Trace.WriteLine(mFormatter.Format(logType, data));
+        }
+
+        /// <summary>
+        /// Appends the formatted entry to the file at SavePath, creating its folder if needed.
+        /// </summary>
+        public void SaveLog(int logType, object data)
+        {
+            string folder = Path.GetDirectoryName(Path.GetFullPath(mSavePath));
+            Directory.CreateDirectory(folder);
+            File.AppendAllText(mSavePath, mFormatter.Format(logType, data) + Environment.NewLine);
         }
         #endregion
     }
