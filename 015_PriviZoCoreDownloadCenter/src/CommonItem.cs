@@ -1,0 +1,21 @@
+using System;
+
+namespace PriviZo.Core.DownloadCenter
+{
+  /// <summary>
+  /// Base of a download center item: its edit bracket and transfer state.
+  /// </summary>
+  public abstract class CommonItem
+  {
+    protected bool isEdit;
+    protected bool started;
+    protected DateTime lastReception;
+    protected DateTime lastUpdateProgress;
+    protected TimeSpan left;
+    protected long completedSize;
+
+    public abstract void BeginEdit();
+
+    public abstract void EndEdit();
+  }
+}
