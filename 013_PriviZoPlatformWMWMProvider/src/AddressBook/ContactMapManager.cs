@@ -76,6 +76,25 @@ namespace PriviZo.Platform.WM.WMProvider.AddressBook
 
             static private ContactMapTabel mapTable = null;
             static private ArrayList internalValueArray = null;
+
+            /// <summary>The one table, made on first use.</summary>
+            public static ContactMapTabel Instance
+            {
+                get { return mapTable ?? (mapTable = new ContactMapTabel()); }
+            }
+
+            /// <summary>Loads one pair for each contact property code, with its name as text.</summary>
+            private void InitMapTable()
+            {
+                internalValueArray = new ArrayList();
+                foreach (PIM_ADDRESSBOOK id in System.Enum.GetValues(typeof(PIM_ADDRESSBOOK)))
+                    internalValueArray.Add(new LabelNameAndTextPair((int)id, id.ToString()));
+            }
+
+            override public ArrayList GetArray()
+            {
+                return internalValueArray;
+            }
         }
     }
 }

@@ -2,7 +2,6 @@
 
 
 using PriviZo.Platform.WM.WMInterface;
-using PriviZo.Platform.WM.WMInterface.CAB;
 
 #endregion
 

@@ -217,6 +217,15 @@ namespace PriviZo.Platform.WM.WMProvider.Application
         private int iNumRegVals;
         private int iNumShortcuts;
 
+        /// <summary>
+        /// A count that is not a number reads as 0, so the rest of the document is still parsed.
+        /// </summary>
+        private static int StringToInt(string value)
+        {
+            int result;
+            return int.TryParse(value, out result) ? result : 0;
+        }
+
         private List<UnRegistryItem> listUnRegistryCollection;
         private List<UnFileOperationItem> listUnFileOperationCollection;
     }

@@ -90,5 +90,13 @@ namespace PriviZo.Platform.WM.WMProvider.Calendar
         /// Returns or sets the type of recurrence.
         /// </summary>
         public RecurrenceType RecurrenceType { set { recurrenceType = value; } }
+
+        /// <summary>
+        /// Every field is a value, so a member-wise copy is a full copy.
+        /// </summary>
+        public object Clone()
+        {
+            return MemberwiseClone();
+        }
     }
 }
