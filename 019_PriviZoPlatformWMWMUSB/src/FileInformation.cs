@@ -47,7 +47,7 @@ namespace PriviZo.Platform.WM.WMUSB
         {
             get
             {
-                return BitConverter.ToInt32(data, 28) + BitConverter.ToInt32(data, 32);               
+                return ((long)BitConverter.ToInt32(data, 28) << 32) | BitConverter.ToUInt32(data, 32);               
             }
         }
 

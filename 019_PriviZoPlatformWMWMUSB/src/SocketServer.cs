@@ -5,6 +5,7 @@ using System.Net.Sockets;
 using System.ComponentModel;
 using System.Threading;
 using System.IO;
+using ByteReader = PriviZo.Platform.Android.AndroidInterface.ByteReader;
 namespace PriviZo.Platform.WM.WMUSB
 {
     public class SocketServer
