@@ -5,10 +5,6 @@ using System.Windows.Controls;
 using System.Windows.Input;
 using WPFUILib;
 using System.Windows.Forms;
-using PriviZo.Platform.iPhone.Service;
-using PriviZo.Platform.iPhone.Utility;
-using PriviZo.Platform.iPhone.Utility.ManageProperty;
-using PriviZo.Webkit.Utility;
 namespace PriviZo.Platform.iPhone.iPhoneUI
 {
     /// <summary>

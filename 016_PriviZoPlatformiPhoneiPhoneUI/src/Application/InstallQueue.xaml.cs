@@ -1,9 +1,6 @@
 using System;
 using System.Windows;
 using System.Windows.Controls;
-using PriviZo.Platform.iPhone.Service;
-using Provider.Core;
-using PriviZo.Webkit.Utility;
 using System.Windows.Threading;
 
 namespace PriviZo.Platform.iPhone.iPhoneUI.Application

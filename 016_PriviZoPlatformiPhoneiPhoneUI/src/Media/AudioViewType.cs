@@ -1,4 +1,3 @@
-using PriviZo.Device.Model.IPhoneModel;
 namespace PriviZo.Platform.iPhone.iPhoneUI.Media
 {
     /// <summary>

@@ -1,0 +1,38 @@
+using System.Text;
+using System.Windows;
+using System.Windows.Controls;
+
+namespace PriviZo.Platform.iPhone.iPhoneUI
+{
+    public partial class TextEditForm
+    {
+        private string fileText;
+        private string filePath;
+        private string fileTemp;
+        private bool isChange;
+        private int StartIndex;
+        private ContextMenu mnu;
+        private MenuItem mniSave;
+        private MenuItem mniCopy;
+        private MenuItem mniPaste;
+        private MenuItem mniCut;
+        private MenuItem mniRestore;
+        private MenuItem mniCancel;
+
+        /// <summary>The encoding of the device file's text.</summary>
+        public Encoding TextCode { get; set; }
+
+        /// <summary>The device file's name, for the title.</summary>
+        public string FileName { get; set; }
+
+        /// <summary>
+        /// The constructors set the text after InitializeComponent, so it goes into the editor here.
+        /// </summary>
+        private void TextEditForm_Loaded(object sender, RoutedEventArgs e)
+        {
+            rtbEdit.Text = fileText;
+            if (FileName.Length > 0)
+                Title = FileName;
+        }
+    }
+}
