@@ -33,6 +33,19 @@ namespace PriviZo.Platform.iPhone.iPhoneUI
             rtbEdit.Text = fileText;
             if (FileName.Length > 0)
                 Title = FileName;
+            mniCut = AddMenuItem("Cut", (s, a) => rtbEdit.Cut());
+            mniCopy = AddMenuItem("Copy", (s, a) => rtbEdit.Copy());
+            mniPaste = AddMenuItem("Paste", (s, a) => rtbEdit.Paste());
+            mniCancel = AddMenuItem("Undo", btnCancel_Click);
+            mniRestore = AddMenuItem("Redo", btnRestore_Click);
+        }
+
+        private MenuItem AddMenuItem(string header, RoutedEventHandler click)
+        {
+            MenuItem item = new MenuItem { Header = header };
+            item.Click += click;
+            mnu.Items.Add(item);
+            return item;
         }
     }
 }

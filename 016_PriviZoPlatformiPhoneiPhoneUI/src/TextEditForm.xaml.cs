@@ -114,6 +114,8 @@ namespace PriviZo.Platform.iPhone.iPhoneUI
 
         private void rtbEdit_MouseDown(object sender, System.Windows.Forms.MouseEventArgs e)
         {
+            if (e.Button == MouseButtons.Right)
+                mnu.IsOpen = true;
         }
     }
 }
