@@ -1,5 +1,3 @@
-using Android.Net;
-
 namespace PriviZo.Platform.Android.AndroidProvider
 {
 	/// <summary>

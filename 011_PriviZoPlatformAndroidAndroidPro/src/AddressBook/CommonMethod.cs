@@ -1,6 +1,4 @@
 using System.Collections.Generic;
-using android.content;
-using android.graphics;
 
 namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
 {

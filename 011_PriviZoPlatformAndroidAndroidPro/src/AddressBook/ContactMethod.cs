@@ -1,12 +1,5 @@
 using System.Collections.Generic;
-using android.content;
-using android.database;
-using android.graphics;
-using android.net;
 using android.provider;
-using java.io;
-using java.util;
-using android.content.pm;
 
 namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
 {

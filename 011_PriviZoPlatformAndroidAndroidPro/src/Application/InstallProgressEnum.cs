@@ -1,7 +1,3 @@
-using android.content;
-using Android.Content;
-using Android.Net;
-
 namespace PriviZo.Platform.Android.AndroidProvider.Application
 {
     /// <summary>

@@ -18,16 +18,19 @@ namespace PriviZo.Platform.Android.AndroidProvider.Bookmark
 
         public int ID
         {
+            get { return _id; }
             set { _id = value; }
         }
 
         public string Name
         {
+            get { return _name; }
             set { _name = value; }
         }
 
         public List<BookMarksInfo> BookMarks
         {
+            get { return _bookMarks; }
             set
             {
                 _bookMarks = value;

@@ -1,9 +1,4 @@
-using Android.Provider;
 using System;
-using Android.Content;
-using Android.Net;
-using Android.Database;
-using Android.Util;
 
 namespace PriviZo.Platform.Android.AndroidProvider.Calendar
 {

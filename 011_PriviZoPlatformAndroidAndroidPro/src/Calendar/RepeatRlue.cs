@@ -18,46 +18,55 @@ namespace PriviZo.Platform.Android.AndroidProvider.Calendar
 
         public int Count
         {
+            get { return count; }
             set { count = value; }
         }
 
         public string Frequency
         {
+            get { return frem; }
             set { frem = value; }
         }
 
         public string WeekStart
         {
+            get { return wkst; }
             set { wkst = value; }
         }
 
         public string Until
         {
+            get { return until; }
             set { until = value; }
         }
 
         public DateTime RepeatEnd
         {
+            get { return repeatEnd; }
             set { repeatEnd = value; }
         }
 
         public int Interval
         {
+            get { return interval; }
             set {interval = value; }
         }
 
         public Days ByDays
         {
+            get { return byDays; }
             set { byDays = value; }
         }
 
         public string StrByDay
         {
+            get { return strByDay; }
             set { strByDay = value; }
         }
 
         public int ByMonthday
         {
+            get { return byMonthday; }
             set { byMonthday = value; }
         }
 
@@ -119,6 +128,7 @@ namespace PriviZo.Platform.Android.AndroidProvider.Calendar
     {
     }
 
+    [Serializable()]
     public struct Days
     {
         public bool Sunday;

@@ -38,11 +38,13 @@ namespace PriviZo.Platform.Android.AndroidProvider.FileManager
 
         public string Display
         {
+            get { return mDisplay; }
             set { mDisplay = value; }
         }
 
         public string Path
         {
+            get { return mPath; }
             set { mPath = value; }
         }
     }

@@ -1,7 +1,4 @@
-using android.content;
 using android.provider;
-using Android.Content;
-using Android.Provider;
 using System;
 
 
@@ -151,7 +148,7 @@ namespace PriviZo.Platform.Android.AndroidProvider.Settings
         /// <summary>
         /// The notification sound
         /// </summary>
-        public static string NOTIFICALTION_SOUND;
+        public static string NOTIFICALTION_SOUND = android.provider.NdSettings.System.__CP__NOTIFICATION_SOUND;
         #endregion
 
         #region 时间设置

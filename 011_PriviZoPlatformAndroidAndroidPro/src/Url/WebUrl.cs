@@ -13,8 +13,12 @@ namespace PriviZo.Platform.Android.AndroidProvider.Url
         public static string EbookUrl;
         public static string EMagazineUrl;
         public static string SearchUrl;
-        public static string webUrl = "http://192.168.2.157:9999/GatewayServer/";
-        public static string backupUrl = "http://192.168.2.157:9999/BackupServer/";
+        /// <summary>
+        /// 服务器地址，来自设置 AndroidWebServer（测试指向 127.0.0.1）
+        /// </summary>
+        public static string Server = System.Configuration.ConfigurationManager.AppSettings["AndroidWebServer"] ?? "http://192.168.2.157:9999";
+        public static string webUrl = Server + "/GatewayServer/";
+        public static string backupUrl = Server + "/BackupServer/";
 
         public static string backupUrlKey = "BackupApplicationwebservice.asmx";
 
