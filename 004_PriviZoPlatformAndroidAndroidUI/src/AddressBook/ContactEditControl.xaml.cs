@@ -4,13 +4,9 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Input;
 using Microsoft.Win32;
-using PriviZo.Platform.Android.AndroidInterface.AddressBook.Data;
 using PriviZo.Platform.Android.AndroidInterface;
-using PriviZo.Platform.Android.AndroidInterface.Media;
 using PriviZo.Platform.Android.AndroidProvider;
-using PriviZo.Platform.Android.AndroidProvider.Constants;
 using PriviZo.Platform.Android.AndroidUI.Media;
-using PriviZo.Platform.Android.AndroidUI.Utility;
 using Image = System.Windows.Controls.Image;
 
 namespace PriviZo.Platform.Android.AndroidUI.AddressBook
@@ -105,8 +101,6 @@ namespace PriviZo.Platform.Android.AndroidUI.AddressBook
 
             InitializeComponent();
 
-            // Uses the _editable field, not the Editable property, so setting Editable later does
-            // not enable or disable these panels.
             pnlPhoto.IsEnabled = _editable;
             pnlInfo.IsEnabled = _editable;
 
@@ -121,8 +115,6 @@ namespace PriviZo.Platform.Android.AndroidUI.AddressBook
             this.btnDeletePhoto.MouseEnter += new MouseEventHandler(this.btnDeletePhoto_MouseEnter);
             this.btnDeletePhoto.MouseLeave += new MouseEventHandler(this.btnDeletePhoto_MouseLeave);
 
-            // favoriteButton is not declared in this XAML, so this line needs that element to
-            // exist in the compiled control.
             this.favoriteButton.MouseDown += new MouseButtonEventHandler(favoriteButton_MouseDown);
 
             this.photoControl.MouseEnter += new MouseEventHandler(photoControl_MouseEnter);
@@ -132,7 +124,16 @@ namespace PriviZo.Platform.Android.AndroidUI.AddressBook
         #endregion
 
         #region 属性
-        public bool Editable { get; set; }
+        public bool Editable
+        {
+            get { return _editable; }
+            set
+            {
+                _editable = value;
+                pnlPhoto.IsEnabled = value;
+                pnlInfo.IsEnabled = value;
+            }
+        }
 
         public bool IsValueChanged
         {
@@ -145,13 +146,14 @@ namespace PriviZo.Platform.Android.AndroidUI.AddressBook
         }
 
         /// <summary>
-        /// Always returns null whatever is selected in cmbRing.
+        /// The Uri of the ring selected in cmbRing, or null when none is.
         /// </summary>
         public string SelectedRingUri
         {
             get
             {
-                return null;
+                RingEntity ring = cmbRing.SelectedItem as RingEntity;
+                return ring == null ? null : ring.Uri;
             }
         }
         #endregion

@@ -3,7 +3,7 @@ using System;
 namespace PriviZo.Platform.Android.AndroidUI.AddressBook
 {
     /// <summary>
-    /// Both properties are write-only; values cannot be read back here.
+    /// A ring the contact can be given: its name in cmbRing and its Uri on the phone.
     /// </summary>
     public class RingEntity
     {
@@ -12,11 +12,13 @@ namespace PriviZo.Platform.Android.AndroidUI.AddressBook
 
         public string Uri
         {
+            get { return _uri; }
             set { _uri = value; }
         }
 
         public string Name
         {
+            get { return _name; }
             set { _name = value; }
         }
     }

@@ -1,8 +1,5 @@
 using System.Windows.Controls;
 using WPFUILib;
-using WPFUILib.Waiting;
-using MyApplication = PriviZo.Platform.Android.AndroidInterface.Application.Application;
-using PriviZo.Platform.Android.AndroidInterface.Application;
 
 namespace PriviZo.Platform.Android.AndroidUI.Application
 {
@@ -15,6 +12,11 @@ namespace PriviZo.Platform.Android.AndroidUI.Application
         /// Created along with the control, whether or not it is ever shown.
         /// </summary>
         System.Windows.Controls.ContextMenu menu = new System.Windows.Controls.ContextMenu();
+
+        public InstallQueueListControl()
+        {
+            InitializeComponent();
+        }
 
         /// <summary>
         /// Overwrites the label text; a null argument leaves the TextBlock empty.

@@ -6,15 +6,11 @@ namespace PriviZo.Platform.Android.AndroidUI.Calendar
     /// <summary>
     /// EditRepeatForm.xaml 的交互逻辑
     /// </summary>
-    public class EditRepeatForm : WPFBaseForm
+    public partial class EditRepeatForm : WPFBaseForm
     {
-        /// <summary>
-        /// Startup runs here even though this form defines no instance constructor.
-        /// </summary>
-        static EditRepeatForm()
+        public EditRepeatForm()
         {
-            //先执行静态构造函数
-            global::PriviZo.Startup();
+            InitializeComponent();
         }
     }
 }

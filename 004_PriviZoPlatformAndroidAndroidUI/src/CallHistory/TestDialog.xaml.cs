@@ -13,14 +13,5 @@ namespace PriviZo.Platform.Android.AndroidUI.CallHistory
         {
             InitializeComponent();
         }
-
-        /// <summary>
-        /// Runs PriviZo.Startup once per process, before the first instance is built or any static
-        /// member is used.
-        /// </summary>
-        static TestDialogForm()
-        {
-            global::PriviZo.Startup();
-        }
     }
 }

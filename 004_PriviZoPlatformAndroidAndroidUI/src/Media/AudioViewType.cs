@@ -1,11 +1,9 @@
 using System.Windows;
 using System.Windows.Controls;
-using PriviZo.Platform.Android.Provider.Calendar;
-using PriviZo.Platform.Android.Provider.Media;
+using PriviZo.Platform.Android.AndroidProvider.Calendar;
+using PriviZo.Platform.Android.AndroidProvider.Media;
 using WPFUILib;
-using PriviZo.Platform.Android.UI.Widgets;
 using System.Windows.Resources;
-using PriviZo.Platform.OS.Net;
 
 
 namespace PriviZo.Platform.Android.AndroidUI.Media

@@ -6,8 +6,7 @@ namespace PriviZo.Platform.Android.AndroidUI.Wallpaper
     public class WallPaperDowmLoadInfo
     {
         /// <summary>
-        /// Every property here is write-only, so values set on an instance cannot be read back
-        /// through this class.
+        /// Where the wallpaper comes from, where it goes, and what it is downloaded for.
         /// </summary>
         private string url;
         private bool identifyDowmLoad;
@@ -19,6 +18,7 @@ namespace PriviZo.Platform.Android.AndroidUI.Wallpaper
 
         public string Url
         {
+            get { return url; }
             set { url = value; }
         }
         public bool IdentifyDowmLoad
@@ -47,6 +47,7 @@ namespace PriviZo.Platform.Android.AndroidUI.Wallpaper
         /// 是否下载完成
         /// </summary>
         public bool DowmComplete{
+            get { return dowmComplete; }
             set { dowmComplete = value; }
         }
         /// <summary>
@@ -54,6 +55,7 @@ namespace PriviZo.Platform.Android.AndroidUI.Wallpaper
         /// </summary>
         public string LocalPath
         {
+            get { return localPath; }
             set { localPath = value; }
         }
     }
