@@ -189,14 +189,18 @@ public class Folder011Tests : IDisposable
         var provider = new ApplicationProvider(phone);
         var service = new ApplicationService(provider);
         var install = new APKInstall(service, provider);
-        var reported = new List<APKInfo>();
-        install.OnAppInstall += (s, e) => reported.Add((APKInfo)e.UserState);
-        install.Add(new APKInfo(File("a.apk", "package=com.a\nversionName=1.0"), null));
-        install.Add(new APKInfo(Path.Combine(dir, "gone.apk"), null));
+        int reported = 0;
+        install.OnAppInstall += (s, e) => Interlocked.Increment(ref reported);
+        var app = new APKInfo(File("a.apk", "package=com.a\nversionName=1.0"), null);
+        var gone = new APKInfo(Path.Combine(dir, "gone.apk"), null);
+        install.Add(app);
+        install.Add(gone);
 
         RunToEnd(h => install.OnAppCompleted += h, install.Start);
 
-        Assert.Equal(new[] { InstallProgressEnum.InstallSucessNoRestart, InstallProgressEnum.LoaclAPKFileNoExist }, reported.Select(a => a.Progress).ToArray());
+        Assert.True(SpinWait.SpinUntil(() => reported == 2, 5000));
+        Assert.Equal(InstallProgressEnum.InstallSucessNoRestart, app.Progress);
+        Assert.Equal(InstallProgressEnum.LoaclAPKFileNoExist, gone.Progress);
         Assert.Equal(1, install.InstallFailAPKCount);
         Assert.Equal(new[] { "com.a" }, service.AppInfos.Select(p => p.PackageName));
         Assert.Equal(1, service.SystemAppCount);
