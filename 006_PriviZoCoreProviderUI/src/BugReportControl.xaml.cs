@@ -1,12 +1,8 @@
 using System;
 using System.Windows.Controls;
 using WPFUILib;
-using PriviZo.Core.Framework;
-using PriviZo.Core.UploadLogService;
+using PriviZo.Core.Framework.Service;
 using System.Windows;
-using PriviZo.Core.Device;
-using PriviZo.Core.WebReference;
-using PriviZo.Core.Utility;
 using System.Collections.Generic;
 
 namespace PriviZo.Core.Provider.UI
@@ -54,6 +50,27 @@ namespace PriviZo.Core.Provider.UI
         {
             // Re-applies interface text after a language switch.
             SetInterface();
+        }
+
+        private LanguageService mLanguageService;
+
+        /// <summary>
+        /// Handed in by the host: the texts follow its language.
+        /// </summary>
+        public LanguageService LanguageService
+        {
+            set
+            {
+                mLanguageService = value;
+                mLanguageService.LanguageChanged += mLanguageService_LanguageChanged;
+                SetInterface();
+            }
+        }
+
+        private void SetInterface()
+        {
+            global::Language.Resources.Culture = mLanguageService.Culture;
+            btnCancel.Content = global::Language.Resources.Common_Cancel;
         }
     }
 }

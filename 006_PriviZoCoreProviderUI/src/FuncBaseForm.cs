@@ -1,6 +1,7 @@
 using System;
 using System.Windows;
 using WPFUILib;
+using PriviZo.Core.Framework.Service;
 
 namespace PriviZo.Core.Provider.UI
 {
@@ -11,6 +12,25 @@ namespace PriviZo.Core.Provider.UI
     {
         public FuncBaseForm()
         {
+        }
+
+        private LanguageService mLanguageService;
+
+        /// <summary>
+        /// Handed in by the caller: the form applies its texts now and again on each language change.
+        /// </summary>
+        public LanguageService LanguageService
+        {
+            get { return mLanguageService; }
+            set
+            {
+                if (mLanguageService != null)
+                    mLanguageService.LanguageChanged -= LanguageService_LanguageChanged;
+                mLanguageService = value;
+                if (value != null)
+                    value.LanguageChanged += LanguageService_LanguageChanged;
+                ChangeLanguage();
+            }
         }
 
         /// <summary>

@@ -82,11 +82,19 @@ namespace PriviZo.Core.Provider.UI
         /// Null when nobody has subscribed; check it before raising.
         /// </summary>
         public event ToolBarCommand Command;
+
+        /// <summary>
+        /// Each button carries its command type in Tag.
+        /// </summary>
+        private void Button_Click(object sender, RoutedEventArgs e)
+        {
+            if (Command != null)
+                Command(this, new ToolBarCommandEventArgs((ToolBarCommandType)((FrameworkElement)sender).Tag, e));
+        }
     }
 
     /// <summary>
-    /// Carries the toolbar action. Both values are set only by the constructor, and the properties
-    /// have no getters.
+    /// Carries the toolbar action. Both values are set only by the constructor.
     /// </summary>
     public class ToolBarCommandEventArgs : EventArgs
     {
@@ -98,11 +106,13 @@ namespace PriviZo.Core.Provider.UI
         private EventArgs originalEventArg;
         public EventArgs OriginalEventArg
         {
+            get { return originalEventArg; }
             set { originalEventArg = value; }
         }
         private ToolBarCommandType commandType;
         public ToolBarCommandType Commandtype
         {
+            get { return commandType; }
             set { commandType = value; }
         }
     }

@@ -28,9 +28,30 @@ namespace PriviZo.Core.Provider.UI
         /// Maximum and Value are plain properties, not dependency properties, so changing them
         /// raises no binding update by itself.
         /// </summary>
-        public double Maximum { get; set; }
-        public double Value { get; set; }
-        public string CustomerInfo { get; set; }
-        public bool PercentTextVisible { get; set; }
+        public double Maximum
+        {
+            get { return progressBar1.Maximum; }
+            set { progressBar1.Maximum = value; ShowPercent(); }
+        }
+        public double Value
+        {
+            get { return progressBar1.Value; }
+            set { progressBar1.Value = value; ShowPercent(); }
+        }
+        public string CustomerInfo
+        {
+            get { return textBlock_Info.Text; }
+            set { textBlock_Info.Text = value; }
+        }
+        public bool PercentTextVisible
+        {
+            get { return progressText.Visibility == Visibility.Visible; }
+            set { progressText.Visibility = value ? Visibility.Visible : Visibility.Collapsed; }
+        }
+
+        private void ShowPercent()
+        {
+            progressText.Text = Maximum > 0 ? (int)(Value * 100 / Maximum) + "%" : "";
+        }
     }
 }

@@ -61,12 +61,27 @@ namespace PriviZo.Core.Provider.UI.Common
             this.NextButtonEnabled = browser.Browser.CanGoForward;
         }
 
+        private void Previous_Click(object sender, RoutedEventArgs e)
+        {
+            browser.Browser.GoBack();
+        }
+
+        private void Next_Click(object sender, RoutedEventArgs e)
+        {
+            browser.Browser.GoForward();
+        }
+
+        private void Refresh_Click(object sender, RoutedEventArgs e)
+        {
+            browser.Browser.Refresh();
+        }
+
         #region public function
         #region [ ProgressMaximum ]
         public double ProgressMaximum
         {
-            get;
-            set;
+            get { return (double)GetValue(ProgressMaximumProperty); }
+            set { SetValue(ProgressMaximumProperty, value); }
         }
 
         /// <summary>
@@ -80,8 +95,8 @@ namespace PriviZo.Core.Provider.UI.Common
         #region [ ProgressValue ]
         public double ProgressValue
         {
-            get;
-            set;
+            get { return (double)GetValue(ProgressValueProperty); }
+            set { SetValue(ProgressValueProperty, value); }
         }
 
         public static readonly DependencyProperty ProgressValueProperty =
@@ -91,8 +106,8 @@ namespace PriviZo.Core.Provider.UI.Common
         #region [ ProgressVisibility ]
         public Visibility ProgressVisibility
         {
-            get;
-            set;
+            get { return (Visibility)GetValue(ProgressVisibilityProperty); }
+            set { SetValue(ProgressVisibilityProperty, value); }
         }
 
         public static readonly DependencyProperty ProgressVisibilityProperty =
@@ -102,8 +117,8 @@ namespace PriviZo.Core.Provider.UI.Common
         #region [ PreviousButtonEnabled ]
         public bool PreviousButtonEnabled
         {
-            get;
-            set;
+            get { return (bool)GetValue(PreviousButtonEnabledProperty); }
+            set { SetValue(PreviousButtonEnabledProperty, value); }
         }
 
         public static readonly DependencyProperty PreviousButtonEnabledProperty =
@@ -113,8 +128,8 @@ namespace PriviZo.Core.Provider.UI.Common
         #region [ NextButtonEnabled ]
         public bool NextButtonEnabled
         {
-            get;
-            set;
+            get { return (bool)GetValue(NextButtonEnabledProperty); }
+            set { SetValue(NextButtonEnabledProperty, value); }
         }
 
         public static readonly DependencyProperty NextButtonEnabledProperty =
@@ -124,8 +139,8 @@ namespace PriviZo.Core.Provider.UI.Common
         #region [ StatusText ]
         public string StatusText
         {
-            get;
-            set;
+            get { return (string)GetValue(StatusTextProperty); }
+            set { SetValue(StatusTextProperty, value); }
         }
 
         public static readonly DependencyProperty StatusTextProperty =

@@ -1,6 +1,5 @@
 using System.Windows.Controls;
 using System.Windows;
-using PriviZo.Core.Provider.UI.Photo;
 using System.Windows.Interop;
 using System.Windows.Media.Animation;
 using System.Timers;
@@ -29,8 +28,8 @@ namespace PriviZo.Core.Provider.UI.Common
 
         public string FileDefaultText
         {
-            get;
-            set;
+            get { return (string)GetValue(DefaultTextProperty); }
+            set { SetValue(DefaultTextProperty, value); }
         }
         #endregion
     }

@@ -30,6 +30,68 @@ namespace PriviZo.Core.Provider.UI.Common
         /// </summary>
         public static readonly DependencyProperty SortFieldProperty =
             DependencyProperty.RegisterAttached("SortField", typeof(string), typeof(ListViewBehavior));
+
+        /// <summary>
+        /// The direction a sort arrow shows.
+        /// </summary>
+        public static readonly DependencyProperty SortDirectionProperty =
+            DependencyProperty.RegisterAttached("SortDirection", typeof(ListSortDirection), typeof(ListViewBehavior),
+            new FrameworkPropertyMetadata(ListSortDirection.Ascending));
+
+        public static bool GetHeaderSort(DependencyObject obj) { return (bool)obj.GetValue(HeaderSortProperty); }
+        public static void SetHeaderSort(DependencyObject obj, bool value) { obj.SetValue(HeaderSortProperty, value); }
+        public static string GetSortField(DependencyObject obj) { return (string)obj.GetValue(SortFieldProperty); }
+        public static void SetSortField(DependencyObject obj, string value) { obj.SetValue(SortFieldProperty, value); }
+        public static SortInfo GetSortInfo(DependencyObject obj) { return (SortInfo)obj.GetValue(SortInfoProperty.DependencyProperty); }
+
+        private static void SetHeaderSortCallback(DependencyObject d, DependencyPropertyChangedEventArgs e)
+        {
+            ListView listView = d as ListView;
+            if (listView == null) return;
+            if ((bool)e.NewValue)
+            {
+                listView.SetValue(SortInfoProperty, new SortInfo());
+                listView.AddHandler(GridViewColumnHeader.ClickEvent, new RoutedEventHandler(ColumnHeader_Click));
+            }
+            else
+            {
+                listView.RemoveHandler(GridViewColumnHeader.ClickEvent, new RoutedEventHandler(ColumnHeader_Click));
+                listView.ClearValue(SortInfoProperty);
+            }
+        }
+
+        /// <summary>
+        /// Sorts by the clicked column's SortField: a second click on the same column turns the
+        /// direction round. The arrow moves to the clicked header.
+        /// </summary>
+        private static void ColumnHeader_Click(object sender, RoutedEventArgs e)
+        {
+            ListView listView = (ListView)sender;
+            GridViewColumnHeader header = e.OriginalSource as GridViewColumnHeader;
+            if (header == null || header.Column == null) return;
+            string field = GetSortField(header.Column);
+            if (string.IsNullOrEmpty(field)) return;
+
+            SortInfo info = GetSortInfo(listView);
+            ListSortDirection direction = ListSortDirection.Ascending;
+            if (info.CurrentAdorner != null)
+            {
+                if (info.LastSortColumn == header
+                    && ((ListSortDecorator)info.CurrentAdorner.Child).SortDirection == ListSortDirection.Ascending)
+                    direction = ListSortDirection.Descending;
+                AdornerLayer.GetAdornerLayer(info.LastSortColumn).Remove(info.CurrentAdorner);
+            }
+
+            listView.Items.SortDescriptions.Clear();
+            listView.Items.SortDescriptions.Add(new SortDescription(field, direction));
+
+            ListSortDecorator decorator = new ListSortDecorator();
+            decorator.SortDirection = direction;
+            UIElementAdorner adorner = new UIElementAdorner(header, decorator);
+            AdornerLayer.GetAdornerLayer(header).Add(adorner);
+            info.LastSortColumn = header;
+            info.CurrentAdorner = adorner;
+        }
     }
 
     /// <summary>
@@ -43,11 +105,13 @@ namespace PriviZo.Core.Provider.UI.Common
 
         public GridViewColumnHeader LastSortColumn
         {
+            get { return lastSortColumn; }
             set { lastSortColumn = value; }
         }
 
         public UIElementAdorner CurrentAdorner
         {
+            get { return currentAdorner; }
             set { currentAdorner = value; }
         }
     }
@@ -128,17 +192,22 @@ namespace PriviZo.Core.Provider.UI.Common
     /// </summary>
     public class ListSortDecorator : Control
     {
+        static ListSortDecorator()
+        {
+            DefaultStyleKeyProperty.OverrideMetadata(typeof(ListSortDecorator), new FrameworkPropertyMetadata(typeof(ListSortDecorator)));
+        }
+
         /// <summary>
-        /// Shares the SortDirection property registered on ListBoxBehavior, so both types use the
+        /// Shares the SortDirection property registered on ListViewBehavior, so both types use the
         /// same property and the same metadata.
         /// </summary>
         public static readonly DependencyProperty SortDirectionProperty =
-            ListBoxBehavior.SortDirectionProperty.AddOwner(typeof(ListSortDecorator));
+            ListViewBehavior.SortDirectionProperty.AddOwner(typeof(ListSortDecorator));
 
         public ListSortDirection SortDirection
         {
-            get;
-            set;
+            get { return (ListSortDirection)GetValue(SortDirectionProperty); }
+            set { SetValue(SortDirectionProperty, value); }
         }
     }
 }

@@ -35,6 +35,30 @@ namespace PriviZo.Core.Provider.UI.Common
                 timer = new System.Windows.Forms.Timer();
                 timer.Tick += new EventHandler(timer_Tick);
             }
+            timer.Interval = (int)_interval;
+        }
+
+        /// <summary>
+        /// Raised once the text has stayed unchanged for Interval milliseconds.
+        /// </summary>
+        public event EventHandler Search;
+
+        protected override void OnTextChanged(TextChangedEventArgs e)
+        {
+            base.OnTextChanged(e);
+            beginTime = DateTime.Now;
+            changed = true;
+            timer.Stop();
+            timer.Start();
+        }
+
+        private void timer_Tick(object sender, EventArgs e)
+        {
+            timer.Stop();
+            if (!changed) return;
+            changed = false;
+            if (Search != null)
+                Search(this, EventArgs.Empty);
         }
 
         /// <summary>
@@ -51,7 +75,7 @@ namespace PriviZo.Core.Provider.UI.Common
         /// </summary>
         public double Interval
         {
-            set { _interval = value; }
+            set { _interval = value; timer.Interval = (int)value; }
         }
 
         /// <summary>

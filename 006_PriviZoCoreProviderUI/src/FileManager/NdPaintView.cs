@@ -23,8 +23,8 @@ namespace PriviZo.Core.Provider.UI.FileManager
                 typeof(NdPaintView));
         public Style ItemContainerStyle
         {
-            get;
-            set;
+            get { return (Style)GetValue(ItemContainerStyleProperty); }
+            set { SetValue(ItemContainerStyleProperty, value); }
         }
         #endregion
 
@@ -44,8 +44,8 @@ namespace PriviZo.Core.Provider.UI.FileManager
         /// </summary>
         public DataTemplate ItemTemplate
         {
-            get;
-            set;
+            get { return (DataTemplate)GetValue(ItemTemplateProperty); }
+            set { SetValue(ItemTemplateProperty, value); }
         }
 
         #endregion
@@ -65,8 +65,8 @@ namespace PriviZo.Core.Provider.UI.FileManager
 
         public double ItemWidth
         {
-            get;
-            set;
+            get { return (double)GetValue(ItemWidthProperty); }
+            set { SetValue(ItemWidthProperty, value); }
         }
 
         #endregion
@@ -86,8 +86,8 @@ namespace PriviZo.Core.Provider.UI.FileManager
 
         public double ItemHeight
         {
-            get;
-            set;
+            get { return (double)GetValue(ItemHeightProperty); }
+            set { SetValue(ItemHeightProperty, value); }
         }
 
         #endregion

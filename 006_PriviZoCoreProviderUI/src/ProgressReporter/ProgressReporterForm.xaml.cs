@@ -63,10 +63,40 @@ namespace PriviZo.Core.Provider.UI.ProgressReporter
         }
 
         /// <summary>
+        /// 显示进度报告; without an owner the application's main form owns it.
+        /// </summary>
+        public void Show(WPFBaseForm owner)
+        {
+            this.owner = owner ?? System.Windows.Application.Current.MainWindow as WPFBaseForm;
+            Owner = this.owner;
+            Show();
+        }
+
+        /// <summary>
+        /// May be called from a worker thread: the bar is set on the form's own thread.
+        /// </summary>
+        public void ReportProgress(int percent)
+        {
+            Dispatcher.BeginInvoke(new System.Action(() => progressBar.Value = percent));
+        }
+
+        public void ReportProgress(double value, double max)
+        {
+            ReportProgress((int)(value * 100 / max));
+        }
+
+        private void btnCancel_Click(object sender, RoutedEventArgs e)
+        {
+            mCancel = true;
+            btnCancel.IsEnabled = false;
+        }
+
+        /// <summary>
         /// Write-only through the interface; it forwards to the window title.
         /// </summary>
         string IProgressReporter.Title
         {
+            get { return base.Title; }
             set { base.Title = value; }
         }
     }

@@ -1,0 +1,8 @@
+// Stand-in for the maker's WPFUILib control library (not served by any registry): only the members the suite calls.
+using System.Windows.Controls;
+
+namespace WPFUILib
+{
+    /// <summary>A plain button of the suite's skin.</summary>
+    public class SimpleButton : Button { }
+}
