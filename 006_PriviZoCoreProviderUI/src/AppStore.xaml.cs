@@ -1,22 +1,20 @@
 using System;
+using System.Collections.Generic;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Media.Animation;
 using System.Windows.Forms;
 using ParsingModel.MainUI;
-using ParsingModel.Provider.Repository;
 using ParsingModel.Provider.Service;
 using System.Threading;
 using System.IO;
 using PriviZo.Core.Provider.Context;
-using PriviZo.Core.Provider.Web;
-using ParsingModel.Locale;
-using ParsingModel;
 using System.Diagnostics;
 using ParsingModel.ProtocolManage;
 using WPFUILib;
 using ParsingModel.ProtocolManage.XmlProtocol;
-using PriviZo.Core.Provider.UI.ImageEditor;
+using System.Net.NetworkInformation;
+using System.Xml.Linq;
 namespace PriviZo.Core.Provider.UI
 {
     /// <summary>
@@ -34,10 +32,16 @@ namespace PriviZo.Core.Provider.UI
         public AppStore()
         {
             InitializeComponent();
-            webAppCategory = new WebAppCategory();
+            webAppCategory = new ParsingModel.MainUI.WebAppCategory();
             this.wbWebSite.ContextMenuStrip = new ContextMenuStrip();
             this.wbWebSite.WebBrowserShortcutsEnabled = false;
             this.wbWebSite.ScriptErrorsSuppressed = true;
+            this.wbWebSite.Navigating += wbWebSite_Navigating;
+            this.wbWebSite.DocumentCompleted += wbWebSite_DocumentCompleted;
+            // Commands from the back end, and the replies sent to it, which the store page gets too.
+            ResourceService.ResourceServices.XmlReceived += element => this.Dispatcher.Invoke(new ThreadStart(() => XmlReceiver_App(element)));
+            ResourceService.ResourceServices.CommandSent += element => this.Dispatcher.Invoke(new ThreadStart(() => PostToBrowser(element.Name, element.Xml)));
+            NetworkChange.NetworkAvailabilityChanged += (s, e) => { if (e.IsAvailable) ConnectionReconnected(); else connection_Disconnetted(); };
             ShowHtmlCode();
 
             PostInfomation();
@@ -231,13 +235,12 @@ namespace PriviZo.Core.Provider.UI
         //文件更新
         private bool UpdateFile(ApplicationItem app)
         {
-            PriviZo.Core.Provider.Context.Common.DeleteFile(app.Filename);
+            PriviZo.Core.Provider.Context.Common.DeleteFile(PriviZo.Core.Provider.Context.Common.AppStoreFilePath + app.Filename);
 
             try
             {
                 // The folder and file name are joined by plain concatenation, so both folder paths
-                // must end with a separator. Copy does not overwrite, so an existing target makes
-                // this return false.
+                // must end with a separator. Copy does not overwrite, hence the old copy's delete above.
                 File.Copy(PriviZo.Core.Provider.Context.Common.AppStoreDownLoadFilePath + app.Filename, PriviZo.Core.Provider.Context.Common.AppStoreFilePath + app.Filename) ;
                 return true;
             }
@@ -266,12 +269,151 @@ namespace PriviZo.Core.Provider.UI
 
 
         #region function
-        public WebAppCategory WebCategory
+        public ParsingModel.MainUI.WebAppCategory WebCategory
         {
             set { webAppCategory = value; }
         }
 
-        WebAppCategory webAppCategory;
+        ParsingModel.MainUI.WebAppCategory webAppCategory;
+
+        private ApplicationOperateParam _param = new ApplicationOperateParam();
+        private Uri _storeUrl;
+
+        /// <summary>
+        /// The local page: shown until the store page is loaded, and without network.
+        /// </summary>
+        private void ShowHtmlCode()
+        {
+            if (_NetworkErrorHtml == null)
+                _NetworkErrorHtml = string.Format("<html><body><p>{0}</p></body></html>", global::Language.Resources.AppStore_NetworkError);
+            this.wbWebSite.DocumentText = _NetworkErrorHtml;
+        }
+
+        /// <summary>
+        /// Once a store page (http) is loaded, its script errors are handled here and it gets the data.
+        /// </summary>
+        void wbWebSite_DocumentCompleted(object sender, WebBrowserDocumentCompletedEventArgs e)
+        {
+            if (e.Url.Scheme != Uri.UriSchemeHttp && e.Url.Scheme != Uri.UriSchemeHttps)
+                return;
+            _storeUrl = e.Url;
+            this.wbWebSite.Document.Window.Error += Window_Error;
+            PostInfomation(m_updated);
+        }
+
+        /// <summary>
+        /// Calls the store page's script function with the XML text; a page without it ignores the call.
+        /// </summary>
+        private void PostToBrowser(string function, string xml)
+        {
+            if (this.wbWebSite.Document != null)
+                this.wbWebSite.Document.InvokeScript(function, new object[] { xml });
+        }
+
+        /// <summary>
+        /// The store and phone as <App ID="" ModelName="" System="" Updated="false"/>; updated tells
+        /// whether the phone's applications changed.
+        /// </summary>
+        private void PostInfomation(bool updated)
+        {
+            m_updated = updated;
+            PostInfomation(_param);
+        }
+
+        private void PostInfomation(ApplicationOperateParam param)
+        {
+            _param = param;
+            XElement app = new XElement("App", new XAttribute("Updated", m_updated));
+            app.SetAttributeValue(AttributeMacro.ID, param.StoreID);
+            app.SetAttributeValue(AttributeMacro.ModelName, param.ModelName);
+            app.SetAttributeValue(AttributeMacro.System, param.System);
+            PostToBrowser("PostInfomation", app.ToString());
+        }
+
+        private void PostNullToBrowser()
+        {
+            PostToBrowser("PostInfomation", string.Empty);
+        }
+
+        /// <summary>
+        /// The applications to check, as <Apps><App id="7" name="game" version="1.0" update="1.1"/></Apps>.
+        /// </summary>
+        private void PostCheckMessage(AppUpdateInfo updateInfo)
+        {
+            XElement apps = new XElement("Apps");
+            foreach (ApplicationItem item in updateInfo.Items)
+                apps.Add(new XElement("App", new XAttribute("id", item.Id), new XAttribute("name", item.Name ?? ""),
+                    new XAttribute("version", item.Version ?? ""), new XAttribute("update", item.UpdateVersion ?? "")));
+            PostToBrowser("PostCheckMessage", apps.ToString());
+        }
+
+        /// <summary>
+        /// A store page link file:///Command?Key=Value&amp;... as an XML command. Web_AppInstall with a
+        /// FileName installs a downloaded app; without one it updates the installed app.
+        /// </summary>
+        private void indentityOfCut(string url)
+        {
+            string[] parts = url.Substring(6).Split('?');
+            string name = parts[0].TrimEnd('/');
+            XElement command = new XElement(name.Substring(name.LastIndexOf('/') + 1));
+            if (parts.Length > 1)
+            {
+                foreach (string pair in parts[1].Split('&'))
+                {
+                    string[] keyValue = pair.Split(new char[] { '=' }, 2);
+                    command.SetAttributeValue(keyValue[0], Uri.UnescapeDataString(keyValue.Length > 1 ? keyValue[1] : ""));
+                }
+            }
+            NdXmlElement element = new NdXmlElement(command.Name.LocalName, command.ToString());
+            if (element.Name != ProtocolActionMacro.Web_AppInstall)
+                XmlReceiver_App(element);
+            else if (string.IsNullOrEmpty(element.GetAttribute(AttributeMacro.FileName)))
+                SoftWare_Update(element);
+            else
+                SoftWare_Install(element);
+        }
+
+        /// <summary>
+        /// 删除过期图片: a picture in the download folder's "online" whose app is no longer downloaded.
+        /// </summary>
+        private void DelToDateImage()
+        {
+            string downLoadPath = PriviZo.Core.Provider.Context.Common.AppStoreDownLoadFilePath;
+            if (!Directory.Exists(downLoadPath + "online"))
+                return;
+            foreach (string image in Directory.GetFiles(downLoadPath + "online"))
+                if (Directory.GetFiles(downLoadPath, Path.GetFileNameWithoutExtension(image) + ".*").Length == 0)
+                    PriviZo.Core.Provider.Context.Common.DeleteFile(image);
+        }
+
+        /// <summary>
+        /// The store page is loaded again and, once loaded, gets its data again.
+        /// </summary>
+        private void Reconnect()
+        {
+            this.Dispatcher.Invoke(new ThreadStart(delegate
+            {
+                if (_storeUrl != null)
+                    this.wbWebSite.Navigate(_storeUrl);
+            }));
+        }
+
+        /// <summary>
+        /// The applications the store has a newer version of.
+        /// </summary>
+        public List<ApplicationItem> GetNowVersionApp()
+        {
+            return new ApplicationService().CheckUpdate(true).Items;
+        }
+
+        /// <summary>
+        /// Posts the applications to check to the store page: those with a known update, or all.
+        /// </summary>
+        public void CheckUpdate(bool onlyUpdates)
+        {
+            if (!IsLocalNetWork()) return;
+            PostCheckMessage(new ApplicationService().CheckUpdate(onlyUpdates));
+        }
 
         void connection_Disconnetted()
         {

@@ -11,7 +11,6 @@ using PriviZo.Core.Provider.Context;
 using ParsingModel.Provider.Service;
 using System.IO;
 using System.Windows.Threading;
-using PriviZo.Core.Provider.Web;
 using System.Threading;
 using System.Windows.Media.Effects;
 using PriviZo.Core.Provider.UI.Application;
@@ -29,6 +28,8 @@ namespace PriviZo.Core.Provider.UI
         private string packbagPath;
         private InstalledAppList _pnlInstallEdList;
         private AppStore _appStore;
+        private DownLoadList _downLoadList;
+        private DownLoadingList _downLoadingList;
 
         public string PackbagPath
         {
@@ -37,6 +38,7 @@ namespace PriviZo.Core.Provider.UI
 
         public void SetUninstallSelectAppEnable(bool able)
         {
+            btnUninstallSelectApp.IsEnabled = able;
         }
 
         public ApplicationControl()
@@ -45,6 +47,20 @@ namespace PriviZo.Core.Provider.UI
 
             // The store view is created in code, not declared in XAML.
             _appStore = new AppStore() { Name = "btnWebApp_Click" };
+            _appStore.Loaded += _appStore_Loaded;
+            _pnlInstallEdList = new InstalledAppList();
+            _pnlInstallEdList.OnItemCheckBoxClick += pnlInstallEdList_OnItemCheckBoxClick;
+            _pnlInstallEdList.OnDeleteAppClick += pnlInstallEdList_OnDeleteAppClick;
+            _pnlInstallEdList.OnCheckBoxClick += pnlInstallEdList_OnCheckBoxClick;
+            _downLoadList = new DownLoadList();
+            _downLoadList.OnReDownload += btnReDownload_Click;
+            _downLoadList.OnInstall += downLoadList_OnInstall;
+            _downLoadingList = new DownLoadingList();
+            lstTest = _pnlInstallEdList.InstalledList;
+            lstDownloading = _downLoadingList.lstDownloading;
+            lstDownloaded = _downLoadList.lstDownload;
+            UpdateSoftwateCategory();
+            lst.Selected = true;
         }
 
         private void ItemCheckBox_Click(object sender, RoutedEventArgs e)
@@ -139,6 +155,13 @@ namespace PriviZo.Core.Provider.UI
 
         public event ApplicationEventActionDelegate OnAppInstall;
 
+        private void downLoadList_OnInstall(object sender, EventArgs e)
+        {
+            ApplicationItem item = _downLoadList.lstDownload.SelectedItem as ApplicationItem;
+            if (item != null && OnAppInstall != null)
+                OnAppInstall(this, new ApplicationEventArgs(item));
+        }
+
         private void btnReDownload_Click(object sender, RoutedEventArgs e)
         {
             // The sender must be the DownLoadList itself, not its button. The list's selected row
@@ -168,6 +191,40 @@ namespace PriviZo.Core.Provider.UI
 
         public event EventHandler OnSelectPnlChanged;
 
+        /// <summary>
+        /// Shows the chosen category's panel. Showing the download center first renames the store's
+        /// pictures for the downloaded apps (FileReName).
+        /// </summary>
+        private void lst_SelectionChanged(object sender, WPFGroupSelectedChangedEventArgs e)
+        {
+            APPCLASS kind = (APPCLASS)e.Item.Tag;
+            if (kind == APPCLASS.AppStore)
+                BindingWebApp();
+            else if (kind == APPCLASS.InstalledAppList)
+                BindingLocalApp();
+            else if (kind == APPCLASS.DownLoading)
+                pnlContain.Child = _downLoadingList;
+            else
+            {
+                FileReName();
+                if (OnUpdateImage != null)
+                    OnUpdateImage(this, EventArgs.Empty);
+                pnlContain.Child = _downLoadList;
+            }
+            if (OnSelectPnlChanged != null)
+                OnSelectPnlChanged(this, EventArgs.Empty);
+            if (OnAppClassSelectionChanged != null)
+                OnAppClassSelectionChanged(this, e);
+        }
+
+        private void btnOpenDownloadCenter_Click(object sender, RoutedEventArgs e)
+        {
+            foreach (WPFGroup group in lst.Groups)
+                foreach (WPFGroupItem item in group.Items)
+                    if ((APPCLASS)item.Tag == APPCLASS.DownLoaded)
+                        item.IsSelected = true;
+        }
+
         #region function
         public bool BtnSaveAppVisibility
         {
@@ -179,21 +236,32 @@ namespace PriviZo.Core.Provider.UI
             set { btnRestoreApp.Visibility = value == true ? Visibility.Visible : Visibility.Collapsed; }
         }
 
-        //绑定本地应用程序
+        //绑定本地应用程序: shown and reloaded from the phone
         public void BindingLocalApp()
         {
+            pnlContain.Child = _pnlInstallEdList;
+            _appStore_Loaded(this, null);
         }
 
         //绑定网络应用程序
         public void BindingWebApp()
         {
+            pnlContain.Child = _appStore;
         }
 
 
-        public string MemoryStore { get; set; }
+        public string MemoryStore
+        {
+            get { return txtMemoryStore.Text; }
+            set { txtMemoryStore.Text = value; }
+        }
 
         //显示卸载面板
-        public Visibility UnInstallPanelVisibility{get;set;}
+        public Visibility UnInstallPanelVisibility
+        {
+            get { return pnlUnInstallProgress.Visibility; }
+            set { pnlUnInstallProgress.Visibility = value; }
+        }
 
         public double UnInstallProgressValue
         {
@@ -414,6 +482,105 @@ namespace PriviZo.Core.Provider.UI
         private void UpdateSoftwareCategoryCallback()
         {
             UpdateSoftwateCategory();
+        }
+
+        /// <summary>
+        /// Lists the phone's applications (off the UI thread), then refreshes the check state and the
+        /// categories.
+        /// </summary>
+        private void UpdateLocalApp()
+        {
+            List<ApplicationItem> apps = new ApplicationService().GetApplications();
+            Dispatcher.Invoke(new ThreadStart(delegate
+            {
+                lstTest.ItemsSource = apps;
+                CheckItems();
+            }));
+            Dispatcher.Invoke(new ThreadStart(UpdateSoftwareCategoryCallback));
+        }
+
+        /// <summary>
+        /// 软件分类: the store; downloading and downloaded; installed (the tens of APPCLASS give the
+        /// group), each list with its count.
+        /// </summary>
+        private void UpdateSoftwateCategory()
+        {
+            if (lst.Groups.Count == 0)
+            {
+                foreach (APPCLASS kind in new APPCLASS[] { APPCLASS.AppStore, APPCLASS.DownLoading, APPCLASS.DownLoaded, APPCLASS.InstalledAppList })
+                {
+                    if (lst.Groups.Count < (int)kind / 10)
+                        lst.Groups.Add(new WPFGroup());
+                    lst.Groups[lst.Groups.Count - 1].Items.Add(new WPFGroupItem() { Tag = kind });
+                }
+            }
+            foreach (WPFGroup group in lst.Groups)
+            {
+                foreach (WPFGroupItem item in group.Items)
+                {
+                    APPCLASS kind = (APPCLASS)item.Tag;
+                    string text = global::Language.Resources.ResourceManager.GetString("AppView_Category_" + kind, global::Language.Resources.Culture);
+                    ListView list = kind == APPCLASS.DownLoading ? lstDownloading : kind == APPCLASS.DownLoaded ? lstDownloaded : kind == APPCLASS.InstalledAppList ? lstTest : null;
+                    item.Content = list == null ? text : string.Format("{0} ({1})", text, list.Items.Count);
+                }
+            }
+        }
+
+        /// <summary>
+        /// After a row's check box: the select-all state (all true, none false, else mixed) and the
+        /// uninstall button, enabled while any row is checked.
+        /// </summary>
+        private void CheckItems()
+        {
+            int count = 0;
+            foreach (ApplicationItem item in lstTest.Items)
+                if (item.IsChecked)
+                    count++;
+            CheckAll = count == 0 ? false : count == lstTest.Items.Count ? true : (bool?)null;
+            SetUninstallSelectAppEnable(count > 0);
+        }
+
+        /// <summary>
+        /// Select all: checks every row, or unchecks them all when all are checked.
+        /// </summary>
+        private void CheckBox_Click(object sender, RoutedEventArgs e)
+        {
+            bool check = CheckAll != true;
+            foreach (ApplicationItem item in lstTest.Items)
+                item.IsChecked = check;
+            lstTest.Items.Refresh();
+            CheckItems();
+        }
+
+        /// <summary>
+        /// 删除: the selected rows, and only they, are uninstalled.
+        /// </summary>
+        private void DeleteApp_Click(object sender, RoutedEventArgs e)
+        {
+            foreach (ApplicationItem item in lstTest.Items)
+                item.IsChecked = lstTest.SelectedItems.Contains(item);
+            btnUninstallSelectApp_Click(btnUninstallSelectApp, e);
+        }
+
+        /// <summary>
+        /// Uninstalls the checked applications one by one, showing the progress and raising
+        /// OnAppUninstall for each, then lists the phone's applications again.
+        /// </summary>
+        private void ThreadUninstallSelectApp()
+        {
+            ApplicationService service = new ApplicationService();
+            List<ApplicationItem> items = service.GetApplications().FindAll(a => a.IsChecked);
+            Dispatcher.Invoke(new ThreadStart(delegate { UnInstallProgressValue = 0; UnInstallPanelVisibility = Visibility.Visible; }));
+            for (int i = 0; i < items.Count; i++)
+            {
+                service.UnInstall(items[i]);
+                if (OnAppUninstall != null)
+                    OnAppUninstall(this, new ApplicationEventArgs(items[i]));
+                double value = (i + 1) * 100.0 / items.Count;
+                Dispatcher.Invoke(new ThreadStart(delegate { UnInstallProgressValue = value; }));
+            }
+            Dispatcher.Invoke(new ThreadStart(delegate { UnInstallPanelVisibility = Visibility.Collapsed; }));
+            UpdateLocalApp();
         }
     }
 }

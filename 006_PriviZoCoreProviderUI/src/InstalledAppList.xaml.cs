@@ -1,10 +1,8 @@
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Media.Animation;
-using ParsingModel.Provider.Utility;
 using ParsingModel.Provider.Service;
 using ParsingModel.MainUI;
-using PriviZo.Core.Provider.Web;
 using Microsoft.Win32;
 using PriviZo.Core.Provider.Context;
 using ParsingModel.ProtocolManage;
@@ -65,6 +63,15 @@ namespace PriviZo.Core.Provider.UI
                 }
             }
         }
+        /// <summary>
+        /// A row's uninstall check box.
+        /// </summary>
+        private void ItemCheckBox_Click(object sender, RoutedEventArgs e)
+        {
+            if (OnItemCheckBoxClick != null)
+                OnItemCheckBoxClick(sender, e);
+        }
+
         public ListView InstalledList
         {
             get { return lstTest; }

@@ -16,6 +16,14 @@ namespace PriviZo.Core.Provider.UI
 
         #region IValueConverter Members
 
+        /// <summary>
+        /// The percent done as text: 45.25 gives "45.3%".
+        /// </summary>
+        public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
+        {
+            return string.Format(culture, "{0:0.#}%", System.Convert.ToDouble(value, culture));
+        }
+
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
             // This converter works one way only; binding back always throws.

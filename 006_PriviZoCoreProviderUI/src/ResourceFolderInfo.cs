@@ -17,6 +17,7 @@ namespace PriviZo.Core.Provider.UI
         /// </summary>
         public string FolderName
         {
+            get { return mName; }
             set { mName = value; }
         }
 
@@ -26,6 +27,7 @@ namespace PriviZo.Core.Provider.UI
         /// </summary>
         public ResourceFolderType Type
         {
+            get { return mType; }
             set { mType = value; }
         }
 

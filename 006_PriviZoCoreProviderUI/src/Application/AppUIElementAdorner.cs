@@ -41,6 +41,26 @@ namespace PriviZo.Core.Provider.UI.Application
             get { return 1; }
         }
 
+        protected override Visual GetVisualChild(int index)
+        {
+            return child;
+        }
+
+        protected override Size MeasureOverride(Size constraint)
+        {
+            child.Measure(constraint);
+            return child.DesiredSize;
+        }
+
+        /// <summary>
+        /// The child lies across the top of the adorned element, as wide as it.
+        /// </summary>
+        protected override Size ArrangeOverride(Size finalSize)
+        {
+            child.Arrange(new Rect(0, 0, AdornedElement.RenderSize.Width, child.DesiredSize.Height));
+            return finalSize;
+        }
+
         public UIElement Child
         {
             get { return child; }

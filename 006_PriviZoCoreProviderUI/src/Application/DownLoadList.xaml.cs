@@ -4,7 +4,6 @@ using System.Windows.Controls;
 using System.Windows.Input;
 using PriviZo.Core.Provider.Context;
 using ParsingModel.Provider.Service;
-using PriviZo.Core.Provider.Web;
 using System.Windows.Threading;
 
 namespace PriviZo.Core.Provider.UI.Application
@@ -15,19 +14,25 @@ namespace PriviZo.Core.Provider.UI.Application
     public partial class DownLoadList : UserControl
     {
         /// <summary>
-        /// Button clicks are passed out as plain events. A click with no subscriber does nothing.
+        /// Button clicks are passed out as plain events, the redownload with the list as sender. A click
+        /// with no subscriber does nothing.
         /// </summary>
         public DownLoadList()
         {
             InitializeComponent();
-            btnReDownload.Click += (o, e) => { if (OnReDownload != null) OnReDownload(o, e); };
+            btnReDownload.Click += (o, e) => { if (OnReDownload != null) OnReDownload(this, e); };
             btnInstall.Click += (o, e) => { if (OnInstall != null) OnInstall(o, e); };
             btnDelete.Click += (o, e) => { if (OnDelete != null) OnDelete(o, e); };
+            MenuItem reDownload = new MenuItem() { Header = global::Language.Resources.AppView_ReDownload };
+            reDownload.Click += menu_Click;
+            menu = new ContextMenu();
+            menu.Items.Add(reDownload);
+            lstDownload.ContextMenu = menu;
         }
 
         ContextMenu menu;
 
-        public event EventHandler OnReDownload;
+        public event RoutedEventHandler OnReDownload;
         public event EventHandler OnInstall;
         public event EventHandler OnDelete;
         public event EventHandler OnMouseDoubleClick;
@@ -47,7 +52,7 @@ namespace PriviZo.Core.Provider.UI.Application
         void menu_Click(object sender, RoutedEventArgs e)
         {
             if (OnReDownload != null)
-                OnReDownload(sender, e);
+                OnReDownload(this, e);
         }
 
         public event RoutedEventHandler OnAppDetailClick;

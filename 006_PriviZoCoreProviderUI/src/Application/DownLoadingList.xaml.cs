@@ -3,7 +3,6 @@ using System.Windows;
 using System.Windows.Controls;
 using PriviZo.Core.Provider.Context;
 using ParsingModel.Provider.Service;
-using PriviZo.Core.Provider.Web;
 using System.Windows.Threading;
 
 namespace PriviZo.Core.Provider.UI.Application

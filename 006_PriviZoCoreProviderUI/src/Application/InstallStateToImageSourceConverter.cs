@@ -1,3 +1,5 @@
+using System;
+using System.Globalization;
 using System.Windows.Data;
 
 namespace PriviZo.Core.Provider.UI.Application
@@ -11,5 +13,18 @@ namespace PriviZo.Core.Provider.UI.Application
     /// Shared instance for static references from XAML.
     /// </summary>
     public static InstallStateToImageSourceConverter Instance = new InstallStateToImageSourceConverter();
+
+    /// <summary>
+    /// True (installed) gives a check mark, false a download arrow.
+    /// </summary>
+    public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
+    {
+        return GlyphImage.Get(true.Equals(value) ? "\u2714" : "\u21E9");
+    }
+
+    public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
+    {
+        throw new NotSupportedException("ConvertBack not supported");
+    }
 	}
 }

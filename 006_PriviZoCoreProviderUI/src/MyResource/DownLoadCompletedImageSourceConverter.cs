@@ -2,7 +2,6 @@ using System;
 using System.Windows;
 
 using System.Windows.Data;
-using PriviZo.Core.Provider.MultiMedia;
 
 
 namespace PriviZo.Core.Provider.UI.MyResource
@@ -11,6 +10,13 @@ namespace PriviZo.Core.Provider.UI.MyResource
     {
         #region IValueConverter Members
 
+        /// <summary>
+        /// True (downloaded) gives a check mark, false a download arrow.
+        /// </summary>
+        public object Convert(object value, Type targetType, object parameter, System.Globalization.CultureInfo culture)
+        {
+            return GlyphImage.Get(true.Equals(value) ? "\u2714" : "\u21E9");
+        }
 
         public object ConvertBack(object value, Type targetType, object parameter, System.Globalization.CultureInfo culture)
         {

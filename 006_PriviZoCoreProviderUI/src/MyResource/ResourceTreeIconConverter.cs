@@ -1,7 +1,6 @@
 using System;
 using System.Windows;
 using System.Windows.Data;
-using PriviZo.Core.Provider.MultiMedia;
 
 
 using System.Windows.Controls;
@@ -11,6 +10,16 @@ namespace PriviZo.Core.Provider.UI.MyResource
     {
 
         #region IValueConverter Members
+
+        /// <summary>
+        /// A ResourceFolderType as its icon: root, document, computer, disk, folder.
+        /// </summary>
+        public object Convert(object value, Type targetType, object parameter, System.Globalization.CultureInfo culture)
+        {
+            if (!(value is ResourceFolderType))
+                return null;
+            return GlyphImage.Get("\u2302\u25A4\u25A3\u25C9\u25B0".Substring((int)value, 1));
+        }
 
         public object ConvertBack(object value, Type targetType, object parameter, System.Globalization.CultureInfo culture)
         {
