@@ -32,6 +32,6 @@ namespace PriviZo.Core.RemotingIpc
         public static extern IntPtr OpenMutex(UInt32 dwDesiredAccess, Int32 bInheritHandle, string lpName);
 
         [DllImport("Kernel32.dll", CharSet = CharSet.Auto)]
-        public static extern bool CloseHandle(Int32 handle);
+        public static extern bool CloseHandle(IntPtr handle);
     }
 }

@@ -622,17 +622,19 @@ namespace PriviZo.Core.RemotingIpc{
 		}
 
 		public int ID { 
+			get { return mID; }
 			set {
 				mID = value;
 			}
 		}
 
 		public long FileSize { 
-			get;
-			set;
+			get { return mFileSize; }
+			set { mFileSize = value; OnPropertyChanged("FileSize"); }
 		}
 
 		public Catagory Catagory {
+			get { return mCatagory; }
 			set {
 				mCatagory = value;
 			}
@@ -702,23 +704,25 @@ namespace PriviZo.Core.RemotingIpc{
 		}
 
 		public double Progress { 
-			get;
-			set;
+			get { return mProgress; }
+			set { mProgress = value; OnPropertyChanged("Progress"); }
 		}
 
 		public double Rate { 
-			get;
-			set;
+			get { return mRate; }
+			set { mRate = value; OnPropertyChanged("Rate"); }
 		}
 
 		public DownloadState State { 
-			get;
-			set;
+			get { return mState; }
+			set { mState = value; OnPropertyChanged("State"); }
 		}
 
 		public string StateInfo {
+			get { return mStateInfo; }
 			set {
 				mStateInfo = value;
+				OnPropertyChanged("StateInfo");
 			}
 		}
 		
@@ -778,6 +782,13 @@ namespace PriviZo.Core.RemotingIpc{
 		
 		public void Endinit() {
 			isInit = false;
+		}
+
+		/// <summary>Tells the bound list row of a changed value, except while it is being filled (BeginInit).</summary>
+		private void OnPropertyChanged(string name) {
+			PropertyChangedEventHandler handler = PropertyChanged;
+			if (!isInit && handler != null)
+				handler(this, new PropertyChangedEventArgs(name));
 		}
 	}
 	#endregion
