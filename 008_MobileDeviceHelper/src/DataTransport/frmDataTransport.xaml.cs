@@ -2,6 +2,7 @@ using System.Windows;
 using System.Windows.Controls;
 using WPFUILib;
 using System.Collections.ObjectModel;
+using System.Windows.Data;
 using System.Windows.Interop;
 using MobileDeviceHelper.DataTransport;
 
@@ -29,6 +30,79 @@ namespace MobileDeviceHelper.DataTransport
             this.mainGrid.DataContext = guideItems;
             // Only the first page starts here; later pages start through Next.
             guideItems[0].Start();
+        }
+
+        private ObservableCollection<IGuideItem> guideItems;
+        private Finish ucFinish;
+        private int mIndex;
+
+        public static void ShowForm(MobileDeviceHelper.DeamonManager dm)
+        {
+            new frmDataTransport(dm).Show();
+        }
+
+        public IGuideItem Current { get { return guideItems[mIndex]; } }
+
+        /// <summary>Only the data choice goes back, to the phone choice.</summary>
+        public bool Prev()
+        {
+            if (!(Current is OutportSelector)) return false;
+            Current.Cancel();
+            return Go(mIndex - 1);
+        }
+
+        /// <summary>The import page goes on by itself; the last page finishes.</summary>
+        public bool Next()
+        {
+            if (Current == ucFinish) return Finish();
+            if (Current is Inporting || !TransportManager.Instance.CanTransport) return false;
+            Current.Done();
+            return Go(mIndex + 1);
+        }
+
+        public bool Cancel()
+        {
+            Current.Cancel();
+            this.Close();
+            return true;
+        }
+
+        /// <summary>Skips to the finish page, which shows the error.</summary>
+        public bool Error()
+        {
+            for (int i = mIndex + 1; i < guideItems.Count - 1; i++)
+                guideItems[i].Skip();
+            return Go(guideItems.Count - 1);
+        }
+
+        public bool Finish()
+        {
+            Current.Done();
+            this.Close();
+            return true;
+        }
+
+        private bool Go(int index)
+        {
+            mIndex = index;
+            Current.Start();
+            CollectionViewSource.GetDefaultView(guideItems).MoveCurrentToPosition(index);
+            return true;
+        }
+
+        private void btnPrev_Click(object sender, RoutedEventArgs e)
+        {
+            Prev();
+        }
+
+        private void btnNext_Click(object sender, RoutedEventArgs e)
+        {
+            Next();
+        }
+
+        private void btnCancel_Click(object sender, RoutedEventArgs e)
+        {
+            Cancel();
         }
     }
 }
