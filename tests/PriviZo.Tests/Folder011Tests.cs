@@ -184,7 +184,7 @@ public class Folder011Tests : IDisposable
     [Fact]
     public void InstallQueueInstallsEachApkAndReloadsTheLists()
     {
-        var phone = new Phone();
+        var phone = new AndroidPhone.Phone();
         phone.Packages.Add(new RemotePackage("com.android.phone", "/system/app/Phone.apk"));
         var provider = new ApplicationProvider(phone);
         var service = new ApplicationService(provider);
@@ -218,7 +218,7 @@ public class Folder011Tests : IDisposable
     [Fact]
     public void InstallWaitsForTheUserAfterAnExistingApp()
     {
-        var phone = new Phone();
+        var phone = new AndroidPhone.Phone();
         var provider = new ApplicationProvider(phone);
         string apk = File("a.apk", "package=com.a");
         phone.InstallApp(apk);
@@ -240,7 +240,7 @@ public class Folder011Tests : IDisposable
     [Fact]
     public void UpdateKeepsTheAppAndUninstallRemovesIt()
     {
-        var phone = new Phone();
+        var phone = new AndroidPhone.Phone();
         var provider = new ApplicationProvider(phone);
         var service = new ApplicationService(provider);
         string apk = File("a.apk", "package=com.a");
@@ -266,7 +266,7 @@ public class Folder011Tests : IDisposable
     [Fact]
     public void SettingsProviderReadsTheSystemAndSecureTables()
     {
-        var phone = new Phone();
+        var phone = new AndroidPhone.Phone();
         phone.AddRow("system", "name", "airplane_mode_on", "value", "1");
         phone.AddRow("system", "name", "notification_sound", "value", "ding");
         phone.AddRow("secure", "name", "wifi_on", "value", "0");
@@ -283,7 +283,7 @@ public class Folder011Tests : IDisposable
     [Fact]
     public void BookmarksAreGroupedByFolderWithoutHistory()
     {
-        var phone = new Phone();
+        var phone = new AndroidPhone.Phone();
         phone.AddRow("bookmarks", "_id", 1, "title", "b", "url", "http://b", "folder", "", "bookmark", 1);
         phone.AddRow("bookmarks", "_id", 2, "title", "news", "url", "http://n", "folder", "Daily", "bookmark", 1);
         phone.AddRow("bookmarks", "_id", 3, "title", "a", "url", "http://a", "folder", "", "bookmark", 1);
@@ -300,7 +300,7 @@ public class Folder011Tests : IDisposable
     [Fact]
     public void SmsAreGroupedByNumberNewestFirst()
     {
-        var phone = new Phone();
+        var phone = new AndroidPhone.Phone();
         phone.AddRow("sms", "_id", 1, "address", "100", "body", "old", "date", 1000L, "type", 1, "read", 1);
         phone.AddRow("sms", "_id", 2, "address", "200", "body", "hi", "date", 2000L, "type", 2, "read", 1);
         phone.AddRow("sms", "_id", 3, "address", "100", "body", "new", "date", 3000L, "type", 1, "read", 0);
@@ -319,7 +319,7 @@ public class Folder011Tests : IDisposable
     [Fact]
     public void WallPaperIsStoredInTheWallpaperFolder()
     {
-        var phone = new Phone();
+        var phone = new AndroidPhone.Phone();
         phone.Table("wallpaper");
         string image = File("sea.jpg", "jpeg");
 
@@ -333,7 +333,7 @@ public class Folder011Tests : IDisposable
     [Fact]
     public void WallPaperReportsADeamonError()
     {
-        var service = new WallPaperService(new Phone());
+        var service = new WallPaperService(new AndroidPhone.Phone());
         int errors = 0;
         service.DeamonError += (s, e) => errors++;
 
