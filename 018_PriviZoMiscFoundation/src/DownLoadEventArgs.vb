@@ -63,7 +63,10 @@ Public Class DownLoadEventArgs
         End Get
     End Property
 
-    Public WriteOnly Property ReceiveLength() As Long
+    Public Property ReceiveLength() As Long
+        Get
+            Return Me.m_ReceiveLength
+        End Get
         Set(ByVal value As Long)
             Me.m_ReceiveLength = value
         End Set
@@ -75,7 +78,10 @@ Public Class DownLoadEventArgs
         End Set
     End Property
 
-    Public WriteOnly Property Cancel() As Boolean
+    Public Property Cancel() As Boolean
+        Get
+            Return Me.m_Cancel
+        End Get
         Set(ByVal value As Boolean)
             Me.m_Cancel = value
         End Set

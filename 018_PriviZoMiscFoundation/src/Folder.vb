@@ -196,4 +196,49 @@ Public Module Folder
 
     'ini
     Public ReadOnly ConfigIniFile As String
+
+    ''' <summary>
+    ''' Sets every path under the program's folder, each folder ending in "\" like TempFolder;
+    ''' each phone platform keeps its data in its own folder there.
+    ''' </summary>
+    Sub New()
+        AppFolder = AppDomain.CurrentDomain.BaseDirectory
+        FavoritesFolder = AppFolder & "Favorites\"
+        UpdateFolder = AppFolder & "Update\"
+        LanguageFolder = AppFolder & "Language\"
+        iPhoneMobileFolder = AppFolder & "iPhone\"
+        iPhonePlatformFolder = iPhoneMobileFolder & "Platform\"
+        iPhoneImeiFolder = iPhoneMobileFolder & "Imei\"
+        iPhoneDownloadPkg = iPhoneMobileFolder & "DownloadPkg\"
+        iPhoneDataFolder = iPhoneMobileFolder & "Data\"
+        iPhoneBackupFolder = iPhoneMobileFolder & "Backup\"
+        iPhoneScreenSnapFolder = iPhoneMobileFolder & "ScreenSnap\"
+        iPhoneIconsFolder = iPhoneMobileFolder & "Icons\"
+        WMMobileFolder = AppFolder & "WindowsMobile\"
+        WMPlatformFolder = WMMobileFolder & "Platform\"
+        WMImeiFolder = WMMobileFolder & "Imei\"
+        WMDownloadPkg = WMMobileFolder & "DownloadPkg\"
+        WMDataFolder = WMMobileFolder & "Data\"
+        WMBackupFolder = WMMobileFolder & "Backup\"
+        WMScreenSnapFolder = WMMobileFolder & "ScreenSnap\"
+        AndroidMobileFolder = AppFolder & "Android\"
+        AndroidPlatformFolder = AndroidMobileFolder & "Platform\"
+        AndroidImeiFolder = AndroidMobileFolder & "Imei\"
+        AndroidDownloadPkg = AndroidMobileFolder & "DownloadPkg\"
+        AndroidDataFolder = AndroidMobileFolder & "Data\"
+        AndroidBackupFolder = AndroidMobileFolder & "Backup\"
+        AndroidScreenSnapFolder = AndroidMobileFolder & "ScreenSnap\"
+        S60MobileFolder = AppFolder & "S60\"
+        S60PlatformFolder = S60MobileFolder & "Platform\"
+        S60ImeiFolder = S60MobileFolder & "Imei\"
+        S60DownloadPkg = S60MobileFolder & "DownloadPkg\"
+        S60DataFolder = S60MobileFolder & "Data\"
+        S60BackupFolder = S60MobileFolder & "Backup\"
+        S60ScreenSnapFolder = S60MobileFolder & "ScreenSnap\"
+        UpdaterApp = AppFolder & "Updater.exe"
+        MobileDeviceHelper = AppFolder & "MobileDeviceHelper.exe"
+        NewUpdaterApp = UpdateFolder & "Updater.exe"
+        NetworkErrorHtml = AppFolder & "NetworkError.htm"
+        ConfigIniFile = AppFolder & "Config.ini"
+    End Sub
 End Module

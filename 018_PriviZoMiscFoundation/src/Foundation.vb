@@ -6,9 +6,8 @@ Imports System.Security.Cryptography
 
 #Region "数据库/Excel/Outlook ImportOrExport事件参数"
 ''' <summary>
-''' Progress for importing or exporting contacts through a database, Excel or Outlook. The
-''' fields are private and the properties write-only, so values go in but are not read back
-''' through this class.
+''' Progress for importing or exporting contacts through a database, Excel or Outlook. Current
+''' and Cancel read back, so the importer can count on and see a handler's cancel.
 ''' </summary>
 Public Class ImOrExportEventArgs
     Inherits EventArgs
@@ -35,7 +34,10 @@ Public Class ImOrExportEventArgs
         m_stateText = stateTextValue
         m_cancel = cancelValue
     End Sub
-    Public WriteOnly Property Current() As Integer
+    Public Property Current() As Integer
+        Get
+            Return m_current
+        End Get
         Set(ByVal value As Integer)
             m_current = value
         End Set
@@ -53,7 +55,10 @@ Public Class ImOrExportEventArgs
         End Set
     End Property
 
-    Public WriteOnly Property Cancel() As Boolean
+    Public Property Cancel() As Boolean
+        Get
+            Return m_cancel
+        End Get
         Set(ByVal value As Boolean)
             m_cancel = value
         End Set

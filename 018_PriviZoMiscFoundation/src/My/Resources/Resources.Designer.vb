@@ -41,5 +41,14 @@ Namespace My.Resources
                 resourceCulture = value
             End Set
         End Property
+
+        '''<summary>
+        '''  Looks up a localized string similar to the ISO 3166-1 country table, one country a line.
+        '''</summary>
+        Friend ReadOnly Property ISOCountry() As String
+            Get
+                Return ResourceManager.GetString("ISOCountry", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace
