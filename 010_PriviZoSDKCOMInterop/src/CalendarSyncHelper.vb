@@ -144,6 +144,7 @@ Public Class CalendarSyncHelper
         Dim folder As Object = Nothing
         Dim item As Object = Nothing
         For Each fEntity As CalendarEntity In list
+            folder = Nothing
             ' If finding or creating the folder fails, the error is swallowed and the calendar
             ' is not created.
             Try
@@ -226,6 +227,7 @@ Public Class CalendarSyncHelper
                 Next
             End If
         Next
+        Return True
     End Function
 
     Public Function Outlook2iPhone() As List(Of CalendarEntity)
@@ -276,9 +278,9 @@ Public Class CalendarSyncHelper
                     evt.RepeatForever = rpt.NoEndDate
                     evt.EndRepeatDate = rpt.PatternEndDate
 
-                    ' Interval > 0 is what counts as an alert here. It is the counterpart of
-                    ' the Abs mapping in iPhone2Outlook.
-                    evt.Alert = rpt.Interval > 0
+                    ' An alert time kept in Occurrences is what counts as an alert here. It is
+                    ' the counterpart of the Abs mapping in iPhone2Outlook.
+                    evt.Alert = rpt.Occurrences > 0
                     evt.AlertBefore = rpt.Occurrences * -1 'Outlook of Ring Number = -Item Occurrence Number
                     evt.ReAlertBefore = rpt.Duration * -1 'Outlook of ReMind Times ( minutes) = -Item Duration
 
