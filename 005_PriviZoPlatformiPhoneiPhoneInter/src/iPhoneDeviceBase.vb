@@ -103,7 +103,10 @@ Public Class iPhoneDirectoryOrFileDeletingEventArgs
     ''' Typed Object so that any value can be assigned. CBool turns Nothing into False, and it
     ''' throws InvalidCastException for a string such as "abc" that is not a Boolean.
     ''' </summary>
-    Public WriteOnly Property Cancel As Object
+    Public Property Cancel As Object
+        Get
+            Return Me.m_cancel
+        End Get
         Set(ByVal value As Object)
             Me.m_cancel = CBool(value)
         End Set
@@ -133,6 +136,20 @@ Public Class iPhoneCommonPath
     Public Sub IniData(ByVal version As Integer)
         firmwareVersion = version
     End Sub
+
+    ''' <summary>
+    ''' The full path on the phone. Firmware before 1.1.3 (113) keeps the user's data under
+    ''' /private/var/root, later ones under /private/var/mobile; Library, Documents and Media lie
+    ''' in that home folder, the other paths (DCIM, iTunes_Control, _ndshare...) in its Media.
+    ''' </summary>
+    Public Function CheckPathByVersion(ByVal path As String) As String Implements IiPhoneCommonPath.CheckPathByVersion
+        Dim home As String = If(firmwareVersion < 113, "/private/var/root/", "/private/var/mobile/")
+        path = path.Replace("\", "/").TrimStart("/"c)
+        If path.StartsWith("Library/") OrElse path.StartsWith("Documents/") OrElse path.StartsWith("Media/") Then
+            Return home & path
+        End If
+        Return home & "Media/" & path
+    End Function
     Public ReadOnly Property AddressBook_DB As String Implements IiPhoneCommonPath.AddressBook_DB
         Get
             Return "Library\AddressBook\AddressBook.sqlitedb"
@@ -700,4 +717,34 @@ Public MustInherit Class iPhoneDeviceBase
     ''' DirectoryOrFileDeleted then reports the result and any exception.
     ''' </summary>
     Public Event DirectoryOrFileDeleting As EventHandler(Of iPhoneDirectoryOrFileDeletingEventArgs)
+
+    ''' <summary>
+    ''' Called by a derived device once it is connected: names it, sets its paths for its
+    ''' firmware (Version "3.1.2" gives 312) and raises Connect.
+    ''' </summary>
+    Protected Sub OnConnect(ByVal iPhoneName As String)
+        Dim parts() As String = (Version & ".0.0").Split("."c)
+        Me.m_iPhoneName = iPhoneName
+        Me.m_CommonPath = New iPhoneCommonPath(CInt(Val(parts(0))) * 100 + CInt(Val(parts(1))) * 10 + CInt(Val(parts(2))))
+        Me.m_IsConnect = True
+        RaiseEvent Connect()
+    End Sub
+
+    Protected Sub OnDisconnect()
+        Me.m_IsConnect = False
+        RaiseEvent Disconnect()
+    End Sub
+
+    ''' <summary>
+    ''' Raises DirectoryOrFileDeleting; True when a handler cancelled the delete.
+    ''' </summary>
+    Protected Function OnDirectoryOrFileDeleting(ByVal path As String, ByVal isDir As Boolean) As Boolean
+        Dim args As New iPhoneDirectoryOrFileDeletingEventArgs(path, isDir, False)
+        RaiseEvent DirectoryOrFileDeleting(Me, args)
+        Return CBool(args.Cancel)
+    End Function
+
+    Protected Sub OnDirectoryOrFileDeleted(ByVal path As String, ByVal isDir As Boolean, ByVal success As Boolean, ByVal err As Exception)
+        RaiseEvent DirectoryOrFileDeleted(Me, New iPhoneDirectoryOrFileDeletedEventArgs(path, isDir, success, err))
+    End Sub
 End Class
