@@ -54,10 +54,13 @@ Public Class DownLoadEventArgs
     ''' </summary>
     Private m_ReceiveLength As Long = 0
     ''' <summary>
-    ''' ReceiveLength, Speed and Cancel can be set after construction but cannot be read back
+    ''' ReceiveLength, Speed and Cancel can be set after construction; Speed cannot be read back
     ''' through this class.
     ''' </summary>
-    Public WriteOnly Property ReceiveLength() As Long
+    Public Property ReceiveLength() As Long
+        Get
+            Return m_ReceiveLength
+        End Get
         Set(ByVal value As Long)
             m_ReceiveLength = value
         End Set
@@ -78,7 +81,10 @@ Public Class DownLoadEventArgs
     ''' <summary>
     ''' Starts False, and neither constructor changes it.
     ''' </summary>
-    Public WriteOnly Property Cancel() As Boolean
+    Public Property Cancel() As Boolean
+        Get
+            Return m_Cancel
+        End Get
         Set(ByVal value As Boolean)
             m_Cancel = value
         End Set

@@ -1,6 +1,5 @@
 Imports System
 Imports System.Data.SQLite
-Imports ND.Utility
 
 ''' <summary>
 ''' 数据存储

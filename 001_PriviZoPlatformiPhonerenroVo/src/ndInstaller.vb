@@ -1,7 +1,6 @@
 Imports Microsoft.VisualBasic
 Imports System
 Imports System.ComponentModel
-Imports ND
 
 ''' <summary>
 ''' nd安装器（用于安装itunes的ipa, cydia的deb并不使用它）

@@ -30,7 +30,10 @@ Public Class plistKey
     ''' <summary>
     ''' 值
     ''' </summary>
-    Public WriteOnly Property Value() As [String]
+    Public Property Value() As [String]
+        Get
+            Return m_Value
+        End Get
         Set(ByVal value As [String])
             m_Value = value
         End Set

@@ -156,12 +156,10 @@ Public Class plistNode
             If HasChildNodes = False Then
                 Return Nothing
             End If
-            For i As Integer = 0 To m_Keys.Count - 1
-                Dim _key As plistKey = m_Keys(i)
-                If _key.Name = key Then
-                    ' The position 2i holds only while every key has been followed by exactly one
-                    ' recorded value. Any key left unpaired shifts later lookups.
-                    Return m_ChildNodes(i * 2)
+            ' The value is the node after its <key>, whatever its type.
+            For i As Integer = 0 To m_ChildNodes.Count - 2
+                If m_ChildNodes(i).Name.ToLower() = "key" AndAlso m_ChildNodes(i).InnerXML = key Then
+                    Return m_ChildNodes(i + 1)
                 End If
             Next
             Return Nothing

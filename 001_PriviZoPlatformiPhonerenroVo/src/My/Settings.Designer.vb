@@ -43,6 +43,15 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://www.baidu.com")> _
+        Public ReadOnly Property ConnectTestUrl() As String
+            Get
+                Return CType(Me("ConnectTestUrl"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
