@@ -57,7 +57,7 @@ Public Class Folder001Tests
         IO.File.WriteAllBytes(Path.Combine(root, "Packages"), New Byte(9999) {})
         Dim address As String = Settings.Default.ConnectTestUrl
         Try
-            Using server As New LoopbackWebServer(root)
+            Using server As FileServer = Folder018Tests.StartServer(root)
                 Settings.Default("ConnectTestUrl") = server.Url & "Packages"
                 Assert.True(Http.IsConnected)
                 Dim progress As New List(Of Long)

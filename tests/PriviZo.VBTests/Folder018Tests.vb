@@ -5,6 +5,17 @@ Imports Xunit
 
 Public Class Folder018Tests
 
+    ''' <summary>The web server stand-in on a free loopback port, serving folder.</summary>
+    Friend Shared Function StartServer(ByVal folder As String) As FileServer
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+        Dim server As New FileServer(folder, port)
+        server.Start()
+        Return server
+    End Function
+
     <Fact>
     Public Sub UrlDecoderSplitsTheLinkIntoItsKeys()
         Dim link As New UrlDecoder("91mobile://action=install&name=Panda%20Reader&id=12&action=remove")
@@ -28,7 +39,7 @@ Public Class Folder018Tests
         Dim root As String = Path.Combine(Path.GetTempPath(), "privizo018-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(root)
         File.WriteAllBytes(Path.Combine(root, "pkg.bin"), New Byte(20000) {})
-        Using server As New LoopbackWebServer(root)
+        Using server As FileServer = StartServer(root)
             Dim http As New Http()
             Dim seen As New List(Of Long)
             AddHandler http.ProgressChanged, Sub(s, e) seen.Add(e.ReceiveLength)
