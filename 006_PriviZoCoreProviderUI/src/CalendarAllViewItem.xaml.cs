@@ -1,4 +1,7 @@
 using System;
+using System.Collections.Generic;
+using System.Collections.ObjectModel;
+using PriviZo.Core.Provider.Organizer;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Media.Animation;
@@ -16,8 +19,8 @@ namespace PriviZo.Core.Provider.UI
         public event EventHandler<CalendarEventArgs> OnEditCalendar;
         public event EventHandler OnSelectedItem;
         /// <summary>
-        /// IsExpandedChanged runs when the dependency property changes. The CLR IsExpanded property
-        /// below is an auto-property and does not reach it.
+        /// IsExpandedChanged runs when the dependency property changes, through the CLR IsExpanded
+        /// property below too.
         /// </summary>
         public static readonly DependencyProperty IsExpandedProperty = DependencyProperty.Register("IsExpanded", typeof(bool), typeof(CalendarAllViewItem), new PropertyMetadata(IsExpandedChanged));
 
@@ -29,10 +32,46 @@ namespace PriviZo.Core.Provider.UI
             lstView.ItemsSource = _ItemSource;
         }
 
+        private ObservableCollection<ICalendarItem> _ItemSource = new ObservableCollection<ICalendarItem>();
+
         public bool IsExpanded
         {
-            get;
-            set;
+            get { return (bool)GetValue(IsExpandedProperty); }
+            set { SetValue(IsExpandedProperty, value); }
+        }
+
+        public ICalendarItem SelectedItem
+        {
+            get { return lstView.SelectedItem as ICalendarItem; }
+        }
+
+        /// <summary>
+        /// Shows the day's entries under its date, in time order.
+        /// </summary>
+        public void SetItems(DateTime date, List<ICalendarItem> items)
+        {
+            _itemDate = date.Date;
+            btnHeader.Content = _itemDate.ToString("D");
+            items.Sort((a, b) => a.StartTime.CompareTo(b.StartTime));
+            _ItemSource.Clear();
+            items.ForEach(_ItemSource.Add);
+        }
+
+        private static void IsExpandedChanged(DependencyObject d, DependencyPropertyChangedEventArgs e)
+        {
+            ((CalendarAllViewItem)d).lstView.Visibility = (bool)e.NewValue ? Visibility.Visible : Visibility.Collapsed;
+        }
+
+        private void lstView_MouseDoubleClick(object sender, MouseButtonEventArgs e)
+        {
+            if (SelectedItem != null && OnEditCalendar != null)
+                OnEditCalendar(this, new CalendarEventArgs(CalendarAction.DoubleClick) { Item = SelectedItem });
+        }
+
+        private void lstView_SelectionChanged(object sender, SelectionChangedEventArgs e)
+        {
+            if (SelectedItem != null && OnSelectedItem != null)
+                OnSelectedItem(this, EventArgs.Empty);
         }
 
         /// <summary>

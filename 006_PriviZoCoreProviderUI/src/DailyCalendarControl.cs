@@ -1,14 +1,13 @@
 using System.Windows;
 using System.Windows.Controls;
-using Microsoft.Windows.Controls;
 
 
 namespace PriviZo.Core.Provider.UI
 {
     /// <summary>
-    /// Derives from the WPF Toolkit Calendar rather than the framework one.
+    /// The day calendar of the organizer: the framework's Calendar.
     /// </summary>
-    public class DailyCalendarControl : Microsoft.Windows.Controls.Calendar
+    public class DailyCalendarControl : System.Windows.Controls.Calendar
     {
         public DailyCalendarControl()
         {

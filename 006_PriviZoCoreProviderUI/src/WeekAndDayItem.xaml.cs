@@ -37,26 +37,26 @@ namespace PriviZo.Core.Provider.UI
 
     public string ItemTitle
     {
-      get;
-      set;
+      get { return (string)GetValue(ItemTitleProperty); }
+      set { SetValue(ItemTitleProperty, value); }
     }
 
     public string ItemContent
     {
-      get;
-      set;
+      get { return (string)GetValue(ItemContentProperty); }
+      set { SetValue(ItemContentProperty, value); }
     }
 
     public bool IsSelected
     {
-      get;
-      set;
+      get { return (bool)GetValue(IsSelectedProperty); }
+      set { SetValue(IsSelectedProperty, value); }
     }
 
     public bool IsEditMode
     {
-      get;
-      set;
+      get { return (bool)GetValue(IsEditModeProperty); }
+      set { SetValue(IsEditModeProperty, value); }
     }
   }
 }

@@ -1,3 +1,4 @@
+using System;
 using System.Collections.Generic;
 using System.Windows;
 using System.Windows.Controls;
@@ -32,12 +33,64 @@ namespace PriviZo.Core.Provider.UI
 
     public int MaxConflict
     {
-      get;
+      get { return this._maxConflict; }
     }
 
     public List<WeekAndDayItem> WeekItems
     {
-      get;
+      get { return this._conflictItems; }
+    }
+
+    /// <summary>
+    /// Whether the item (items come sorted by top) starts before a member of the group ends.
+    /// </summary>
+    public bool IsConflict(WeekAndDayItem item)
+    {
+      double top = Canvas.GetTop(item);
+      return this._conflictItems.Exists(w => top < Canvas.GetTop(w) + w.Height);
+    }
+
+    public void Add(WeekAndDayItem item)
+    {
+      this._conflictItems.Add(item);
+    }
+
+    /// <summary>
+    /// Sets the group's items side by side in the fewest columns that keep overlapping items apart.
+    /// </summary>
+    public void Arrange(double left, double width)
+    {
+      List<double> tops = this._conflictItems.ConvertAll(w => Canvas.GetTop(w));
+      List<double> bottoms = this._conflictItems.ConvertAll(w => Canvas.GetTop(w) + w.Height);
+      int[] columns = AssignColumns(tops, bottoms, out this._maxConflict);
+      for (int i = 0; i < columns.Length; i++)
+      {
+        this._conflictItems[i].Width = width / this._maxConflict;
+        Canvas.SetLeft(this._conflictItems[i], left + columns[i] * width / this._maxConflict);
+      }
+    }
+
+    /// <summary>
+    /// Intervals sorted by top go each into the first column whose last interval has ended, so the
+    /// column count is the most intervals that overlap at one time.
+    /// </summary>
+    internal static int[] AssignColumns(IList<double> tops, IList<double> bottoms, out int count)
+    {
+      List<double> ends = new List<double>();
+      int[] result = new int[tops.Count];
+      for (int i = 0; i < tops.Count; i++)
+      {
+        int column = ends.FindIndex(end => end <= tops[i]);
+        if (column < 0)
+        {
+          column = ends.Count;
+          ends.Add(0);
+        }
+        ends[column] = bottoms[i];
+        result[i] = column;
+      }
+      count = Math.Max(1, ends.Count);
+      return result;
     }
   }
 

@@ -1,8 +1,9 @@
 using System;
+using System.Collections.Generic;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Input;
-using WPFUILib;
+using PriviZo.Core.Provider.Organizer;
 
 namespace PriviZo.Core.Provider.UI
 {
@@ -38,15 +39,16 @@ namespace PriviZo.Core.Provider.UI
         public WeekAndDayItemsControl()
         {
             this.InitializeComponent();
+            _allDayList = new System.Windows.Controls.ListBox();
 
             _allDayList.MouseDoubleClick += new MouseButtonEventHandler(_allDayList_MouseDoubleClick);
             _allDayList.SelectionChanged += new SelectionChangedEventHandler(_allDayList_SelectionChanged);
         }
 
         /// <summary>
-        /// Static, so one value is shared by every instance.
+        /// The height of a minute, shared by every instance: an item of the least height lasts half an hour.
         /// </summary>
-        private static Double _minPer=0;
+        private static Double _minPer=WeekItemMinHeight / 30d;
 
         double tmpWidth = 0;
         /// <summary>
@@ -75,9 +77,93 @@ namespace PriviZo.Core.Provider.UI
         /// then runs with the result.
         /// </summary>
         public static readonly DependencyProperty CurrentDateProperty =
-         DependencyProperty.Register("CurrentDate", typeof(Double), typeof(WeekAndDayItemsControl),
+         DependencyProperty.Register("CurrentDate", typeof(DateTime), typeof(WeekAndDayItemsControl),
          new FrameworkPropertyMetadata(new PropertyChangedCallback(ChangeCurrentDate), new CoerceValueCallback(CoersedProperty)));
 
-        public DateTime CurrentDate { get; set; }
+        public DateTime CurrentDate
+        {
+            get { return (DateTime)GetValue(CurrentDateProperty); }
+            set { SetValue(CurrentDateProperty, value); }
+        }
+
+        /// <summary>
+        /// The time of the day at the height y, to the nearest half hour.
+        /// </summary>
+        internal DateTime TimeOf(double y)
+        {
+            double minutes = Math.Round(y / _minPer / 30) * 30;
+            return CurrentDate.AddMinutes(Math.Max(0, Math.Min(24 * 60, minutes)));
+        }
+
+        private static object CoersedProperty(DependencyObject d, object value)
+        {
+            return ((DateTime)value).Date;
+        }
+
+        /// <summary>
+        /// The entries shown belong to the old date.
+        /// </summary>
+        private static void ChangeCurrentDate(DependencyObject d, DependencyPropertyChangedEventArgs e)
+        {
+            ((WeekAndDayItemsControl)d).ClearItems();
+        }
+
+        private void ClearItems()
+        {
+            ItemCanvas.Children.Clear();
+            _allDayList.Items.Clear();
+        }
+
+        /// <summary>
+        /// Shows the day's entries: all-day ones in the all-day list, the others by their time,
+        /// overlapping ones side by side.
+        /// </summary>
+        public void LoadItems(IEnumerable<ICalendarItem> items)
+        {
+            ClearItems();
+            List<WeekAndDayItem> dayItems = new List<WeekAndDayItem>();
+            foreach (ICalendarItem item in items)
+            {
+                if (item.IsAllDay || item.EndTime > item.StartTime.Date.AddDays(1))
+                {
+                    _allDayList.Items.Add(item);
+                    continue;
+                }
+                WeekAndDayItem dayItem = new WeekAndDayItem(item.Subject, item.Location) { Tag = item };
+                Canvas.SetTop(dayItem, item.StartTime.TimeOfDay.TotalMinutes * _minPer);
+                dayItem.Height = Math.Max(WeekItemMinHeight, (item.EndTime - item.StartTime).TotalMinutes * _minPer);
+                ItemCanvas.Children.Add(dayItem);
+                dayItems.Add(dayItem);
+            }
+            dayItems.Sort((a, b) => Canvas.GetTop(a).CompareTo(Canvas.GetTop(b)));
+            ConflictItems group = null;
+            foreach (WeekAndDayItem dayItem in dayItems)
+            {
+                if (group != null && group.IsConflict(dayItem))
+                {
+                    group.Add(dayItem);
+                    continue;
+                }
+                if (group != null)
+                    group.Arrange(0, tmpWidth);
+                group = new ConflictItems(dayItem);
+            }
+            if (group != null)
+                group.Arrange(0, tmpWidth);
+        }
+
+        private void _allDayList_MouseDoubleClick(object sender, MouseButtonEventArgs e)
+        {
+            ICalendarItem item = _allDayList.SelectedItem as ICalendarItem;
+            if (item != null && OnItemDoubleClick != null)
+                OnItemDoubleClick(this, new CalendarEventArgs(CalendarAction.DoubleClick) { Item = item });
+        }
+
+        private void _allDayList_SelectionChanged(object sender, SelectionChangedEventArgs e)
+        {
+            ICalendarItem item = _allDayList.SelectedItem as ICalendarItem;
+            if (item != null && OnItemSelected != null)
+                OnItemSelected(this, new CalendarEventArgs(CalendarAction.Selected) { Item = item });
+        }
     }
 }
