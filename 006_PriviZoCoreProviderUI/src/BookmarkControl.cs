@@ -1,30 +1,17 @@
 using System;
+using System.Collections.Generic;
+using System.Linq;
+using PriviZo.Core.Framework;
+using PriviZo.Core.Framework.Service;
 using System.Windows;
 using System.Windows.Controls;
-using PriviZo.Core.Device;
-using PriviZo.Core.Provider;
 using PriviZo.Core.Provider.Bookmark;
 using System.Windows.Input;
 
-using PriviZo.Core.Provider.Contact;
-using PriviZo.Core.Provider.CallRecord;
 using WPFUILib;
 using System.ComponentModel;
 using System.Windows.Interop;
-using Utility.Extensions;
 using PriviZo.Core.Provider.Organizer;
-using Framework.Win32;
-using Utility;
-using PriviZo.Core.Provider.ExportImport;
-using ShortcutItem = PriviZo.Core.Device.DBFileOptItemsType.Shortcut;
-using BrowserProfileItem = PriviZo.Core.Device.DBFileOptItemsType.BrowserProfile;
-using PriviZo.Core.Provider.Backup;
-using PriviZo.Core.Device.IE;
-using PriviZo.Core.Device.BestProvider;
-using PriviZo.Core.Device.BProvider.Item2012.Bookmark;
-using PriviZo.Core.Device.File;
-using PriviZo.Core.Device.Info;
-using PriviZo.Core.Base;
 using System.Windows.Markup;
 
 
@@ -64,6 +51,7 @@ namespace PriviZo.Core.Provider.UI
             // The control binds to itself, so XAML bindings such as MenuItemCommand resolve
             // against this instance.
             this.DataContext = this;
+            _menuItemCommand = new MenuItemCommand(MenuItem_Execute);
 
             backgroundWorker = new BackgroundWorker();
             // Cancellation and progress are switched on here; calling CancelAsync or
@@ -103,6 +91,217 @@ namespace PriviZo.Core.Provider.UI
         private BookmarkUserState currentItem = null;
         private string currentCommand = string.Empty;
  
+        private IApplication mApplication;
+        private IBookmarkProvider mBookmarkProvider;
+        private LanguageService mLanguageService;
+        private List<IBookmarkFolder> _folders = new List<IBookmarkFolder>();
+
+        /// <summary>
+        /// Takes the phone's bookmarks and the language from the framework, then loads the folders.
+        /// </summary>
+        public void Initialize(IApplication application)
+        {
+            mApplication = application;
+            mBookmarkProvider = mApplication.GetProvider<IBookmarkProvider>();
+            mLanguageService = mApplication.GetService<LanguageService>();
+            mLanguageService.LanguageChanged += BookmarkControl_LanguageChanged;
+            ChangeLanguage();
+            LoadData();
+        }
+
+        private void ChangeLanguage()
+        {
+            global::Language.Resources.Culture = mLanguageService.Culture;
+            btnEdit.Content = menuEdit.Header = global::Language.Resources.Bookmark_Edit;
+            btnDelete.Content = menuDelete.Header = global::Language.Resources.Bookmark_Delete;
+            btnSynToPhone.Content = global::Language.Resources.Bookmark_Sync;
+            menuRename.Header = global::Language.Resources.Bookmark_Rename;
+            colTitle.Header = global::Language.Resources.Bookmark_Title;
+            colUrl.Header = global::Language.Resources.Bookmark_Url;
+            if (treeView_Folder.Items.Count > 0)
+                ((TreeViewItem)treeView_Folder.Items[0]).Header = global::Language.Resources.Bookmark_All;
+        }
+
+        private void LoadData()
+        {
+            Run(new BookmarkUserState { Command = "Load" });
+        }
+
+        private void Run(BookmarkUserState state)
+        {
+            currentItem = state;
+            currentCommand = state.Command;
+            isRunning = true;
+            current = totalCount = 0;
+            progressBar.Value = 0;
+            progressBar.Visibility = Visibility.Visible;
+            backgroundWorker.RunWorkerAsync(state);
+        }
+
+        private void MenuItem_Execute(object parameter)
+        {
+            switch ((string)parameter)
+            {
+                case "Edit": EditBookmark(false); break;
+                case "Rename": EditBookmark(true); break;
+                case "Delete": DeleteBookmark(); break;
+            }
+        }
+
+        private IBookmarkFolder SelectedFolder
+        {
+            get
+            {
+                TreeViewItem item = treeView_Folder.SelectedItem as TreeViewItem;
+                return item == null ? null : item.Tag as IBookmarkFolder;
+            }
+        }
+
+        /// <summary>
+        /// Edits the selected bookmark, or with isFolder the selected folder, in its form; the change
+        /// goes to the phone in the background.
+        /// </summary>
+        private void EditBookmark(bool isFolder)
+        {
+            if (isRunning)
+                return;
+            BookmarkUserState state = new BookmarkUserState { Command = "Edit", Flag = isFolder };
+            if (isFolder)
+            {
+                IBookmarkFolder folder = SelectedFolder;
+                if (folder == null)
+                    return;
+                BookmarkFolderOperateForm form = new BookmarkFolderOperateForm(mLanguageService) { Owner = Window.GetWindow(this), CategoryTitle = folder.Name };
+                if (form.ShowDialog() != true)
+                    return;
+                folder.Name = form.CategoryTitle;
+                state.Tag = folder;
+            }
+            else
+            {
+                IBookmark bookmark = lstBookmark.SelectedItem as IBookmark;
+                if (bookmark == null)
+                    return;
+                BookmarkOperateForm form = new BookmarkOperateForm(mLanguageService) { Owner = Window.GetWindow(this), BookmarkTitle = bookmark.Title, BookmarkUrl = bookmark.Url, InfoChangeConfirm = true };
+                if (form.ShowDialog() != true)
+                    return;
+                bookmark.Title = form.BookmarkTitle;
+                bookmark.Url = form.BookmarkUrl;
+                state.Tag = bookmark;
+            }
+            Run(state);
+        }
+
+        private void DeleteBookmark()
+        {
+            if (isRunning || lstBookmark.SelectedItems.Count == 0)
+                return;
+            if (MessageBox.Show(global::Language.Resources.Bookmark_DeleteConfirm, string.Empty, MessageBoxButton.YesNo) != MessageBoxResult.Yes)
+                return;
+            Run(new BookmarkUserState { Command = "Delete", Tag = lstBookmark.SelectedItems.Cast<IBookmark>().ToList() });
+        }
+
+        /// <summary>
+        /// Writes every folder to the phone.
+        /// </summary>
+        private void Sync()
+        {
+            if (!isRunning)
+                Run(new BookmarkUserState { Command = "Sync", Tag = _folders });
+        }
+
+        private void worker_DoWork(object sender, DoWorkEventArgs e)
+        {
+            BookmarkUserState state = (BookmarkUserState)e.Argument;
+            switch (state.Command)
+            {
+                case "Load":
+                    e.Result = mBookmarkProvider.GetFolders();
+                    break;
+                case "Edit":
+                    if (state.Flag)
+                        mBookmarkProvider.UpdateFolder((IBookmarkFolder)state.Tag);
+                    else
+                        mBookmarkProvider.UpdateBookmark((IBookmark)state.Tag);
+                    break;
+                case "Delete":
+                    List<IBookmark> bookmarks = (List<IBookmark>)state.Tag;
+                    totalCount = bookmarks.Count;
+                    foreach (IBookmark bookmark in bookmarks)
+                    {
+                        mBookmarkProvider.DeleteBookmark(bookmark);
+                        backgroundWorker.ReportProgress(++current * 100 / totalCount);
+                    }
+                    break;
+                case "Sync":
+                    List<IBookmarkFolder> folders = (List<IBookmarkFolder>)state.Tag;
+                    totalCount = folders.Count;
+                    foreach (IBookmarkFolder folder in folders)
+                    {
+                        mBookmarkProvider.SyncToPhone(folder);
+                        backgroundWorker.ReportProgress(++current * 100 / totalCount);
+                    }
+                    break;
+            }
+        }
+
+        private void worker_ProgressChanged(object sender, ProgressChangedEventArgs e)
+        {
+            progressBar.Value = e.ProgressPercentage;
+        }
+
+        /// <summary>
+        /// Loaded folders are shown; after a change the folders are loaded again from the phone.
+        /// </summary>
+        private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
+        {
+            isRunning = false;
+            progressBar.Visibility = Visibility.Collapsed;
+            if (e.Error != null)
+            {
+                MessageBox.Show(e.Error.Message);
+                return;
+            }
+            if (currentCommand != "Load")
+            {
+                LoadData();
+                return;
+            }
+            _folders = (List<IBookmarkFolder>)e.Result;
+            treeView_Folder.Items.Clear();
+            TreeViewItem root = new TreeViewItem { Header = global::Language.Resources.Bookmark_All, IsExpanded = true };
+            foreach (IBookmarkFolder folder in _folders)
+                root.Items.Add(new TreeViewItem { Header = folder.Name, Tag = folder });
+            treeView_Folder.Items.Add(root);
+            root.IsSelected = true;
+            ShowBookmarks(null);
+        }
+
+        /// <summary>
+        /// The folder's bookmarks, or with no folder (the root) every bookmark.
+        /// </summary>
+        private void ShowBookmarks(IBookmarkFolder folder)
+        {
+            lstBookmark.ItemsSource = folder != null ? folder.Bookmarks : _folders.SelectMany(f => f.Bookmarks).ToList();
+        }
+
+        private void lstBookmark_MouseDoubleClick(object sender, MouseButtonEventArgs e)
+        {
+            EditBookmark(false);
+        }
+
+        /// <summary>
+        /// Any button (the right one too, before its menu opens) selects the folder under the mouse.
+        /// </summary>
+        private void treeView_Folder_PreviewMouseDown(object sender, MouseButtonEventArgs e)
+        {
+            TreeViewItem item = UIHelper.FindAnchestor<TreeViewItem>(e.OriginalSource as DependencyObject);
+            if (item == null)
+                return;
+            item.IsSelected = true;
+            ShowBookmarks(item.Tag as IBookmarkFolder);
+        }
+
         private void btnEdit_Command(object sender, RichCommandButtonEventArgs e)
         {
             // False is passed here; EditBookmark takes the meaning of this flag.

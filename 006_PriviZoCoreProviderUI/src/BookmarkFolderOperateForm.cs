@@ -1,22 +1,12 @@
 using System;
 using System.Windows;
 using System.Windows.Interop;
-using PriviZo.Widget.WPF;
-using PriviZo.Core.Device;
 using WPFUILib;
-using PriviZo.Core.Provider.CallRecord;
 using System.Windows.Controls;
 using PriviZo.Core.Provider.Organizer;
-using Source.Provider;
-using Utility.Extensions;
-using Utility.Language;
 using Microsoft.Win32;
-using Utility;
-using PriviZo.Core.Provider;
-using PriviZo.Core.Provider.Message;
-using PriviZo.Core.Base;
-using PriviZo.Core.Device.Info;
 using System.Windows.Markup;
+using PriviZo.Core.Framework.Service;
 
 namespace PriviZo.Core.Provider.UI
 {
@@ -32,10 +22,36 @@ namespace PriviZo.Core.Provider.UI
             set
             {
                 _categoryTitle = value;
-                // The field and the text box are set together, but edits typed into the box are
-                // not copied back into the field.
+                // The field and the text box are set together; edits typed into the box come back
+                // on OK.
                 textBox_Title.Text = _categoryTitle;
             }
+        }
+
+        private LanguageService mLanguageService;
+
+        public BookmarkFolderOperateForm(LanguageService languageService)
+        {
+            InitializeComponent();
+            mLanguageService = languageService;
+            mLanguageService.LanguageChanged += mLanguageService_LanguageChanged;
+            Closed += (s, e) => mLanguageService.LanguageChanged -= mLanguageService_LanguageChanged;
+            ChangeLanguage();
+        }
+
+        private void ChangeLanguage()
+        {
+            global::Language.Resources.Culture = mLanguageService.Culture;
+            Title = global::Language.Resources.BookmarkFolderOperateForm_Title;
+            lblTitle.Text = global::Language.Resources.Bookmark_FolderName;
+            btnOK.Content = global::Language.Resources.Bookmark_OK;
+            btnCancel.Content = global::Language.Resources.Bookmark_Cancel;
+        }
+
+        private void btnOK_Click(object sender, RoutedEventArgs e)
+        {
+            CategoryTitle = textBox_Title.Text;
+            DialogResult = true;
         }
 
         /// <summary>

@@ -1,19 +1,12 @@
 using System;
 using System.Windows;
 using System.Windows.Interop;
-using PriviZo.Widget.WPF;
-using PriviZo.Core.Device;
 using WPFUILib;
-using PriviZo.Core.Provider.CallRecord;
 using System.Windows.Controls;
 using PriviZo.Core.Provider.Organizer;
-using Source.Provider;
-using Utility.Extensions;
-using Utility.Language;
 using Microsoft.Win32;
-using Utility;
 using System.Windows.Markup;
-using PriviZo.Core.Provider;
+using PriviZo.Core.Framework.Service;
 
 namespace PriviZo.Core.Provider.UI
 {
@@ -29,7 +22,7 @@ namespace PriviZo.Core.Provider.UI
             set
             {
                 _bookmarkTitle = value;
-                // Pushes the title into the text box; typing in the box does not update the field.
+                // Pushes the title into the text box; what is typed there comes back on OK.
                 textBox_Title.Text = _bookmarkTitle;
             }
         }
@@ -41,8 +34,7 @@ namespace PriviZo.Core.Provider.UI
             set
             {
                 _bookmarkUrl = value;
-                // Same one-way push as the title: the field keeps the value last assigned, not
-                // what the user typed.
+                // Same as the title: what is typed comes back on OK.
                 textBox_Url.Text = _bookmarkUrl;
             }
         }
@@ -52,6 +44,40 @@ namespace PriviZo.Core.Provider.UI
         {
             // Write-only: the value is read only inside the form.
             set { _infoChangeConfirm = value; }
+        }
+
+        private LanguageService mLanguageService;
+
+        public BookmarkOperateForm(LanguageService languageService)
+        {
+            InitializeComponent();
+            mLanguageService = languageService;
+            mLanguageService.LanguageChanged += mLanguageService_LanguageChanged;
+            Closed += (s, e) => mLanguageService.LanguageChanged -= mLanguageService_LanguageChanged;
+            ChangeLanguage();
+        }
+
+        private void ChangeLanguage()
+        {
+            global::Language.Resources.Culture = mLanguageService.Culture;
+            Title = global::Language.Resources.BookmarkOperateForm_Title;
+            lblTitle.Text = global::Language.Resources.Bookmark_Title;
+            lblUrl.Text = global::Language.Resources.Bookmark_Url;
+            btnOK.Content = global::Language.Resources.Bookmark_OK;
+            btnCancel.Content = global::Language.Resources.Bookmark_Cancel;
+        }
+
+        /// <summary>
+        /// Takes the typed title and address; with InfoChangeConfirm a change is confirmed first.
+        /// </summary>
+        private void btnOK_Click(object sender, RoutedEventArgs e)
+        {
+            bool changed = textBox_Title.Text != _bookmarkTitle || textBox_Url.Text != _bookmarkUrl;
+            if (changed && _infoChangeConfirm && MessageBox.Show(this, global::Language.Resources.BookmarkOperateForm_Confirm, Title, MessageBoxButton.YesNo) != MessageBoxResult.Yes)
+                return;
+            BookmarkTitle = textBox_Title.Text;
+            BookmarkUrl = textBox_Url.Text;
+            DialogResult = true;
         }
 
         /// <summary>

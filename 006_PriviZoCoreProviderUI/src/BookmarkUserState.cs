@@ -1,8 +1,8 @@
 namespace PriviZo.Core.Provider.UI
 {
     /// <summary>
-    /// Carries a command and its data between steps of a bookmark operation; every property here is
-    /// write-only.
+    /// Carries a command and its data between steps of a bookmark operation (the background runs of
+    /// BookmarkControl).
     /// </summary>
     public class BookmarkUserState 
     {
@@ -10,18 +10,21 @@ namespace PriviZo.Core.Provider.UI
         string command;
         public string Command
         {
+            get { return command; }
             set { command = value; }
         }
 
         bool flag;
         public bool Flag
         {
+            get { return flag; }
             set { flag = value; }
         }
 
         object tag;
         public object Tag
         {
+            get { return tag; }
             set { tag = value; }
         }
 

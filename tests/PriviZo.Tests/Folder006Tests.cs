@@ -8,6 +8,47 @@ public class Folder006Tests
     // issue 8: messages and calls
 
     // issue 9: organizer
+    static PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode Node(PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode parent, int type)
+    {
+        var node = new PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode { NodeType = type, Parent = parent };
+        if (parent != null) parent.Nodes.Add(node);
+        return node;
+    }
+
+    [Fact]
+    public void BookmarkTreeChecksDownAndUpAndCountsCheckedBookmarksOnTheRoot()
+    {
+        var root = Node(null, 0);
+        var folder = Node(root, 0);
+        var b1 = Node(folder, 1);
+        var b2 = Node(folder, 1);
+        var b3 = Node(root, 1);
+        folder.IsChecked = true;
+        Assert.True(b1.IsChecked && b2.IsChecked);
+        Assert.False(root.IsChecked);
+        b3.IsChecked = true;
+        Assert.True(root.IsChecked);
+        Assert.Equal(3, root.SelectedCount);
+        b1.IsChecked = false;
+        Assert.False(folder.IsChecked || root.IsChecked);
+        Assert.True(b2.IsChecked && b3.IsChecked);
+        Assert.Equal(2, root.SelectedCount);
+        Assert.Same(root, b1.Root);
+        root.IsChecked = false;
+        Assert.Equal(0, root.SelectedCount);
+    }
+
+    [Fact]
+    public void MenuItemCommandRunsItsActionWithTheParameterWhereThePredicateAllows()
+    {
+        object got = null;
+        System.Windows.Input.ICommand command = new PriviZo.Core.Provider.UI.MenuItemCommand(p => got = p, p => "Edit".Equals(p));
+        Assert.True(command.CanExecute("Edit"));
+        Assert.False(command.CanExecute("Delete"));
+        command.Execute("Edit");
+        Assert.Equal("Edit", got);
+        Assert.True(((System.Windows.Input.ICommand)new PriviZo.Core.Provider.UI.MenuItemCommand(p => { })).CanExecute(null));
+    }
 
     // issue 10: applications
 

@@ -8,8 +8,8 @@ namespace PriviZo.Core.Provider.UI.Bookmark
   public class BookmarkTreeNode : INotifyPropertyChanged
   {
     /// <summary>
-    /// Each node keeps its own checked state, and the parent link is settable only within the
-    /// assembly.
+    /// A node of BookmarkSelector's check-box tree: a folder or a bookmark. The parent link is
+    /// settable only within the assembly.
     /// </summary>
     private bool _isChekced;
 
@@ -29,6 +29,10 @@ namespace PriviZo.Core.Provider.UI.Bookmark
 
     internal BookmarkTreeNode Parent
     {
+      get
+      {
+        return this._parent;
+      }
       set
       {
         this._parent = value;
@@ -37,6 +41,10 @@ namespace PriviZo.Core.Provider.UI.Bookmark
 
     public int NodeType
     {
+      get
+      {
+        return this._nodeType;
+      }
       set
       {
         this._nodeType = value;
@@ -45,6 +53,10 @@ namespace PriviZo.Core.Provider.UI.Bookmark
 
     public string Path
     {
+      get
+      {
+        return this._path;
+      }
       set
       {
         this._path = value;
@@ -53,6 +65,10 @@ namespace PriviZo.Core.Provider.UI.Bookmark
 
     public string Name
     {
+      get
+      {
+        return this._name;
+      }
       set
       {
         this._name = value;
@@ -61,36 +77,95 @@ namespace PriviZo.Core.Provider.UI.Bookmark
 
     public object Tag
     {
+      get
+      {
+        return this._tag;
+      }
       set
       {
         this._tag = value;
       }
     }
 
-    public int SelectedCount
+    public BookmarkTreeNode()
     {
-      get;
-      set;
+      this._nodes = new List<BookmarkTreeNode>();
     }
 
+    /// <summary>
+    /// On the root: how many bookmarks (NodeType 1; folders are 0) of the tree are checked.
+    /// </summary>
+    public int SelectedCount
+    {
+      get
+      {
+        return this._selectedCount;
+      }
+      set
+      {
+        this._selectedCount = value;
+        this.OnPropertyChanged("SelectedCount");
+      }
+    }
+
+    /// <summary>
+    /// Checking a node checks every node under it; a folder is checked while all its nodes are.
+    /// </summary>
     public bool IsChecked
     {
-      get;
-      set;
+      get
+      {
+        return this._isChekced;
+      }
+      set
+      {
+        this.SetChecked(value);
+        for (BookmarkTreeNode parent = this._parent; parent != null; parent = parent._parent)
+          parent.SetOwnChecked(parent._nodes.TrueForAll(node => node._isChekced));
+      }
     }
 
     public List<BookmarkTreeNode> Nodes
     {
-      get;
+      get
+      {
+        return this._nodes;
+      }
     }
 
     public BookmarkTreeNode Root
     {
-      get;
+      get
+      {
+        return this._parent == null ? this : this._parent.Root;
+      }
+    }
+
+    private void SetChecked(bool value)
+    {
+      foreach (BookmarkTreeNode node in this._nodes)
+        node.SetChecked(value);
+      this.SetOwnChecked(value);
+    }
+
+    private void SetOwnChecked(bool value)
+    {
+      if (this._isChekced == value)
+        return;
+      this._isChekced = value;
+      if (this._nodeType == 1)
+        this.Root.SelectedCount += value ? 1 : -1;
+      this.OnPropertyChanged("IsChecked");
+    }
+
+    private void OnPropertyChanged(string name)
+    {
+      if (this.PropertyChanged != null)
+        this.PropertyChanged(this, new PropertyChangedEventArgs(name));
     }
 
     /// <summary>
-    /// Static, so a single flag is shared by every node in every tree.
+    /// Static, so a single flag is shared by every node in every tree: set, it stops the tree's loading.
     /// </summary>
     internal static bool Stop = false;
 
