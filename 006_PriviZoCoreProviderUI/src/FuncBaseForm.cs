@@ -27,8 +27,8 @@ namespace PriviZo.Core.Provider.UI
                 if (mLanguageService != null)
                     mLanguageService.LanguageChanged -= LanguageService_LanguageChanged;
                 mLanguageService = value;
-                if (value != null)
-                    value.LanguageChanged += LanguageService_LanguageChanged;
+                if (value == null) return;
+                value.LanguageChanged += LanguageService_LanguageChanged;
                 ChangeLanguage();
             }
         }

@@ -36,6 +36,27 @@ namespace PriviZo.Core.Provider.UI
         /// </summary>
         public event EventHandler<CancelEventArgs> InvailidatingText;
 
+        /// <summary>
+        /// Takes the name unless it is empty, holds an invalid character or a subscriber rejects it.
+        /// </summary>
+        private void OKHandler(object sender, RoutedEventArgs e)
+        {
+            string name = txtInput.Text.Trim();
+            if (name.Length == 0 || name.IndexOfAny(invaild.ToCharArray()) >= 0)
+            {
+                MessageBox.Show(this, string.Format(global::Language.Resources.NewFileNameDialogForm_Invalid, invaild));
+                return;
+            }
+            NewFileName = name;
+            if (InvailidatingText != null)
+            {
+                CancelEventArgs args = new CancelEventArgs();
+                InvailidatingText(this, args);
+                if (args.Cancel) return;
+            }
+            DialogResult = true;
+        }
+
         private void CancelHandler(object sender, RoutedEventArgs e)
         {
             this.Close();

@@ -14,6 +14,13 @@ namespace PriviZo.Core.Provider.UI.FileManager.ViewModel
         /// </summary>
         private readonly string _Id;
 
+        public FavouriteItemViewModel(string displayName, string path)
+        {
+            _Id = Guid.NewGuid().ToString();
+            DisplayName = displayName;
+            Path = path;
+        }
+
         /// <summary>
         /// 文件夹名称
         /// </summary>

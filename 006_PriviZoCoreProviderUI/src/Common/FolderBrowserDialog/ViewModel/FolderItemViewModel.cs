@@ -1,4 +1,4 @@
-using Utility.Extensions;
+using PriviZo.Core.Device.File;
 
 namespace PriviZo.Core.Provider.UI.Common.FolderBrowserDialog.ViewModel
 {
@@ -19,7 +19,34 @@ namespace PriviZo.Core.Provider.UI.Common.FolderBrowserDialog.ViewModel
         /// </summary>
         public string FolderName { get; }
 
+        /// <summary>
+        /// 文件夹路径
+        /// </summary>
+        public string FolderPath { get; }
+
+        readonly IDeviceFileProvider _provider;
+
         #endregion
+
+        /// <summary>
+        /// A folder's subfolders load from the phone when it is first expanded.
+        /// </summary>
+        public FolderItemViewModel(TreeViewItemViewModel parent, string folderPath, string folderName, IDeviceFileProvider provider)
+            : base(parent, true)
+        {
+            FolderPath = folderPath;
+            FolderName = folderName;
+            _provider = provider;
+        }
+
+        protected override void LoadChildren()
+        {
+            foreach (DeviceFileInfo file in _provider.GetFiles(FolderPath))
+            {
+                if (file.IsFolder)
+                    Children.Add(new FolderItemViewModel(this, file.Path, file.Name, _provider));
+            }
+        }
 
         #region 重命名 Rename
         /// <summary>

@@ -1,11 +1,5 @@
 using System.Collections.ObjectModel;
 using PriviZo.Core.Device.File;
-using PriviZo.Core.Device;
-
-
-using Source.ServiceRun;
-using Source.Provider;
-using Utility.Extensions;
 
 namespace PriviZo.Core.Provider.UI.Common.FolderBrowserDialog.ViewModel
 {
@@ -24,6 +18,16 @@ namespace PriviZo.Core.Provider.UI.Common.FolderBrowserDialog.ViewModel
         readonly FolderItemViewModel _rootViewModel;
         
         #endregion 字段
+
+        /// <summary>
+        /// One root folder, opened at its first level.
+        /// </summary>
+        public RootViewModel(string rootPath, string rootName, IDeviceFileProvider provider)
+        {
+            _rootViewModel = new FolderItemViewModel(null, rootPath, rootName, provider);
+            _rootViewModel.IsExpanded = true;
+            _firstGeneration = new ReadOnlyCollection<FolderItemViewModel>(new FolderItemViewModel[] { _rootViewModel });
+        }
 
         #region 属性 Properties
 

@@ -55,26 +55,50 @@ namespace PriviZo.Core.Provider.UI.Common.FolderBrowserDialog.ViewModel
 
         #region Properties
 
-        public TreeViewItemViewModel Parent{get;}
+        public TreeViewItemViewModel Parent
+        {
+            get { return _Parent; }
+        }
 
-
-        public ObservableCollection<TreeViewItemViewModel> Children{get;}
-
+        public ObservableCollection<TreeViewItemViewModel> Children
+        {
+            get { return _Children; }
+        }
 
         /// <summary>
         /// True while the placeholder is still the only child, meaning the children have not been
         /// loaded yet.
         /// </summary>
-        public bool HasDummyChild{get;}
+        public bool HasDummyChild
+        {
+            get { return Children.Count == 1 && Children[0] == DummyChild; }
+        }
 
         /// <summary>
         /// Gets/sets whether the TreeViewItem 
         /// associated with this object is expanded.
+        /// The first expansion loads the children; expanding a node expands its parents too.
         /// </summary>
         public bool IsExpanded
         {
-            get;
-            set;
+            get { return _IsExpanded; }
+            set
+            {
+                if (value != _IsExpanded)
+                {
+                    _IsExpanded = value;
+                    OnPropertyChanged("IsExpanded");
+                }
+
+                if (_IsExpanded && _Parent != null)
+                    _Parent.IsExpanded = true;
+
+                if (HasDummyChild)
+                {
+                    Children.Remove(DummyChild);
+                    LoadChildren();
+                }
+            }
         }
 
         /// <summary>
@@ -83,8 +107,15 @@ namespace PriviZo.Core.Provider.UI.Common.FolderBrowserDialog.ViewModel
         /// </summary>
         public bool IsSelected
         {
-            get;
-            set;
+            get { return _IsSelected; }
+            set
+            {
+                if (value != _IsSelected)
+                {
+                    _IsSelected = value;
+                    OnPropertyChanged("IsSelected");
+                }
+            }
         }
 
         #endregion // Properties
@@ -123,6 +154,12 @@ namespace PriviZo.Core.Provider.UI.Common.FolderBrowserDialog.ViewModel
         /// Raised when a public property of this object is set.
         /// </summary>        
         public event PropertyChangedEventHandler PropertyChanged;
+
+        protected virtual void OnPropertyChanged(string propertyName)
+        {
+            if (PropertyChanged != null)
+                PropertyChanged(this, new PropertyChangedEventArgs(propertyName));
+        }
 
         #endregion // INotifyPropertyChanged Members
     }
