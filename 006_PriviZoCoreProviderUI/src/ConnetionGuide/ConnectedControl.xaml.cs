@@ -19,5 +19,11 @@ namespace PriviZo.Core.Provider.UI.ConnetionGuide
     /// A plain EventHandler, so subscribers receive no extra data about the click.
     /// </summary>
     public event EventHandler FuncClick;
+
+    private void btnFunc_Click(object sender, RoutedEventArgs e)
+    {
+      if (FuncClick != null)
+        FuncClick(this, EventArgs.Empty);
+    }
   }
 }

@@ -1,7 +1,6 @@
 using System.Windows;
 using System.Windows.Controls;
-using PriviZo.Core.Provider.Utility;
-using PriviZo.Core.Provider.Web;
+using System;
 
 
 namespace PriviZo.Core.Provider.UI.ConnetionGuide
@@ -21,8 +20,15 @@ namespace PriviZo.Core.Provider.UI.ConnetionGuide
 
         #region
 
+        /// <summary>
+        /// Raised once the user has set the phone up as the page shows; the host connects again.
+        /// </summary>
+        public event EventHandler SettingDone;
+
         private void SettingClick(object sender, RoutedEventArgs e)
         {
+            if (SettingDone != null)
+                SettingDone(this, EventArgs.Empty);
         }
 
         #endregion

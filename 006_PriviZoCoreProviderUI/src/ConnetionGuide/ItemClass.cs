@@ -6,6 +6,7 @@ namespace PriviZo.Core.Provider.UI.ConnetionGuide
 
         public string Name
         {
+            get { return _name; }
             set
             {
                 _name =value;
