@@ -32,6 +32,26 @@ namespace PriviZo.Core.Provider.UI
         public event EventHandler OnNetBackup;
         public event EventHandler OnNetRestore;
 
+        private void btnBackupToLocal_Click(object sender, RoutedEventArgs e)
+        {
+            if (OnBackup != null) OnBackup(this, EventArgs.Empty);
+        }
+
+        private void btnRestoreToPhone_Click(object sender, RoutedEventArgs e)
+        {
+            if (OnRestore != null) OnRestore(this, EventArgs.Empty);
+        }
+
+        private void btnBackupToNet_Click(object sender, RoutedEventArgs e)
+        {
+            if (OnNetBackup != null) OnNetBackup(this, EventArgs.Empty);
+        }
+
+        private void btnRestoreFromNetToPhone_Click(object sender, RoutedEventArgs e)
+        {
+            if (OnNetRestore != null) OnNetRestore(this, EventArgs.Empty);
+        }
+
         private void btnClose_Click(object sender, RoutedEventArgs e)
         {
             FrameworkElement fm = this as FrameworkElement;

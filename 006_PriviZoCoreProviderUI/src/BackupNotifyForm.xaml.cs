@@ -2,7 +2,6 @@ using System.Windows;
 using System.Windows.Controls;
 using WPFUILib;
 using PriviZo.Core.Framework;
-using PriviZo.Core.Utility.UI;
 
 namespace PriviZo.Core.Provider.UI
 {
@@ -18,6 +17,19 @@ namespace PriviZo.Core.Provider.UI
             // once it has run.
             btnBackup.Click+=new RoutedEventHandler(btnBackup_Click);
             btnSkip.Click+=new RoutedEventHandler(btnSkip_Click);
+        }
+
+        /// <summary>
+        /// The dialog's result tells the caller whether to back up now.
+        /// </summary>
+        private void btnBackup_Click(object sender, RoutedEventArgs e)
+        {
+            DialogResult = true;
+        }
+
+        private void btnSkip_Click(object sender, RoutedEventArgs e)
+        {
+            DialogResult = false;
         }
     }
 }

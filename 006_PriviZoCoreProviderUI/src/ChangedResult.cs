@@ -10,7 +10,7 @@ namespace PriviZo.Core.Provider.UI
     {
         #region Private
 
-        private Provider.DataKind _kind;
+        private DataKind _kind;
         private ActionState _action;
         private object _type;
         private string[] _values;
@@ -19,12 +19,22 @@ namespace PriviZo.Core.Provider.UI
 
         #endregion
 
+        public ChangedResult(DataKind kind, ActionState action, object type, string[] values, string label, object tag)
+        {
+            _kind = kind;
+            _action = action;
+            _type = type;
+            _values = values;
+            _label = label;
+            _tag = tag;
+        }
+
         #region Properties
 
         /// <summary>
         /// 数据类型
         /// </summary>
-        public Provider.DataKind Kind
+        public DataKind Kind
         {
             get { return _kind; }
         }

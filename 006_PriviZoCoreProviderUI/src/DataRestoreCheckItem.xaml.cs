@@ -18,24 +18,24 @@ namespace PriviZo.Core.Provider.UI
 
         /// <summary>
         /// These are plain CLR properties, not dependency properties, so they cannot be binding
-        /// targets in XAML.
+        /// targets in XAML; they show through the image and the check box.
         /// </summary>
         public ImageSource Image
         {
-            get;
-            set;
+            get { return ImageControl.Source; }
+            set { ImageControl.Source = value; }
         }
 
         public string Title
         {
-            get;
-            set;
+            get { return (string)CheckBoxControl.Content; }
+            set { CheckBoxControl.Content = value; }
         }
 
         public bool Checked
         {
-            get;
-            set;
+            get { return CheckBoxControl.IsChecked == true; }
+            set { CheckBoxControl.IsChecked = value; }
         }
 
         #endregion
