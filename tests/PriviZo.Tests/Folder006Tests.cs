@@ -10,7 +10,9 @@ public class Folder006Tests
     // issue 9: organizer
     static PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode Node(PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode parent, int type)
     {
-        var node = new PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode { NodeType = type, Parent = parent };
+        var node = new PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode { NodeType = type };
+        // Parent is internal; the 006 assembly names no friend (Mono cannot read friends beside its WPF ThemeInfo).
+        typeof(PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode).GetProperty("Parent", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).SetValue(node, parent);
         if (parent != null) parent.Nodes.Add(node);
         return node;
     }
