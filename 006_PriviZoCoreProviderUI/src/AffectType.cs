@@ -1,5 +1,4 @@
 using System;
-using PriviZo.Core.Base;
 
 namespace PriviZo.Core.Provider.UI
 {

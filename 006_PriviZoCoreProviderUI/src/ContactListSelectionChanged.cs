@@ -1,6 +1,5 @@
 using System;
-
-using PriviZo.Core.Base;
+using System.Windows.Controls;
 
 namespace PriviZo.Core.Provider.UI
 {
@@ -10,5 +9,8 @@ namespace PriviZo.Core.Provider.UI
     /// </summary>
     public class ContactListSelectionChanged:EventArgs
     {
+        public ContactListSelectionChanged(SelectionChangedEventArgs e)
+        {
+        }
     }
 }

@@ -22,6 +22,35 @@ namespace PriviZo.Core.Provider.UI
             this.LostFocus += new RoutedEventHandler(ContactTextBox_LostFocus);
         }
 
+        private string mRealText = string.Empty;
+
+        private void ContactTextBox_TextChanged(object sender, TextChangedEventArgs e)
+        {
+            // Placeholder and formatting writes change the shown text only.
+            if (_skipTextChangeEvent || _isInputingDefaultText || !_isFocusedWithText)
+                return;
+            mRealText = base.Text;
+            if (RealTextChanged != null)
+                RealTextChanged(this, EventArgs.Empty);
+        }
+
+        private void ContactTextBox_GotFocus(object sender, RoutedEventArgs e)
+        {
+            // The user edits the raw value: no placeholder, no telephone format.
+            _isFocusedWithText = true;
+            _skipTextChangeEvent = true;
+            base.Text = mRealText;
+            _skipTextChangeEvent = false;
+        }
+
+        private void ContactTextBox_LostFocus(object sender, RoutedEventArgs e)
+        {
+            _isFocusedWithText = false;
+            _skipTextChangeEvent = true;
+            this.Text = mRealText;
+            _skipTextChangeEvent = false;
+        }
+
         #region Properties
 
         private string _defaultText = string.Empty;
@@ -102,7 +131,9 @@ namespace PriviZo.Core.Provider.UI
                 {
                     if (!string.IsNullOrEmpty(_defaultText))
                     {
+                        _isInputingDefaultText = true;
                         base.Text = _defaultText;
+                        _isInputingDefaultText = false;
                     }
                     else
                     {

@@ -86,10 +86,11 @@ namespace PriviZo.Core.Provider.UI
         }
 
         /// <summary>
-        /// Write-only, and its assignment raises no change notification.
+        /// The ids of the groups the contact belongs to; its assignment raises no change notification.
         /// </summary>
         public List<int> GroupIdList
         {
+            get { return groupIdList; }
             set { groupIdList = value; }
         }
     }

@@ -4,8 +4,6 @@ using System.Windows.Controls;
 using System.Windows.Input;
 using System.Windows.Threading;
 using WPFUILib;
-using PriviZo.Core.Provider.UI;
-using PriviZo.Core.Provider.Service;
 
 namespace PriviZo.Core.Provider.UI
 {
@@ -36,6 +34,31 @@ namespace PriviZo.Core.Provider.UI
         public string CustomLabel
         {
             get { return _customLabel; }
+        }
+
+        private void btnOK_Click(object sender, RoutedEventArgs e)
+        {
+            _customLabel = txtLabel.Text.Trim();
+            this.DialogResult = true;
+        }
+
+        private void btnCancel_Click(object sender, RoutedEventArgs e)
+        {
+            this.DialogResult = false;
+        }
+
+        private void txtLabel_KeyDown(object sender, KeyEventArgs e)
+        {
+            if (e.Key == Key.Enter)
+                btnOK_Click(sender, e);
+            else if (e.Key == Key.Escape)
+                btnCancel_Click(sender, e);
+        }
+
+        private void CustomLabelEditor_Shown(object sender, EventArgs e)
+        {
+            txtLabel.Focus();
+            txtLabel.SelectAll();
         }
     }
 }

@@ -46,5 +46,15 @@ namespace PriviZo.Core.Provider.UI
       get;
       set;
     }
+
+    private void btnOK_Click(object sender, RoutedEventArgs e)
+    {
+      this.DialogResult = true;
+    }
+
+    private void btnCancel_Click(object sender, RoutedEventArgs e)
+    {
+      this.DialogResult = false;
+    }
   }
 }

@@ -1,7 +1,5 @@
 using System;
 
-using PriviZo.Core.Base;
-
 namespace PriviZo.Core.Provider.UI
 {
     /// <summary>

@@ -24,10 +24,17 @@ namespace PriviZo.Core.Provider.UI
             this.txtData.RealTextChanged += new EventHandler(this.txtData_RealTextChanged);
 		}
 
-        public string Title { get; set; }
+        public string Title { get { return _title; } set { _title = value; lblTitle.Text = value; } }
 
-        public string Data { get; set; }
+        public string Data { get { return _data; } set { _data = value ?? string.Empty; txtData.Text = _data; } }
 
-        public string DefaultValue { get; set; }
+        public string DefaultValue { get { return _defaultValue; } set { _defaultValue = value; txtData.DefaultText = value; txtData.Text = _data; } }
+
+        private void txtData_RealTextChanged(object sender, EventArgs e)
+        {
+            _data = txtData.RealText;
+            if (ValueChanged != null)
+                ValueChanged(this, EventArgs.Empty);
+        }
 	}
 }

@@ -1,11 +1,9 @@
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using System.Windows;
 using System.Windows.Controls;
-using PriviZo.Core.Provider.ViewModels;
-using PriviZo.Core.Provider.Services;
 using Language;
-using PriviZo.ProviderService;
 
 namespace PriviZo.Core.Provider.UI
 {
@@ -43,6 +41,30 @@ namespace PriviZo.Core.Provider.UI
             btnAdd.Click += new RoutedEventHandler(btnAdd_Click);
         }
 
+        /// <summary>
+        /// Adds an empty row of the view's kind, starting with the default type.
+        /// </summary>
+        private void btnAdd_Click(object sender, RoutedEventArgs e)
+        {
+            TypeTextEditor editor = new TypeTextEditor();
+            editor.ViewType = _viewType;
+            editor.IsNumber = _isNumber;
+            editor.DefaultValues = _defaultValues;
+            editor.SetTypes(_typeDictionary, _customType, _defaultType);
+            editor.ValueChanged += delegate { if (ValueChanged != null) ValueChanged(this, EventArgs.Empty); };
+            childrenPanel.Children.Add(editor);
+            if (ValueChanged != null)
+                ValueChanged(this, EventArgs.Empty);
+        }
+
+        /// <summary>
+        /// The rows, removed ones included (ActionState.Remove).
+        /// </summary>
+        public List<TypeTextEditor> Items
+        {
+            get { return childrenPanel.Children.OfType<TypeTextEditor>().ToList(); }
+        }
+
         #endregion
 
         #region Properties
@@ -61,7 +83,7 @@ namespace PriviZo.Core.Provider.UI
         public string Title
         {
             get { return _title; }
-            set { _title = value; }
+            set { _title = value; txtTitle.Text = value; }
         }
 
         /// <summary>

@@ -1,13 +1,17 @@
 using System;
 
-using PriviZo.Core.Base;
-
 namespace PriviZo.Core.Provider.UI
 {
     /// <summary>
-    /// Carries no data; a handler must get the message and recipients from elsewhere.
+    /// Carries the contact to send an SMS to.
     /// </summary>
     public class SendSmsEventArgs:EventArgs
     {
+        public SendSmsEventArgs(object contact)
+        {
+            Contact = contact as Contact;
+        }
+
+        public Contact Contact { get; private set; }
     }
 }

@@ -1,14 +1,10 @@
 using System;
 using System.Windows;
 using System.Windows.Controls;
-using System.Windows.Interop;
-using PriviZo.Core.Provider.Services;
-using PriviZo.Core.Provider.Context;
+using System.Collections.Generic;
+using System.Windows.Input;
 using WPFUILib;
-using System.Linq.Expressions;
-using PriviZo.Core.Provider.ViewModels;
 using Language;
-using PriviZo.ProviderService;
 
 namespace PriviZo.Core.Provider.UI
 {
@@ -71,6 +67,131 @@ namespace PriviZo.Core.Provider.UI
         public ActionState ActionState
         {
             get { return _actionState; }
+        }
+
+        public TypeTextEditor()
+        {
+            InitializeComponent();
+            _actionState = ActionState.Add;
+            btnRemove.Content = "-";
+            btnType.Click += delegate { pop.IsOpen = true; };
+            btnRemove.Click += btnRemove_Click;
+            foreach (ContactTextBox txt in new[] { txt1, txt2, txt3, txt4 })
+                txt.RealTextChanged += delegate { OnValueChanged(); };
+            Loaded += delegate { ApplyView(); };
+        }
+
+        /// <summary>
+        /// The chosen type (a key of the type dictionary).
+        /// </summary>
+        public object Type { get { return _currentType; } }
+
+        /// <summary>
+        /// The label typed for the custom type.
+        /// </summary>
+        public string Label { get { return _label; } }
+
+        /// <summary>
+        /// The texts of the shown boxes.
+        /// </summary>
+        public string[] Contents
+        {
+            get { return _contents ?? new string[0]; }
+            set
+            {
+                _contents = value ?? new string[0];
+                ContactTextBox[] boxes = { txt1, txt2, txt3, txt4 };
+                for (int i = 0; i < boxes.Length; i++)
+                    boxes[i].Text = i < _contents.Length ? _contents[i] : string.Empty;
+            }
+        }
+
+        /// <summary>
+        /// Fills the type popup from the type dictionary (shown text by type) and shows the starting type;
+        /// choosing customType asks for a label.
+        /// </summary>
+        public void SetTypes(Dictionary<object, string> types, object customType, object type)
+        {
+            _customType = customType;
+            _orginalType = _currentType = type;
+            pnlPop.Children.Clear();
+            if (types == null)
+                return;
+            foreach (KeyValuePair<object, string> item in types)
+            {
+                KeyValuePair<object, string> choice = item;
+                Button button = new Button { Content = choice.Value };
+                button.Click += delegate { ChooseType(choice.Key, choice.Value); };
+                pnlPop.Children.Add(button);
+            }
+            string text;
+            if (type != null && types.TryGetValue(type, out text))
+                btnType.Content = text;
+        }
+
+        private void ChooseType(object type, string text)
+        {
+            pop.IsOpen = false;
+            if (Equals(type, _customType))
+            {
+                ownerForm = WPFBaseForm.FindOwnerForm(this);
+                CustomLabelEditor editor = new CustomLabelEditor(text, _label ?? string.Empty) { Owner = ownerForm };
+                if (editor.ShowDialog() != true)
+                    return;
+                _label = editor.CustomLabel;
+                text = _label;
+            }
+            _currentType = type;
+            btnType.Content = text;
+            OnValueChanged();
+        }
+
+        /// <summary>
+        /// The view type sets how many boxes show: Organization two (company, title), AddressFourItems four, else one.
+        /// </summary>
+        private void ApplyView()
+        {
+            int count = _viewType == PimKindViewType.AddressFourItems ? 4 : _viewType == PimKindViewType.Organization ? 2 : 1;
+            ContactTextBox[] boxes = { txt1, txt2, txt3, txt4 };
+            for (int i = 0; i < boxes.Length; i++)
+            {
+                boxes[i].Visibility = i < count ? Visibility.Visible : Visibility.Collapsed;
+                if (_defaultValues != null && i < _defaultValues.Length)
+                {
+                    boxes[i].DefaultText = _defaultValues[i];
+                    boxes[i].Text = boxes[i].RealText;
+                }
+            }
+        }
+
+        private void OnValueChanged()
+        {
+            _contents = new[] { txt1.RealText, txt2.RealText, txt3.RealText, txt4.RealText };
+            if (_actionState == ActionState.UnChanged)
+                _actionState = ActionState.Edit;
+            if (ValueChanged != null)
+                ValueChanged(this, EventArgs.Empty);
+        }
+
+        private void btnRemove_Click(object sender, RoutedEventArgs e)
+        {
+            _actionState = ActionState.Remove;
+            Visibility = Visibility.Collapsed;
+            if (ValueChanged != null)
+                ValueChanged(this, EventArgs.Empty);
+        }
+
+        /// <summary>
+        /// Lets through digits, + * #, and the editing keys only.
+        /// </summary>
+        private void txt_number_PreviewKeyDown(object sender, KeyEventArgs e)
+        {
+            Key k = e.Key;
+            bool shift = (Keyboard.Modifiers & ModifierKeys.Shift) != 0;
+            bool digit = (k >= Key.D0 && k <= Key.D9 && !shift) || (k >= Key.NumPad0 && k <= Key.NumPad9);
+            bool sign = k == Key.Add || k == Key.Multiply || (shift && (k == Key.D3 || k == Key.D8 || k == Key.OemPlus));
+            bool edit = k == Key.Back || k == Key.Delete || k == Key.Tab || k == Key.Left || k == Key.Right || k == Key.Home || k == Key.End;
+            e.Handled = !(digit || sign || edit);
         }
     }
 }
