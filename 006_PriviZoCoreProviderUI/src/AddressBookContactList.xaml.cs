@@ -21,6 +21,7 @@ namespace PriviZo.Core.Provider.UI
         public AddressBookContactList()
         {
             InitializeComponent();
+            _contactMenu = new ContextMenu();
         }
 
         public ItemCollection Items
@@ -50,7 +51,7 @@ namespace PriviZo.Core.Provider.UI
         }
         private void SMSButton_Click(object sender, RoutedEventArgs e)
         {
-            RefreshMenu(sender, true, false);
+            RefreshMenu(sender, false, true);
         }
 
         private void RefreshMenu(object sender, bool isMenuOpen, bool isSendSMS)

@@ -3,17 +3,9 @@ using System.Windows;
 using System.Windows.Annotations;
 using System.Windows.Controls;
 
-using PriviZo.Core.Device;
-
 using WPFUILib;
 using System.Windows.Markup;
-using PriviZo.Widget.WPF;
-using PriviZo.Widget.WPF.MessageBox;
-using Source.Provider;
 using PriviZo.Core.Provider.Contact;
-using PriviZo.Core.Provider.Organizer;
-using PriviZo.Core.Device.Info;
-using PriviZo.Core.Device.File;
 
 namespace PriviZo.Core.Provider.UI
 {
@@ -54,6 +46,18 @@ namespace PriviZo.Core.Provider.UI
         public AddressBookGroupList()
         {
             InitializeComponent();
+        }
+
+        private void tvGroup_SelectedItemChanged(object sender, RoutedPropertyChangedEventArgs<object> e)
+        {
+            if (this.SelectionChanged != null)
+                this.SelectionChanged(this, new GroupListSelectionChanged());
+        }
+
+        private void SMSButton_Click(object sender, RoutedEventArgs e)
+        {
+            if (this.SendSmsEvent != null)
+                this.SendSmsEvent(this, new SendSmsEventArgs(((FrameworkElement)sender).DataContext));
         }
     }
 }

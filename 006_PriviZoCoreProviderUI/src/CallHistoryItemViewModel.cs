@@ -1,6 +1,4 @@
 using System.Text;
-using ShellLib;
-using PriviZo.API.Providers.Service.Contact;
 using System.Windows.Media.Imaging;
 using System.ComponentModel;
 

@@ -1,4 +1,6 @@
+using System;
 using System.Collections.Generic;
+using System.Reflection;
 using WPFUILib;
 using System.Windows.Controls;
 using System.Windows;
@@ -50,11 +52,57 @@ namespace PriviZo.Core.Provider.UI
         }
         ExportType exportType;
         /// <summary>
-        /// Write-only, like the event args type; the chosen value is kept privately.
+        /// The chosen format, once OK is clicked.
         /// </summary>
-        public ExportType ExportType { set { exportType = value; } }
+        public ExportType ExportType { get { return exportType; } set { exportType = value; } }
         public ExportType DefaultType { set; get; }
         public ExportType DisplayType { set; get; }
         public string Description { set; get; }
+
+        /// <summary>
+        /// Loads ExportTypeSelector.xaml and puts each named element into the field of its name.
+        /// </summary>
+        private void InitializeComponent()
+        {
+            Grid root = (Grid)Application.LoadComponent(new Uri("/PriviZo.Core.Provider.UI;component/ExportTypeSelector.xaml", UriKind.Relative));
+            foreach (FieldInfo field in typeof(ExportTypeSelector).GetFields(BindingFlags.Instance | BindingFlags.NonPublic))
+            {
+                object element = root.FindName(field.Name);
+                if (element != null && field.FieldType.IsInstanceOfType(element))
+                    field.SetValue(this, element);
+            }
+            Content = root;
+            SizeToContent = SizeToContent.WidthAndHeight;
+            Loaded += ExportTypeSelector_Loaded;
+            button_Ok.Click += button_Ok_Click;
+            button_Cancel.Click += delegate { DialogResult = false; };
+        }
+
+        private IEnumerable<RadioButton> TypeButtons
+        {
+            get { return new[] { radioButton_Txt, radioButton_Excel, radioButton_Xml, radioButton_VCard, radioButton_Csv, radioButton_Outlook, radioButton_iContact, radioButton_sqlite, radioButton_data }; }
+        }
+
+        /// <summary>
+        /// Shows the formats of DisplayType, checks DefaultType.
+        /// </summary>
+        private void ExportTypeSelector_Loaded(object sender, RoutedEventArgs e)
+        {
+            lblTitle.Text = Description;
+            foreach (RadioButton radio in TypeButtons)
+            {
+                ExportType type = (ExportType)Enum.Parse(typeof(ExportType), (string)radio.Tag);
+                radio.Visibility = (DisplayType & type) != 0 ? Visibility.Visible : Visibility.Collapsed;
+                radio.IsChecked = type == DefaultType;
+            }
+        }
+
+        private void button_Ok_Click(object sender, RoutedEventArgs e)
+        {
+            foreach (RadioButton radio in TypeButtons)
+                if (radio.IsChecked == true)
+                    exportType = (ExportType)Enum.Parse(typeof(ExportType), (string)radio.Tag);
+            DialogResult = true;
+        }
     }
 }

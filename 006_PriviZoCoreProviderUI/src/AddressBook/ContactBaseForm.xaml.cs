@@ -5,11 +5,8 @@ using System.Collections.ObjectModel;
 using System.Windows;
 
 using WPFUILib;
-using Framework.Foundation;
-using Framework.Foundation.Package;
-using Provider.Component;
-using Device;
 using System.Windows.Controls.Primitives;
+using PriviZo.Core.Provider.Contact;
 
 namespace PriviZo.Core.Provider.UI.AddressBook
 {
@@ -69,13 +66,22 @@ namespace PriviZo.Core.Provider.UI.AddressBook
         public event RefreshDataHandler DoRefresh;
         public AddressBookPlat Plat
         {
-            get;
-            set;
+            get { return _plat; }
+            set { _plat = value; }
         }
+        /// <summary>
+        /// The platform's contact editor, shown in the edit tab.
+        /// </summary>
         public UIElement EditControl
         {
-            get;
-            set;
+            get { return _editControl; }
+            set
+            {
+                _editControl = value;
+                editPnl.Children.Clear();
+                if (value != null)
+                    editPnl.Children.Add(value);
+            }
         }
         #region Members
 
@@ -149,9 +155,20 @@ namespace PriviZo.Core.Provider.UI.AddressBook
             SendSms(e.Contact);
         }
 
+        /// <summary>
+        /// The import menu of btn_Import; SetInterface gives the items the texts their Tag names.
+        /// </summary>
         private void InitContextMenu()
         {
-          
+            RoutedEventHandler[] handlers = { ImportFromVcard_Click, ImportFromXml_Click, ImportFromCsv_Click, ImportFromExcel_Click, ImportFromSqlite_Click, ImportFromOutlook_Click };
+            string[] sources = { "Vcard", "Xml", "Csv", "Excel", "Sqlite", "Outlook" };
+            btn_Import.ContextMenu = new ContextMenu();
+            for (int i = 0; i < handlers.Length; i++)
+            {
+                MenuItem item = new MenuItem { Tag = "ContactBaseForm_ImportFrom" + sources[i] };
+                item.Click += handlers[i];
+                btn_Import.ContextMenu.Items.Add(item);
+            }
         }
         #region Filter
         /// <summary>

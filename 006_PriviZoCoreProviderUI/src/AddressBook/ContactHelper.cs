@@ -1,0 +1,226 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Text;
+using System.Xml.Linq;
+using ExcelDataReader;
+using Microsoft.VisualBasic;
+using PriviZo.Core.Provider.Contact;
+
+namespace PriviZo.Core.Provider.UI.AddressBook
+{
+    /// <summary>
+    /// The address book screen's rules that need no window: search, groups, and reading the
+    /// contacts of the import files.
+    /// </summary>
+    public static class ContactHelper
+    {
+        /// <summary>
+        /// True when the name or the number holds the keyword (case ignored); an empty keyword matches all.
+        /// </summary>
+        public static bool Match(Contact contact, string keyword)
+        {
+            if (string.IsNullOrEmpty(keyword))
+                return true;
+            return (contact.Name ?? string.Empty).IndexOf(keyword, StringComparison.OrdinalIgnoreCase) >= 0
+                || (contact.Number ?? string.Empty).IndexOf(keyword, StringComparison.OrdinalIgnoreCase) >= 0;
+        }
+
+        /// <summary>
+        /// Fills each group's Contacts with the contacts whose GroupIdList holds the group's id.
+        /// </summary>
+        public static void Group(IEnumerable<Contact> contacts, IEnumerable<ContactGroup> groups)
+        {
+            foreach (ContactGroup group in groups)
+            {
+                group.Contacts.Clear();
+                foreach (Contact contact in contacts)
+                    if (contact.GroupIdList != null && contact.GroupIdList.Contains(group.Id))
+                        group.Contacts.Add(contact);
+            }
+        }
+
+        /// <summary>
+        /// vCard 2.1/3.0: FN (else N's given and family name) is the name, the first TEL the number,
+        /// CATEGORIES the category.
+        /// </summary>
+        public static List<Contact> ReadVcard(string file)
+        {
+            List<Contact> contacts = new List<Contact>();
+            Contact contact = null;
+            List<string> lines = new List<string>();
+            foreach (string line in File.ReadAllLines(file))
+            {
+                // A line that starts with a space or a tab goes on from the line before.
+                if (lines.Count > 0 && line.Length > 0 && (line[0] == ' ' || line[0] == '\t'))
+                    lines[lines.Count - 1] += line.Substring(1);
+                else
+                    lines.Add(line);
+            }
+            foreach (string line in lines)
+            {
+                int colon = line.IndexOf(':');
+                if (colon < 0)
+                    continue;
+                string key = line.Substring(0, colon).Split(';')[0].ToUpperInvariant();
+                key = key.Substring(key.LastIndexOf('.') + 1);
+                string value = line.Substring(colon + 1).Trim();
+                if (key == "BEGIN")
+                    contact = new Contact();
+                else if (contact == null)
+                    continue;
+                else if (key == "END")
+                {
+                    contacts.Add(contact);
+                    contact = null;
+                }
+                else if (key == "FN")
+                    contact.Name = value;
+                else if (key == "N" && contact.Name.Length == 0)
+                {
+                    string[] parts = value.Split(';');
+                    contact.Name = ((parts.Length > 1 ? parts[1] : string.Empty) + " " + parts[0]).Trim();
+                }
+                else if (key == "TEL" && contact.Number.Length == 0)
+                    contact.Number = value;
+                else if (key == "CATEGORIES")
+                    contact.Category = value;
+            }
+            return contacts;
+        }
+
+        /// <summary>
+        /// &lt;Contacts&gt;&lt;Contact&gt;&lt;Name/&gt;&lt;Number/&gt;&lt;Category/&gt;&lt;/Contact&gt;...&lt;/Contacts&gt;
+        /// </summary>
+        public static List<Contact> ReadXml(string file)
+        {
+            return XDocument.Load(file).Descendants("Contact").Select(e => new Contact
+            {
+                Name = (string)e.Element("Name") ?? string.Empty,
+                Number = (string)e.Element("Number") ?? string.Empty,
+                Category = (string)e.Element("Category") ?? string.Empty
+            }).ToList();
+        }
+
+        /// <summary>
+        /// A CSV file whose first row names the columns (see ReadTable); fields may be quoted.
+        /// </summary>
+        public static List<Contact> ReadCsv(string file)
+        {
+            List<string[]> rows = new List<string[]>();
+            List<string> row = new List<string>();
+            StringBuilder cell = new StringBuilder();
+            string text = File.ReadAllText(file);
+            bool quoted = false;
+            for (int i = 0; i < text.Length; i++)
+            {
+                char c = text[i];
+                if (quoted)
+                {
+                    if (c != '"')
+                        cell.Append(c);
+                    else if (i + 1 < text.Length && text[i + 1] == '"')
+                        cell.Append(text[++i]);
+                    else
+                        quoted = false;
+                }
+                else if (c == '"')
+                    quoted = true;
+                else if (c == ',' || c == '\n')
+                {
+                    row.Add(cell.ToString());
+                    cell.Length = 0;
+                    if (c == '\n')
+                    {
+                        rows.Add(row.ToArray());
+                        row.Clear();
+                    }
+                }
+                else if (c != '\r')
+                    cell.Append(c);
+            }
+            if (cell.Length > 0 || row.Count > 0)
+            {
+                row.Add(cell.ToString());
+                rows.Add(row.ToArray());
+            }
+            return ReadTable(rows);
+        }
+
+        /// <summary>
+        /// The first sheet of an Excel workbook (.xls or .xlsx), read like a CSV file.
+        /// </summary>
+        public static List<Contact> ReadExcel(string file)
+        {
+            List<string[]> rows = new List<string[]>();
+            using (FileStream stream = File.OpenRead(file))
+            using (IExcelDataReader reader = ExcelReaderFactory.CreateReader(stream))
+            {
+                while (reader.Read())
+                {
+                    string[] row = new string[reader.FieldCount];
+                    for (int i = 0; i < row.Length; i++)
+                        row[i] = Convert.ToString(reader.GetValue(i));
+                    rows.Add(row);
+                }
+            }
+            return ReadTable(rows);
+        }
+
+        /// <summary>
+        /// The contacts (item class 40) of Outlook's default Contacts folder (10), reached late-bound
+        /// like OutlookTool does: full name, mobile number, categories.
+        /// </summary>
+        public static List<Contact> ReadOutlook()
+        {
+            List<Contact> contacts = new List<Contact>();
+            dynamic outlook = Interaction.CreateObject("Outlook.Application");
+            foreach (dynamic item in outlook.GetNamespace("MAPI").GetDefaultFolder(10).Items)
+            {
+                if ((int)item.Class == 40)
+                    contacts.Add(new Contact { Name = (string)item.FullName ?? string.Empty, Number = (string)item.MobileTelephoneNumber ?? string.Empty, Category = (string)item.Categories ?? string.Empty });
+            }
+            return contacts;
+        }
+
+        /// <summary>
+        /// The first row names the columns: the first one whose name holds "name" gives the name, one
+        /// holding "phone", "mobile", "tel" or "number" the number, "categor" or "group" the category
+        /// (without such names the first row is data too: name, number). Rows with neither name nor number are skipped.
+        /// </summary>
+        public static List<Contact> ReadTable(List<string[]> rows)
+        {
+            List<Contact> contacts = new List<Contact>();
+            if (rows.Count == 0)
+                return contacts;
+            string[] header = rows[0].Select(h => h.Trim().ToLowerInvariant()).ToArray();
+            int name = Array.FindIndex(header, h => h.Contains("name"));
+            int number = Array.FindIndex(header, h => h.Contains("phone") || h.Contains("mobile") || h.Contains("tel") || h.Contains("number"));
+            int category = Array.FindIndex(header, h => h.Contains("categor") || h.Contains("group"));
+            bool hasHeader = name >= 0 || number >= 0;
+            if (!hasHeader)
+            {
+                name = 0;
+                number = 1;
+            }
+            foreach (string[] row in rows.Skip(hasHeader ? 1 : 0))
+            {
+                Contact contact = new Contact
+                {
+                    Name = Cell(row, name),
+                    Number = Cell(row, number),
+                    Category = Cell(row, category)
+                };
+                if (contact.Name.Length > 0 || contact.Number.Length > 0)
+                    contacts.Add(contact);
+            }
+            return contacts;
+        }
+
+        private static string Cell(string[] row, int index)
+        {
+            return index >= 0 && index < row.Length && row[index] != null ? row[index].Trim() : string.Empty;
+        }
+    }
+}
