@@ -27,7 +27,7 @@ namespace PriviZo.Core.Provider.UI
         private void ContactTextBox_TextChanged(object sender, TextChangedEventArgs e)
         {
             // Placeholder and formatting writes change the shown text only.
-            if (_skipTextChangeEvent || _isInputingDefaultText || !_isFocusedWithText)
+            if (_skipTextChangeEvent || !_isFocusedWithText)
                 return;
             mRealText = base.Text;
             if (RealTextChanged != null)
@@ -46,9 +46,7 @@ namespace PriviZo.Core.Provider.UI
         private void ContactTextBox_LostFocus(object sender, RoutedEventArgs e)
         {
             _isFocusedWithText = false;
-            _skipTextChangeEvent = true;
             this.Text = mRealText;
-            _skipTextChangeEvent = false;
         }
 
         #region Properties
@@ -131,9 +129,7 @@ namespace PriviZo.Core.Provider.UI
                 {
                     if (!string.IsNullOrEmpty(_defaultText))
                     {
-                        _isInputingDefaultText = true;
                         base.Text = _defaultText;
-                        _isInputingDefaultText = false;
                     }
                     else
                     {

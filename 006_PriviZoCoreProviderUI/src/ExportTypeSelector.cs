@@ -52,7 +52,7 @@ namespace PriviZo.Core.Provider.UI
         }
         ExportType exportType;
         /// <summary>
-        /// The chosen format, once OK is clicked.
+        /// The chosen format once the form closes (the constructor shows it); None after Cancel.
         /// </summary>
         public ExportType ExportType { get { return exportType; } set { exportType = value; } }
         public ExportType DefaultType { set; get; }
@@ -75,7 +75,7 @@ namespace PriviZo.Core.Provider.UI
             SizeToContent = SizeToContent.WidthAndHeight;
             Loaded += ExportTypeSelector_Loaded;
             button_Ok.Click += button_Ok_Click;
-            button_Cancel.Click += delegate { DialogResult = false; };
+            button_Cancel.Click += delegate { exportType = ExportType.None; Close(); };
         }
 
         private IEnumerable<RadioButton> TypeButtons
@@ -102,7 +102,7 @@ namespace PriviZo.Core.Provider.UI
             foreach (RadioButton radio in TypeButtons)
                 if (radio.IsChecked == true)
                     exportType = (ExportType)Enum.Parse(typeof(ExportType), (string)radio.Tag);
-            DialogResult = true;
+            Close();
         }
     }
 }

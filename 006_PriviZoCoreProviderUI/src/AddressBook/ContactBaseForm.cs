@@ -128,12 +128,14 @@ namespace PriviZo.Core.Provider.UI.AddressBook
         {
             string keyword = TxtSearch.Text.Trim();
             Predicate<object> filter = item => ContactHelper.Match((Contact)item, keyword);
-            CollectionViewSource.GetDefaultView(mContacts).Filter = filter;
+            ICollectionView view = CollectionViewSource.GetDefaultView(mContacts);
+            view.Filter = filter;
             foreach (ContactGroup group in mGroups)
                 CollectionViewSource.GetDefaultView(group.Contacts).Filter = filter;
-            btn_AllContactFilter.Content = lstAllContact.Items.Count;
+            int shown = view.Cast<object>().Count();
+            btn_AllContactFilter.Content = shown;
             btn_MyGroupFilter.Content = mGroups.Count;
-            lblContactCount.Text = string.Format(LanguageResources.ContactBaseForm_ContactCount, lstAllContact.Items.Count, mContacts.Count);
+            lblContactCount.Text = string.Format(LanguageResources.ContactBaseForm_ContactCount, shown, mContacts.Count);
         }
 
         private void SendSms(Contact contact)
