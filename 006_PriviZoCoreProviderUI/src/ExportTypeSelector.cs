@@ -64,7 +64,7 @@ namespace PriviZo.Core.Provider.UI
         /// </summary>
         private void InitializeComponent()
         {
-            Grid root = (Grid)Application.LoadComponent(new Uri("/PriviZo.Core.Provider.UI;component/ExportTypeSelector.xaml", UriKind.Relative));
+            Grid root = (Grid)System.Windows.Application.LoadComponent(new Uri("/PriviZo.Core.Provider.UI;component/ExportTypeSelector.xaml", UriKind.Relative));
             foreach (FieldInfo field in typeof(ExportTypeSelector).GetFields(BindingFlags.Instance | BindingFlags.NonPublic))
             {
                 object element = root.FindName(field.Name);

@@ -1,9 +1,9 @@
-// Stand-in for the maker's WPFUILib control library (not served by any registry): only the members the suite calls.
+// Stand-in for WPFUILib.SimpleButton of the maker's WPF control library (not served by any registry):
+// a plain button (Click, MouseEnter, MouseLeave, MouseDown as a Button has them).
 using System.Windows.Controls;
 
 namespace WPFUILib
 {
-    /// <summary>A plain button.</summary>
     public class SimpleButton : Button
     {
     }

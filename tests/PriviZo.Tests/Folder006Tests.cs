@@ -78,10 +78,149 @@ public class Folder006Tests
     // issue 8: messages and calls
 
     // issue 9: organizer
+    static PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode Node(PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode parent, int type)
+    {
+        var node = new PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode { NodeType = type, Parent = parent };
+        if (parent != null) parent.Nodes.Add(node);
+        return node;
+    }
+
+    [Fact]
+    public void BookmarkTreeChecksDownAndUpAndCountsCheckedBookmarksOnTheRoot()
+    {
+        var root = Node(null, 0);
+        var folder = Node(root, 0);
+        var b1 = Node(folder, 1);
+        var b2 = Node(folder, 1);
+        var b3 = Node(root, 1);
+        folder.IsChecked = true;
+        Assert.True(b1.IsChecked && b2.IsChecked);
+        Assert.False(root.IsChecked);
+        b3.IsChecked = true;
+        Assert.True(root.IsChecked);
+        Assert.Equal(3, root.SelectedCount);
+        b1.IsChecked = false;
+        Assert.False(folder.IsChecked || root.IsChecked);
+        Assert.True(b2.IsChecked && b3.IsChecked);
+        Assert.Equal(2, root.SelectedCount);
+        Assert.Same(root, b1.Root);
+        root.IsChecked = false;
+        Assert.Equal(0, root.SelectedCount);
+    }
+
+    [Fact]
+    public void MenuItemCommandRunsItsActionWithTheParameterWhereThePredicateAllows()
+    {
+        object got = null;
+        System.Windows.Input.ICommand command = new PriviZo.Core.Provider.UI.MenuItemCommand(p => got = p, p => "Edit".Equals(p));
+        Assert.True(command.CanExecute("Edit"));
+        Assert.False(command.CanExecute("Delete"));
+        command.Execute("Edit");
+        Assert.Equal("Edit", got);
+        Assert.True(((System.Windows.Input.ICommand)new PriviZo.Core.Provider.UI.MenuItemCommand(p => { })).CanExecute(null));
+    }
 
     // issue 10: applications
+    [Fact]
+    public void ContextCommon_StorePathsEndWithASeparator()
+    {
+        // AppStore and ApplicationControl append file names and "online" to them.
+        string separator = System.IO.Path.DirectorySeparatorChar.ToString();
+        Assert.EndsWith(separator, PriviZo.Core.Provider.Context.Common.AppStoreDownLoadFilePath);
+        Assert.EndsWith(separator, PriviZo.Core.Provider.Context.Common.AppStoreFilePath);
+    }
+
+    [Fact]
+    public void ContextCommon_FileRenameNamesThePictureAfterItsAppAndReplacesTheOldOne()
+    {
+        string dir = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.IO.Path.GetRandomFileName());
+        System.IO.Directory.CreateDirectory(dir);
+        System.IO.File.WriteAllText(System.IO.Path.Combine(dir, "game1.png"), "new");
+        System.IO.File.WriteAllText(System.IO.Path.Combine(dir, "game.png"), "old");
+        PriviZo.Core.Provider.Context.Common.FileRename(System.IO.Path.Combine(dir, "game1.png"), System.IO.Path.Combine(dir, "game"));
+        Assert.Equal(new[] { System.IO.Path.Combine(dir, "game.png") }, System.IO.Directory.GetFiles(dir));
+        Assert.Equal("new", System.IO.File.ReadAllText(System.IO.Path.Combine(dir, "game.png")));
+        System.IO.Directory.Delete(dir, true);
+    }
+
+    [Fact]
+    public void ContextCommon_DeleteFileRemovesTheOldCopyAndIgnoresAMissingOne()
+    {
+        string file = System.IO.Path.GetTempFileName();
+        PriviZo.Core.Provider.Context.Common.DeleteFile(file);
+        Assert.False(System.IO.File.Exists(file));
+        PriviZo.Core.Provider.Context.Common.DeleteFile(file);
+    }
 
     // issue 11: media and pictures
 
     // issue 12: the rest
+    class FakeDeviceFiles : PriviZo.Core.Device.File.IDeviceFileProvider
+    {
+        public System.Collections.Generic.List<string> Listed = new System.Collections.Generic.List<string>();
+        public System.Collections.Generic.IList<PriviZo.Core.Device.File.DeviceFileInfo> GetFiles(string path)
+        {
+            Listed.Add(path);
+            return new[] {
+                new PriviZo.Core.Device.File.DeviceFileInfo { Name = "DCIM", Path = path + "/DCIM", IsFolder = true },
+                new PriviZo.Core.Device.File.DeviceFileInfo { Name = "a.txt", Path = path + "/a.txt" },
+                new PriviZo.Core.Device.File.DeviceFileInfo { Name = "Music", Path = path + "/Music", IsFolder = true } };
+        }
+    }
+
+    [Fact]
+    public void FolderTree_LoadsSubfoldersOnFirstExpand()
+    {
+        var files = new FakeDeviceFiles();
+        var root = new PriviZo.Core.Provider.UI.Common.FolderBrowserDialog.ViewModel.FolderItemViewModel(null, "/sdcard", "sdcard", files);
+        Assert.True(root.HasDummyChild);
+        Assert.Empty(files.Listed);
+
+        var changed = new System.Collections.Generic.List<string>();
+        root.PropertyChanged += (s, e) => changed.Add(e.PropertyName);
+        root.IsExpanded = true;
+        root.IsExpanded = false;
+        root.IsExpanded = true;
+        Assert.Equal(new[] { "/sdcard" }, files.Listed);
+        Assert.Equal(new[] { "IsExpanded", "IsExpanded", "IsExpanded" }, changed);
+        var names = new System.Collections.Generic.List<string>();
+        foreach (PriviZo.Core.Provider.UI.Common.FolderBrowserDialog.ViewModel.FolderItemViewModel child in root.Children)
+        {
+            names.Add(child.FolderPath);
+            Assert.Same(root, child.Parent);
+        }
+        Assert.Equal(new[] { "/sdcard/DCIM", "/sdcard/Music" }, names);
+
+        // Expanding a folder deep in the tree opens its parents too.
+        root.IsExpanded = false;
+        root.Children[1].IsExpanded = true;
+        Assert.True(root.IsExpanded);
+        Assert.Equal("/sdcard/Music", files.Listed[1]);
+    }
+
+    [Fact]
+    public void ViewHistory_GoesBackAndForwardAndDropsTheForwardBranch()
+    {
+        var history = new PriviZo.Core.Provider.UI.FileManager.ViewHistory();
+        int moves = 0;
+        history.CurrentIndexChanged += (s, e) => moves++;
+        Assert.True(history.BOF && history.EOF);
+        Assert.Null(history.Back());
+
+        history.Add("/a");
+        history.Add("/b");
+        history.Add("/c");
+        Assert.Equal("/b", history.Back());
+        Assert.Equal("/a", history.Back());
+        Assert.True(history.BOF);
+        Assert.Equal("/a", history.Back());
+        Assert.Equal("/b", history.Forward());
+
+        history.Add("/d");
+        Assert.True(history.EOF);
+        Assert.Equal("/d", history.Forward());
+        Assert.Equal("/b", history.Back());
+        Assert.Equal("/a", history.Back());
+        Assert.Equal(9, moves);
+    }
 }

@@ -53,7 +53,7 @@ namespace PriviZo.Core.Provider.UI.AddressBook
         /// </summary>
         private void InitializeComponent()
         {
-            Grid root = (Grid)Application.LoadComponent(new Uri("/PriviZo.Core.Provider.UI;component/AddressBook/ContactBaseForm.xaml", UriKind.Relative));
+            Grid root = (Grid)System.Windows.Application.LoadComponent(new Uri("/PriviZo.Core.Provider.UI;component/AddressBook/ContactBaseForm.xaml", UriKind.Relative));
             foreach (FieldInfo field in typeof(ContactBaseForm).GetFields(BindingFlags.Instance | BindingFlags.NonPublic))
             {
                 object element = root.FindName(field.Name);
