@@ -3,13 +3,9 @@ using System.Windows.Controls;
 using WPFUILib;
 using DialogResult = System.Windows.Forms.DialogResult;
 using OpenFileDialog = System.Windows.Forms.OpenFileDialog;
-using PriviZo.Core.Provider.Service;
 using PriviZo.Core.Provider.UI.Properties;
 using System.Windows.Media.Animation;
-using PriviZo.Core.Provider.Datastore.Kind.Entity;
-using PriviZo.Core.Provider.Control.Impl.Addressbook;
-using PriviZo.Core.Provider.Control.Abstract.Function.Addressbook;
-using PriviZo.Core.Provider.Service.Abstract.Addressbook;
+using System.Windows.Media.Imaging;
 using PriviZo.Core.Framework.Service;
 
 namespace PriviZo.Core.Provider.UI
@@ -96,6 +92,68 @@ namespace PriviZo.Core.Provider.UI
         {
             this.Cursor = System.Windows.Input.Cursors.Hand;
         }
+        /// <summary>
+        /// The texts in the language of the LanguageService where one is handed in.
+        /// </summary>
+        public LanguageService LanguageService
+        {
+            set { _languageService = value; }
+        }
+
+        /// <summary>
+        /// Shows the track's titles and its album picture.
+        /// </summary>
+        private void InitControls()
+        {
+            if (_languageService != null)
+                global::Language.Resources.Culture = _languageService.Culture;
+            Title = global::Language.Resources.AlbumProperty_Title;
+            txtTrackTitle.Text = _trackTitle;
+            txtAlbumTitle.Text = _albumTitle;
+            txtArtist.Text = _artist;
+            ShowAlbumImage();
+        }
+
+        private void ShowAlbumImage()
+        {
+            bool hasImage = System.IO.File.Exists(_albumLocalPath);
+            imgAlbum.Source = hasImage ? new BitmapImage(new System.Uri(System.IO.Path.GetFullPath(_albumLocalPath))) : null;
+            btnAdd.Visibility = hasImage ? Visibility.Collapsed : Visibility.Visible;
+            btnDelete.IsEnabled = hasImage;
+        }
+
+        /// <summary>
+        /// Another picture for the album: AlbumLocalPath names the file chosen.
+        /// </summary>
+        private void btnEdit_Click(object sender, RoutedEventArgs e)
+        {
+            OpenFileDialog dialog = new OpenFileDialog { Filter = "Image|*.jpg;*.jpeg;*.png;*.bmp" };
+            if (dialog.ShowDialog() != System.Windows.Forms.DialogResult.OK) return;
+            _albumLocalPath = dialog.FileName;
+            ShowAlbumImage();
+        }
+
+        private void btnDelete_Click(object sender, RoutedEventArgs e)
+        {
+            _albumLocalPath = string.Empty;
+            ShowAlbumImage();
+        }
+
+        private void btnOK_Click(object sender, RoutedEventArgs e)
+        {
+            this.DialogResult = true;
+        }
+
+        private void btnCancel_Click(object sender, RoutedEventArgs e)
+        {
+            this.DialogResult = false;
+        }
+
+        private void btnEdit_MouseEnter(object sender, System.Windows.Input.MouseEventArgs e)
+        {
+            this.Cursor = System.Windows.Input.Cursors.Hand;
+        }
+
         private void btnEdit_MouseLeave(object sender, System.Windows.Input.MouseEventArgs e)
         {
             this.Cursor = System.Windows.Input.Cursors.Arrow;

@@ -16,11 +16,13 @@ namespace PriviZo.Core.Provider.UI
 
     public Image ResultImage
     {
+      get { return this._ResultImage; }
       set { this._ResultImage = value; }
     }
 
     public bool IsCutCancel
     {
+      get { return this._IsCutCancel; }
       set { this._IsCutCancel = value; }
     }
   }

@@ -17,19 +17,31 @@ namespace PriviZo.Core.Provider.UI
 
         public string Text
         {
+            get { return _text; }
             set { _text = value; }
         }
 
         public int Width
         {
+            get { return _width; }
             set { _width = value; }
         }
 
         public int Height
         {
+            get { return _height; }
             set { _height = value; }
         }
 
-        public bool IsChecked { get; set; }
+        public bool IsChecked
+        {
+            get { return _isChecked; }
+            set
+            {
+                _isChecked = value;
+                if (PropertyChanged != null)
+                    PropertyChanged(this, new PropertyChangedEventArgs("IsChecked"));
+            }
+        }
     }
 }

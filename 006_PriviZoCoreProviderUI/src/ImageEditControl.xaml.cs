@@ -5,7 +5,10 @@ using System.Windows.Controls;
 using System.Windows.Controls.Primitives;
 using System.Windows.Forms;
 using System.Windows.Media;
-using PriviZo.JigCore;
+using System.Drawing.Imaging;
+using System.IO;
+using System.Windows.Media.Imaging;
+using WPFUILib;
 using Image = System.Drawing.Image;
 using Point = System.Drawing.Point;
 
@@ -375,6 +378,197 @@ namespace PriviZo.Core.Provider.UI
 
         #endregion
 
+        /// <summary>
+        /// In its owner form the image loads once the form shows; alone, at once.
+        /// </summary>
+        private void ImageEditControl_Loaded(object sender, RoutedEventArgs e)
+        {
+            this.Loaded -= new RoutedEventHandler(ImageEditControl_Loaded);
+            WPFBaseForm form = WPFBaseForm.FindOwnerForm(this);
+            if (form != null)
+                form.Shown += new EventHandler(ImageEditControl_Shown);
+            else
+                Initialize();
+        }
+
+        /// <summary>
+        /// Loads TargetImage, else the file at ImagePath, and shows it fitted to the canvas.
+        /// </summary>
+        private void Initialize()
+        {
+            if (_targetImage != null)
+                imgPhoto = new Bitmap(_targetImage);
+            else if (File.Exists(_imagePath))
+                using (MemoryStream stream = new MemoryStream(File.ReadAllBytes(_imagePath)))
+                    imgPhoto = new Bitmap(stream);
+            _hasImage = imgPhoto != null;
+            if (!_hasImage) return;
+            OpenPicPanelVisible = Visibility.Collapsed;
+            ScaleVisible = Visibility.Visible;
+            ButtonEnabled = true;
+            OkButtonEnabled = true;
+            Undo(true);
+        }
+
+        /// <summary>
+        /// The crop sizes offered: free (Auto) and the usual phone picture sizes.
+        /// </summary>
+        private void InitCutSizeData()
+        {
+            lstCutSize.DisplayMemberPath = "Text";
+            lstCutSize.ItemsSource = new CutSizeItem[]
+            {
+                new CutSizeItem { Text = _AUTOMODE },
+                new CutSizeItem { Text = "96*96", Width = 96, Height = 96 },
+                new CutSizeItem { Text = "240*320", Width = 240, Height = 320 },
+                new CutSizeItem { Text = "320*480", Width = 320, Height = 480 },
+                new CutSizeItem { Text = "480*800", Width = 480, Height = 800 }
+            };
+        }
+
+        private void InitImageEditParameter()
+        {
+            slider_Zoom.Minimum = 0.1;
+            slider_Zoom.Maximum = 4;
+            btn_OpenPicFisrt.Click += delegate
+            {
+                OpenFileDialog dialog = new OpenFileDialog { Filter = "Image|*.jpg;*.jpeg;*.png;*.bmp;*.gif" };
+                if (dialog.ShowDialog() != DialogResult.OK) return;
+                _imagePath = dialog.FileName;
+                _targetImage = null;
+                Initialize();
+            };
+            btn_RealSize.Click += delegate { RealSize(); };
+            btn_FixedSize.Click += delegate { FixedSize(); };
+            btn_SliderDown.Click += delegate { ImageZoomValue = Math.Max(slider_Zoom.Minimum, ImageZoomValue - 0.1); };
+            btn_SliderUp.Click += delegate { ImageZoomValue = Math.Min(slider_Zoom.Maximum, ImageZoomValue + 0.1); };
+            lstCutSize.SelectionChanged += delegate { SelectCutSize(lstCutSize.SelectedItem as CutSizeItem); };
+            btn_OK.Click += delegate { EditFinish(); };
+            btn_Cancel.Click += delegate
+            {
+                if (EditComplete != null)
+                    EditComplete(this, new EditCompleteEventArgs { IsCompleted = false });
+            };
+            Image_Canvas.MouseLeftButtonDown += delegate(object sender, System.Windows.Input.MouseButtonEventArgs e)
+            {
+                if (!_hasImage) return;
+                _mouseStartPoint = e.GetPosition(Image_Canvas);
+                Rect mask = new Rect(CutMaskLeft, CutMaskTop, CutMaskWidth, CutMaskHeight);
+                if (CutMaskVisible == Visibility.Visible && mask.Contains(_mouseStartPoint))
+                {
+                    _isMousedown = true;
+                    _elementStartPoint = mask.TopLeft;
+                }
+                else if (_cutMode == _AUTOMODE)
+                    _isSelectStart = true;
+                Image_Canvas.CaptureMouse();
+            };
+            Image_Canvas.MouseMove += delegate(object sender, System.Windows.Input.MouseEventArgs e)
+            {
+                System.Windows.Point p = e.GetPosition(Image_Canvas);
+                if (_isSelectStart)
+                {
+                    CutMaskLeft = Math.Min(p.X, _mouseStartPoint.X);
+                    CutMaskTop = Math.Min(p.Y, _mouseStartPoint.Y);
+                    CutMaskWidth = Math.Abs(p.X - _mouseStartPoint.X);
+                    CutMaskHeight = Math.Abs(p.Y - _mouseStartPoint.Y);
+                    CutMaskVisible = Visibility.Visible;
+                }
+                else if (_isMousedown)
+                {
+                    CutMaskLeft = _elementStartPoint.X + p.X - _mouseStartPoint.X;
+                    CutMaskTop = _elementStartPoint.Y + p.Y - _mouseStartPoint.Y;
+                }
+            };
+            Image_Canvas.MouseLeftButtonUp += delegate
+            {
+                _isMousedown = _isSelectStart = false;
+                Image_Canvas.ReleaseMouseCapture();
+            };
+        }
+
+        /// <summary>
+        /// A fixed size puts a mask of its shape (fitted into the shown image) at the top left,
+        /// which the mouse then moves; Auto lets the mouse draw the mask.
+        /// </summary>
+        private void SelectCutSize(CutSizeItem item)
+        {
+            if (item == null || !_hasImage) return;
+            foreach (CutSizeItem size in lstCutSize.Items)
+                size.IsChecked = size == item;
+            _cutMode = item.Text;
+            _isStartCut = true;
+            mode_Label.Content = item.Text;
+            if (item.Text == _AUTOMODE)
+            {
+                CutMaskVisible = Visibility.Hidden;
+                return;
+            }
+            double fit = Math.Min(1, Math.Min(image_Real.Width / item.Width, image_Real.Height / item.Height));
+            CutMaskLeft = 0;
+            CutMaskTop = 0;
+            CutMaskWidth = item.Width * fit;
+            CutMaskHeight = item.Height * fit;
+            CutMaskVisible = Visibility.Visible;
+        }
+
+        /// <summary>
+        /// Back to the loaded image, unzoomed (real size) or fitted to the canvas (fixed size),
+        /// with no crop region.
+        /// </summary>
+        private void Undo(bool fixedSize)
+        {
+            if (!_hasImage) return;
+            imgPhoto_tmp = imgPhoto;
+            double zoom = 1;
+            if (fixedSize && Image_Canvas.ActualWidth > 0 && Image_Canvas.ActualHeight > 0)
+                zoom = Math.Min(1, Math.Min(Image_Canvas.ActualWidth / imgPhoto.Width, Image_Canvas.ActualHeight / imgPhoto.Height));
+            _sizeDep = zoom;
+            ImageWidth = imgPhoto.Width;
+            ImageHeight = imgPhoto.Height;
+            ImageZoomValue = zoom;
+            image_Real.Width = (int)(imgPhoto.Width * zoom);
+            image_Real.Height = (int)(imgPhoto.Height * zoom);
+            image_Real.Source = ReSizeImage(imgPhoto_tmp, (int)image_Real.Width, (int)image_Real.Height);
+            CancelCut();
+        }
+
+        /// <summary>
+        /// The image drawn at the given size, as a WPF image; null without an image.
+        /// </summary>
+        public ImageSource ReSizeImage(Image image, int width, int height)
+        {
+            if (image == null || width <= 0 || height <= 0) return null;
+            using (Bitmap bitmap = new Bitmap(image, width, height))
+            using (MemoryStream stream = new MemoryStream())
+            {
+                bitmap.Save(stream, ImageFormat.Png);
+                stream.Position = 0;
+                return BitmapFrame.Create(stream, BitmapCreateOptions.None, BitmapCacheOption.OnLoad);
+            }
+        }
+
+        /// <summary>
+        /// Cuts the masked region (the whole image without a mask) out of the loaded image, at the
+        /// chosen size where one is chosen, into ResultImage, and raises EditComplete.
+        /// </summary>
+        private void EditFinish()
+        {
+            if (!_hasImage) return;
+            double scale = imgPhoto.Width / image_Real.Width;
+            Rectangle region = new Rectangle(0, 0, imgPhoto.Width, imgPhoto.Height);
+            if (CutMaskVisible == Visibility.Visible)
+                region.Intersect(new Rectangle((int)(CutMaskLeft * scale), (int)(CutMaskTop * scale), (int)(CutMaskWidth * scale), (int)(CutMaskHeight * scale)));
+            if (region.Width <= 0 || region.Height <= 0) return;
+            Image result = new Bitmap(imgPhoto).Clone(region, System.Drawing.Imaging.PixelFormat.Format32bppArgb);
+            CutSizeItem size = lstCutSize.SelectedItem as CutSizeItem;
+            if (size != null && size.Width > 0)
+                result = new Bitmap(result, size.Width, size.Height);
+            ResultImage = result;
+            if (EditComplete != null)
+                EditComplete(this, new EditCompleteEventArgs { IsCompleted = true });
+        }
+
         private void RealSize()
         {
             // RealSize undoes with false, while FixedSize undoes with true.
@@ -407,6 +601,7 @@ namespace PriviZo.Core.Provider.UI
         /// </summary>
         public bool IsCompleted
         {
+            get { return _IsCompleted; }
             set { _IsCompleted = value; }
         }
     }

@@ -1,8 +1,12 @@
 using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
 using System.Windows;
 using System.Windows.Controls;
 using WPFUILib;
-using Framework.Foundation;
+using PriviZo.Core.Framework;
+using PriviZo.Core.Framework.Service;
 
 namespace PriviZo.Core.Provider.UI
 {
@@ -138,6 +142,196 @@ namespace PriviZo.Core.Provider.UI
         void ReloadData()
         {
             LoadData();
+        }
+
+        private IApplication mApplication;
+        private LanguageService mLanguageService;
+        private IPhotoProvider mPhotoProvider;
+
+        /// <summary>
+        /// application hands in the phone's photos and the language; then the albums load.
+        /// </summary>
+        public void Initialize(IApplication application)
+        {
+            mApplication = application;
+            mPhotoProvider = mApplication.GetProvider<IPhotoProvider>();
+            mLanguageService = mApplication.GetService<LanguageService>();
+            mLanguageService.LanguageChanged += delegate { SetInterface(); };
+            SetInterface();
+            mOwnerForm = WPFBaseForm.FindOwnerForm(this);
+            LoadData();
+        }
+
+        private string SelectedAlbum
+        {
+            get { return groupTree.SelectedItem == null ? null : (string)groupTree.SelectedItem.Content; }
+        }
+
+        private List<string> SelectedPhotos
+        {
+            get { return imageListView.ListView.SelectedItems.Cast<Image>().Select(i => (string)i.Tag).ToList(); }
+        }
+
+        /// <summary>
+        /// The albums (the selected one stays selected while it exists), then its photos.
+        /// </summary>
+        void LoadData()
+        {
+            if (mPhotoProvider == null || suspendRefresh) return;
+            string selected = SelectedAlbum;
+            groupTree.Groups.Clear();
+            WPFGroup group = new WPFGroup { Header = global::Language.Resources.Photo_Albums };
+            groupTree.Groups.Add(group);
+            foreach (string album in mPhotoProvider.GetAlbums())
+                group.Items.Add(new WPFGroupItem { Content = album });
+            WPFGroupItem item = group.Items.FirstOrDefault(i => (string)i.Content == selected);
+            if (item != null)
+                item.IsSelected = true;
+            else
+                groupTree.Selected = true;
+        }
+
+        /// <summary>
+        /// The selected album's photos as thumbnails, loaded by the ImageLoader.
+        /// </summary>
+        private void LoadPhotos()
+        {
+            imageListView.ListView.Items.Clear();
+            if (SelectedAlbum == null) return;
+            foreach (string photo in mPhotoProvider.GetPhotos(SelectedAlbum))
+                imageListView.ListView.Items.Add(new Image { Tag = photo, Width = 96, Height = 96, Margin = new Thickness(4), ToolTip = Path.GetFileName(photo) });
+            mImageLoader.Load();
+        }
+
+        private void ImageLoader_LoadingItem(object sender, LoadItemEventArgs e)
+        {
+            e.ImagePath = (string)((Image)e.Item).Tag;
+        }
+
+        private void ImageLoader_LoadItemComplete(object sender, ImageItemEventArgs e)
+        {
+            ((Image)e.Item).Source = e.Image;
+        }
+
+        /// <summary>
+        /// Shows the photos whose names hold the search text.
+        /// </summary>
+        private void Filter()
+        {
+            string text = SearchTextBox.Text;
+            imageListView.ListView.Items.Filter = string.IsNullOrEmpty(text) ? null : new Predicate<object>(o =>
+                Path.GetFileName((string)((Image)o).Tag).IndexOf(text, StringComparison.OrdinalIgnoreCase) >= 0);
+        }
+
+        private void AddPhotoList()
+        {
+            if (SelectedAlbum == null) return;
+            Microsoft.Win32.OpenFileDialog dialog = new Microsoft.Win32.OpenFileDialog { Multiselect = true, Filter = "Image|*.jpg;*.jpeg;*.png;*.bmp;*.gif" };
+            if (dialog.ShowDialog() != true) return;
+            foreach (string file in dialog.FileNames)
+                mPhotoProvider.AddPhoto(SelectedAlbum, file);
+            LoadPhotos();
+        }
+
+        private void DeletePhotoList()
+        {
+            List<string> photos = SelectedPhotos;
+            if (photos.Count == 0 || MessageBox.Show(global::Language.Resources.Photo_DeleteConfirm, string.Empty, MessageBoxButton.YesNo) != MessageBoxResult.Yes) return;
+            foreach (string photo in photos)
+                mPhotoProvider.DeletePhoto(photo);
+            LoadPhotos();
+        }
+
+        /// <summary>
+        /// The album's photos in a PhotoScanner window, from the selected one on; a photo deleted
+        /// there is deleted from the phone.
+        /// </summary>
+        private void ViewPhotoList()
+        {
+            List<string> photos = imageListView.ListView.Items.Cast<Image>().Select(i => (string)i.Tag).ToList();
+            if (photos.Count == 0) return;
+            Photo.PhotoScanner scanner = new Photo.PhotoScanner();
+            Window window = new Window { Content = scanner, Width = 800, Height = 600, Owner = OwnerForm, WindowStartupLocation = WindowStartupLocation.CenterOwner };
+            bool deleted = false;
+            scanner.Deleted += delegate { mPhotoProvider.DeletePhoto(scanner.CurrentPhoto); deleted = true; };
+            scanner.Closed += delegate { window.Close(); };
+            window.Closed += delegate { scanner.Dispose(); if (deleted) LoadPhotos(); };
+            scanner.LoadPhotos(photos, Math.Max(0, imageListView.ListView.SelectedIndex));
+            window.ShowDialog();
+        }
+
+        /// <summary>
+        /// Edits the photo in an ImageEditControl; done gets the result of a finished edit.
+        /// </summary>
+        private void EditImage(string photo, Action<System.Drawing.Image> done)
+        {
+            ImageEditControl editor = new ImageEditControl { ImagePath = photo };
+            WPFBaseForm form = new WPFBaseForm { Content = editor, Width = 640, Height = 560, Owner = OwnerForm, WindowStartupLocation = WindowStartupLocation.CenterOwner };
+            editor.EditComplete += delegate(object sender, EditCompleteEventArgs e)
+            {
+                form.Close();
+                if (e.IsCompleted) done(editor.ResultImage);
+            };
+            form.ShowDialog();
+        }
+
+        private void EditPhoto()
+        {
+            string photo = SelectedPhotos.FirstOrDefault();
+            if (photo == null) return;
+            EditImage(photo, image =>
+            {
+                image.Save(photo);
+                mPhotoProvider.SavePhoto(photo);
+                LoadPhotos();
+            });
+        }
+
+        /// <summary>
+        /// The edited photo, at WallpaperSize where that is known, becomes the phone's wallpaper.
+        /// </summary>
+        private void SetWallpaper()
+        {
+            string photo = SelectedPhotos.FirstOrDefault();
+            if (photo == null) return;
+            EditImage(photo, image =>
+            {
+                if (!mWallpaperSize.IsEmpty)
+                    image = new System.Drawing.Bitmap(image, mWallpaperSize);
+                string file = Path.Combine(Path.GetTempPath(), "wallpaper" + Path.GetExtension(photo));
+                image.Save(file);
+                mPhotoProvider.SetWallpaper(file);
+            });
+        }
+
+        private void ExportPhotoList()
+        {
+            List<string> photos = SelectedPhotos;
+            if (photos.Count == 0) return;
+            System.Windows.Forms.FolderBrowserDialog dialog = new System.Windows.Forms.FolderBrowserDialog();
+            if (dialog.ShowDialog() != System.Windows.Forms.DialogResult.OK) return;
+            foreach (string photo in photos)
+                File.Copy(photo, Path.Combine(dialog.SelectedPath, Path.GetFileName(photo)), true);
+        }
+
+        /// <summary>
+        /// Before the menu opens, Move lists the other albums.
+        /// </summary>
+        private void ImageListRightMenu_Opened(object sender, RoutedEventArgs e)
+        {
+            mMoveMenuItem.Items.Clear();
+            foreach (WPFGroupItem album in groupTree.Groups.SelectMany(g => g.Items))
+            {
+                if (album == groupTree.SelectedItem) continue;
+                MenuItem item = new MenuItem { Header = album.Content };
+                item.Click += delegate
+                {
+                    foreach (string photo in SelectedPhotos)
+                        mPhotoProvider.MovePhoto(photo, (string)item.Header);
+                    LoadPhotos();
+                };
+                mMoveMenuItem.Items.Add(item);
+            }
         }
     }
 

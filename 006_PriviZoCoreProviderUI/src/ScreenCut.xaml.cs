@@ -8,6 +8,8 @@ using DrawingRectangle = System.Drawing.Rectangle;
 using Screen = System.Windows.Forms.Screen;
 using System.Drawing;
 using System.Drawing.Imaging;
+using System.IO;
+using System.Windows.Media.Imaging;
 namespace PriviZo.Core.Provider.UI
 {
   /// <summary>
@@ -69,32 +71,32 @@ namespace PriviZo.Core.Provider.UI
 
     protected double CutMaskLeft
     {
-      get;
-      set;
+      get { return (double)GetValue(CutMaskLeftProperty); }
+      set { SetValue(CutMaskLeftProperty, value); }
     }
 
     protected double CutMaskTop
     {
-      get;
-      set;
+      get { return (double)GetValue(CutMaskTopProperty); }
+      set { SetValue(CutMaskTopProperty, value); }
     }
 
     protected double CutMaskWidth
     {
-      get;
-      set;
+      get { return (double)GetValue(CutMaskWidthProperty); }
+      set { SetValue(CutMaskWidthProperty, value); }
     }
 
     protected double CutMaskHeight
     {
-      get;
-      set;
+      get { return (double)GetValue(CutMaskHeightProperty); }
+      set { SetValue(CutMaskHeightProperty, value); }
     }
 
     protected Visibility CutMaskVisible
     {
-      get;
-      set;
+      get { return (Visibility)GetValue(CutMaskVisibleProperty); }
+      set { SetValue(CutMaskVisibleProperty, value); }
     }
 
     public ScreenCut()
@@ -107,6 +109,108 @@ namespace PriviZo.Core.Provider.UI
       this.InitResizeManager();
       base.MouseRightButtonDown += new MouseButtonEventHandler(this.WPFScreenCut_MouseRightButtonDown);
       base.KeyDown += new KeyEventHandler(this.WPFScreenCut_KeyDown);
+    }
+
+    /// <summary>
+    /// Covers the primary screen with a picture of it, taken before the window shows.
+    /// </summary>
+    private void InitScreen()
+    {
+      screenRect = Screen.PrimaryScreen.Bounds;
+      Bitmap bitmap = new Bitmap(screenRect.Width, screenRect.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb);
+      using (Graphics g = Graphics.FromImage(bitmap))
+        g.CopyFromScreen(screenRect.Location, System.Drawing.Point.Empty, screenRect.Size);
+      screenImage = bitmap;
+      using (MemoryStream stream = new MemoryStream())
+      {
+        bitmap.Save(stream, ImageFormat.Png);
+        stream.Position = 0;
+        Background = new ImageBrush(BitmapFrame.Create(stream, BitmapCreateOptions.None, BitmapCacheOption.OnLoad));
+      }
+      Left = screenRect.Left;
+      Top = screenRect.Top;
+      Width = screenRect.Width;
+      Height = screenRect.Height;
+      CutMaskVisible = Visibility.Hidden;
+    }
+
+    /// <summary>
+    /// Dragging on the screen draws the region; a double click inside it ends the cut.
+    /// </summary>
+    private void InitDragManager()
+    {
+      MouseLeftButtonDown += delegate(object sender, MouseButtonEventArgs e)
+      {
+        if (_isSelectStart) return;
+        _isMousedown = true;
+        _mouseStartPoint = e.GetPosition(this);
+        CaptureMouse();
+      };
+      MouseMove += delegate(object sender, MouseEventArgs e)
+      {
+        if (!_isMousedown) return;
+        System.Windows.Point p = e.GetPosition(this);
+        CutMaskLeft = Math.Min(p.X, _mouseStartPoint.X);
+        CutMaskTop = Math.Min(p.Y, _mouseStartPoint.Y);
+        CutMaskWidth = Math.Abs(p.X - _mouseStartPoint.X);
+        CutMaskHeight = Math.Abs(p.Y - _mouseStartPoint.Y);
+        CutMaskVisible = Visibility.Visible;
+      };
+      MouseLeftButtonUp += delegate
+      {
+        if (!_isMousedown) return;
+        _isMousedown = false;
+        ReleaseMouseCapture();
+        _isSelectStart = CutMaskWidth > 0 && CutMaskHeight > 0;
+      };
+      cutMask.MouseLeftButtonDown += delegate(object sender, MouseButtonEventArgs e)
+      {
+        if (e.ClickCount == 2)
+          FinishCut();
+      };
+    }
+
+    /// <summary>
+    /// Once drawn, the region's edges and corners resize it and its inside moves it.
+    /// </summary>
+    private void InitResizeManager()
+    {
+      ImageEditor.ResizeManager resizeManager = new ImageEditor.ResizeManager(this);
+      resizeManager.Enabled = true;
+      resizeManager.AddResizeElement(cutMask);
+      resizeManager.Resize += delegate(object sender, ImageEditor.ImageEditResizeEventArgs e)
+      {
+        Rect bounds = e.NewBounds;
+        CutMaskLeft = bounds.Left;
+        CutMaskTop = bounds.Top;
+        CutMaskWidth = bounds.Width;
+        CutMaskHeight = bounds.Height;
+      };
+    }
+
+    /// <summary>
+    /// Hands on the region of the screen picture (in the screen's pixels) and closes.
+    /// </summary>
+    private void FinishCut()
+    {
+      double scaleX = screenRect.Width / ActualWidth, scaleY = screenRect.Height / ActualHeight;
+      DrawingRectangle region = DrawingRectangle.Intersect(new DrawingRectangle(0, 0, screenRect.Width, screenRect.Height),
+        new DrawingRectangle((int)(CutMaskLeft * scaleX), (int)(CutMaskTop * scaleY), (int)(CutMaskWidth * scaleX), (int)(CutMaskHeight * scaleY)));
+      if (region.Width <= 0 || region.Height <= 0) return;
+      Bitmap result = ((Bitmap)screenImage).Clone(region, screenImage.PixelFormat);
+      Close();
+      if (CutCompleted != null)
+        CutCompleted(this, new CutEventArgs { ResultImage = result });
+    }
+
+    /// <summary>
+    /// Ends the cut without an image.
+    /// </summary>
+    private void CancelCut()
+    {
+      Close();
+      if (CutCompleted != null)
+        CutCompleted(this, new CutEventArgs { IsCutCancel = true });
     }
 
     /// <summary>

@@ -54,5 +54,75 @@ namespace PriviZo.Core.Provider.UI.ImageEditor
         {
             set { _enabled = value; }
         }
+
+        public delegate void ImageEditResizeEventHandler(object sender, ImageEditResizeEventArgs e);
+
+        /// <summary>
+        /// Registers an element: pressing the mouse on it starts a drag whose direction is the edge
+        /// or corner under the mouse (within _sizeDep), or All (a move) inside it.
+        /// </summary>
+        public void AddResizeElement(FrameworkElement element)
+        {
+            _resizeElements.Add(element);
+            element.MouseLeftButtonDown += Element_MouseDown;
+            element.MouseMove += delegate(object sender, MouseEventArgs e)
+            {
+                if (!_isMouseDown)
+                    element.Cursor = GetCursor(GetDirection(element, e.GetPosition(element)));
+            };
+        }
+
+        private ResizeDirection GetDirection(FrameworkElement element, Point p)
+        {
+            bool w = p.X <= _sizeDep, e = p.X >= element.ActualWidth - _sizeDep;
+            bool n = p.Y <= _sizeDep, s = p.Y >= element.ActualHeight - _sizeDep;
+            if (s) return w ? ResizeDirection.SW : e ? ResizeDirection.SE : ResizeDirection.S;
+            if (n) return w ? ResizeDirection.NW : e ? ResizeDirection.NE : ResizeDirection.N;
+            return w ? ResizeDirection.W : e ? ResizeDirection.E : ResizeDirection.All;
+        }
+
+        private static Cursor GetCursor(ResizeDirection direction)
+        {
+            switch (direction)
+            {
+                case ResizeDirection.N: case ResizeDirection.S: return Cursors.SizeNS;
+                case ResizeDirection.E: case ResizeDirection.W: return Cursors.SizeWE;
+                case ResizeDirection.NW: case ResizeDirection.SE: return Cursors.SizeNWSE;
+                case ResizeDirection.NE: case ResizeDirection.SW: return Cursors.SizeNESW;
+                default: return Cursors.SizeAll;
+            }
+        }
+
+        private void Element_MouseDown(object sender, MouseButtonEventArgs e)
+        {
+            if (!_enabled) return;
+            _startElement = (FrameworkElement)sender;
+            _direction = GetDirection(_startElement, e.GetPosition(_startElement));
+            _elementStartPoint = _startElement.TranslatePoint(new Point(), _container);
+            _elementStartSize = new Point(_startElement.ActualWidth, _startElement.ActualHeight);
+            _mouseStartPoint = e.GetPosition(_container);
+            _isMouseDown = true;
+            _container.CaptureMouse();
+            e.Handled = true;
+        }
+
+        private void Container_MouseMove(object sender, MouseEventArgs e)
+        {
+            if (!_isMouseDown) return;
+            _isResizing = true;
+            if (Resize != null)
+                Resize(this, new ImageEditResizeEventArgs
+                {
+                    Direction = _direction, ResizeElement = _startElement, ElementStartPoint = _elementStartPoint,
+                    ElementStartSize = _elementStartSize, MouseStartPoint = _mouseStartPoint, MousePoint = e.GetPosition(_container)
+                });
+        }
+
+        private void Container_MouseUp(object sender, MouseButtonEventArgs e)
+        {
+            if (!_isMouseDown) return;
+            _isMouseDown = _isResizing = false;
+            _container.ReleaseMouseCapture();
+        }
     }
 }

@@ -1,6 +1,7 @@
 using System;
 using System.Windows;
 using System.Windows.Controls;
+using System.Windows.Media.Animation;
 
 namespace PriviZo.Core.Provider.UI.Photo
 {
@@ -40,6 +41,24 @@ namespace PriviZo.Core.Provider.UI.Photo
         {
             get { return txtScale.Text; }
             set { txtScale.Text = value; }
+        }
+
+        /// <summary>
+        /// Shows the scale as a percentage (1.5 shows 150%) and fades it out after Delay.
+        /// </summary>
+        public void Show()
+        {
+            Message = string.Format("{0:0}%", mScale * 100);
+            BeginAnimation(OpacityProperty, null);
+            Opacity = 1;
+            timer.Stop();
+            timer.Start();
+        }
+
+        private void timer_Tick(object sender, EventArgs e)
+        {
+            timer.Stop();
+            BeginAnimation(OpacityProperty, new DoubleAnimation(0, new Duration(TimeSpan.FromMilliseconds(300))));
         }
 
         /// <summary>

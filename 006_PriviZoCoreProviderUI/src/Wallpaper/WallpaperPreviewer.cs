@@ -28,8 +28,8 @@ namespace PriviZo.Core.Provider.UI.Wallpaper
             private Point point;
             private bool dragging;
 
-            public Point StartPoint { set { point = value; } }
-            public bool Dragging { set { dragging = value; } }
+            public Point StartPoint { get { return point; } set { point = value; } }
+            public bool Dragging { get { return dragging; } set { dragging = value; } }
         }
         /// <summary>
         /// The drag context is created here so the drag handlers never see it null; mouse enter and
@@ -41,6 +41,85 @@ namespace PriviZo.Core.Provider.UI.Wallpaper
             context = new DragContext();
             this.MouseEnter += new MouseEventHandler(WallpaperPreviewer_MouseEnter);
             this.MouseLeave += new MouseEventHandler(WallpaperPreviewer_MouseLeave);
+            imageLeftArrow.MouseLeftButtonDown += delegate(object sender, MouseButtonEventArgs e) { e.Handled = true; MoveTo(CurrentScreen - 1); };
+            imageRightArrow.MouseLeftButtonDown += delegate(object sender, MouseButtonEventArgs e) { e.Handled = true; MoveTo(CurrentScreen + 1); };
+            this.MouseLeftButtonDown += delegate(object sender, MouseButtonEventArgs e)
+            {
+                context.Dragging = CanDrag;
+                context.StartPoint = e.GetPosition(this);
+            };
+            // A drag of more than 20 pixels turns to the next screen in its direction.
+            this.MouseLeftButtonUp += delegate(object sender, MouseButtonEventArgs e)
+            {
+                if (!context.Dragging) return;
+                context.Dragging = false;
+                double dx = e.GetPosition(this).X - context.StartPoint.X;
+                if (Math.Abs(dx) > 20)
+                    MoveTo(CurrentScreen + (dx < 0 ? 1 : -1));
+            };
+        }
+
+        void WallpaperPreviewer_MouseLeave(object sender, MouseEventArgs e)
+        {
+            context.Dragging = false;
+            imageLeftArrow.Visibility = imageRightArrow.Visibility = Visibility.Hidden;
+        }
+
+        /// <summary>
+        /// An arrow shows where there is a screen on its side to turn to.
+        /// </summary>
+        private void InvailidateArrowButton()
+        {
+            imageLeftArrow.Visibility = CanDrag && CurrentScreen > 0 ? Visibility.Visible : Visibility.Hidden;
+            imageRightArrow.Visibility = CanDrag && CurrentScreen < Screens - 1 ? Visibility.Visible : Visibility.Hidden;
+        }
+
+        /// <summary>
+        /// Animates both images from where they are to their place for the screen.
+        /// </summary>
+        private void MoveTo(int screen)
+        {
+            if (screen < 0 || screen >= Screens || screen == CurrentScreen) return;
+            originalWPX = Canvas.GetLeft(imageWallpaper);
+            originalWPY = Canvas.GetTop(imageWallpaper);
+            originalFIX = Canvas.GetLeft(imageForeImage);
+            originalFIY = Canvas.GetTop(imageForeImage);
+            CurrentScreen = screen;
+            EnsureWallpaperPosition();
+            EnsureForeImagePosition();
+            animation = new DoubleAnimation(0, 1, new Duration(TimeSpan.FromMilliseconds(300))).CreateClock();
+            ApplyAnimationClock(AnimationProgressProperty, animation);
+            InvailidateArrowButton();
+        }
+
+        /// <summary>
+        /// The size of original scaled to the target's height (a wallpaper spans its screens sideways).
+        /// </summary>
+        private static Size ScaleSize(Size original, Size target)
+        {
+            return new Size(original.Width * target.Height / original.Height, target.Height);
+        }
+
+        /// <summary>
+        /// The left of an image of the given width for the current screen: the first screen shows
+        /// its left edge, the last its right edge, one screen alone its middle.
+        /// </summary>
+        private double ScreenLeft(double width)
+        {
+            double overhang = width - this.Width;
+            return Screens > 1 ? -overhang * CurrentScreen / (Screens - 1) : -overhang / 2;
+        }
+
+        private void EnsureWallpaperPosition()
+        {
+            targetWPX = ScreenLeft(imageWallpaper.Width);
+            targetWPY = (this.Height - imageWallpaper.Height) / 2;
+        }
+
+        private void EnsureForeImagePosition()
+        {
+            targetFIX = ScreenLeft(imageForeImage.Width);
+            targetFIY = (this.Height - imageForeImage.Height) / 2;
         }
 
         public static readonly DependencyProperty CanDragProperty = DependencyProperty.Register("CanDrag", typeof(bool), typeof(WallpaperPreviewer), new PropertyMetadata(OnCanDragChanged));
