@@ -12,11 +12,11 @@ namespace PriviZo.Core.Provider.UI
         /// The Tag field starts as a boxed false, not null, until a value is set.
         /// </summary>
         private object _obj = false;
-        public bool isEvaluate { set { _isevaluate = value; } }
+        public bool isEvaluate { get { return _isevaluate; } set { _isevaluate = value; } }
         /// <summary>
         /// 保存数据类型
         /// </summary>
-        public object Tag { set { _obj = value; } }
+        public object Tag { get { return _obj; } set { _obj = value; } }
         /// <summary>
         /// 图例
         /// </summary>
