@@ -96,5 +96,39 @@ namespace PriviZo.Core.Provider.UI
         {
             CloseWaitingForm();
         }
+
+        /// <summary>
+        /// A group whose Tag is a web address shows that page; any other shows the media list.
+        /// </summary>
+        private void leftGroupList_SelectionChanged(object sender, WPFGroupSelectedChangedEventArgs e)
+        {
+            string url = e.Item.Tag as string;
+            bool isWeb = !string.IsNullOrEmpty(url);
+            mediaWeb.Visibility = isWeb ? System.Windows.Visibility.Visible : System.Windows.Visibility.Collapsed;
+            albumView.Visibility = isWeb ? System.Windows.Visibility.Collapsed : System.Windows.Visibility.Visible;
+            if (isWeb && url != currentUrl)
+            {
+                currentUrl = url;
+                mediaWeb.MediaUrl = url;
+            }
+        }
+
+        private void CloseWaitingForm()
+        {
+            WPFBaseForm form = WPFBaseForm.FindOwnerForm(this);
+            if (form != null)
+                form.CloseWaitingForm();
+        }
+
+        /// <summary>
+        /// The page's download has ended: the wait ends, and a downloaded file (path not null) goes
+        /// to the host through UploadAudioEvent.
+        /// </summary>
+        internal void OnMediaDownloaded(string path)
+        {
+            OnWaitingFinished();
+            if (path != null && UploadAudioEvent != null)
+                UploadAudioEvent(this, new UploadAudioEventArgs(path, false));
+        }
     }
 }

@@ -1,7 +1,10 @@
 using System;
 using System.ComponentModel;
+using System.IO;
+using System.Net;
 using System.Windows.Controls;
 using System.Windows.Markup;
+using WPFUILib;
 
 namespace PriviZo.Core.Provider.UI
 {
@@ -32,7 +35,7 @@ namespace PriviZo.Core.Provider.UI
             wbWebSite.ProgressChanged += new System.Windows.Forms.WebBrowserProgressChangedEventHandler(wbWebSite_ProgressChanged);
             wbWebSite.DocumentCompleted -= new System.Windows.Forms.WebBrowserDocumentCompletedEventHandler(wbWebSite_DocumentCompleted);
             wbWebSite.DocumentCompleted += new System.Windows.Forms.WebBrowserDocumentCompletedEventHandler(wbWebSite_DocumentCompleted);
-            // Only DoWork is wired up, so nothing reports completion back to the UI thread.
+            // DoWork reports back to the UI thread itself.
             worker.DoWork += new DoWorkEventHandler(worker_DoWork);
         }
 
@@ -48,6 +51,21 @@ namespace PriviZo.Core.Provider.UI
             set { mediaSavePath = value; }
         }
 
+        /// <summary>
+        /// The media site's page shown.
+        /// </summary>
+        public string MediaUrl
+        {
+            get { return _mediaUrl; }
+            set
+            {
+                _mediaUrl = value;
+                wbWebSite.Navigate(value);
+            }
+        }
+
+        private static readonly string[] MediaExtensions = { ".mp3", ".wma", ".wav", ".aac", ".m4a", ".amr", ".mid", ".ogg" };
+
         #region EventHandler
 
         /// <summary>
@@ -55,6 +73,46 @@ namespace PriviZo.Core.Provider.UI
         /// </summary>
         private void wbWebSite_ProgressChanged(object sender, System.Windows.Forms.WebBrowserProgressChangedEventArgs e)
         {
+        }
+
+        /// <summary>
+        /// A link to a media file is downloaded into MediaSavePath instead of being opened.
+        /// </summary>
+        private void wbWebSite_Navigating(object sender, System.Windows.Forms.WebBrowserNavigatingEventArgs e)
+        {
+            if (Array.IndexOf(MediaExtensions, Path.GetExtension(e.Url.AbsolutePath).ToLowerInvariant()) < 0 || worker.IsBusy) return;
+            e.Cancel = true;
+            if (mediaControl == null)
+                mediaControl = WPFUILibHelper.FindParentObject<MediaControl>(this);
+            WPFBaseForm form = WPFBaseForm.FindOwnerForm(this);
+            if (form != null)
+                form.ShowWaitingForm(global::Language.Resources.Media_Downloading);
+            worker.RunWorkerAsync(e.Url);
+        }
+
+        private void wbWebSite_DocumentCompleted(object sender, System.Windows.Forms.WebBrowserDocumentCompletedEventArgs e)
+        {
+            wbWebSite.Document.Window.Error -= new System.Windows.Forms.HtmlElementErrorEventHandler(Window_Error);
+            wbWebSite.Document.Window.Error += new System.Windows.Forms.HtmlElementErrorEventHandler(Window_Error);
+        }
+
+        /// <summary>
+        /// Downloads the file, then tells the MediaControl on the UI thread (null: it failed).
+        /// </summary>
+        private void worker_DoWork(object sender, DoWorkEventArgs e)
+        {
+            Uri url = (Uri)e.Argument;
+            string path = Path.Combine(mediaSavePath, Path.GetFileName(Uri.UnescapeDataString(url.AbsolutePath)));
+            try
+            {
+                using (WebClient client = new WebClient())
+                    client.DownloadFile(url, path);
+            }
+            catch (WebException)
+            {
+                path = null;
+            }
+            Dispatcher.BeginInvoke(new Action(delegate { mediaControl.OnMediaDownloaded(path); }));
         }
 
         private void Window_Error(object sender, System.Windows.Forms.HtmlElementErrorEventArgs e)

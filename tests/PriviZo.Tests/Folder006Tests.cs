@@ -85,6 +85,44 @@ public class Folder006Tests
     }
 
     // issue 11: media and pictures
+    // A 2 s wave file: 1 s of silence, then 1 s at half loudness.
+    static string RingFile()
+    {
+        string file = System.IO.Path.GetTempFileName() + ".wav";
+        using (var writer = new NAudio.Wave.WaveFileWriter(file, new NAudio.Wave.WaveFormat(8000, 16, 1)))
+            for (int i = 0; i < 16000; i++)
+                writer.WriteSample(i < 8000 ? 0f : (i % 2 == 0 ? 0.5f : -0.5f));
+        return file;
+    }
+
+    [Fact]
+    public void RingMakerDecodesTheWaveAndSavesTheCut()
+    {
+        string file = RingFile(), cut = file + ".cut.wav";
+        var encode = new PriviZo.Core.Provider.UI.RingEncode();
+        var finished = new System.Collections.Generic.List<bool>();
+        encode.decodeFinish += ok => finished.Add(ok);
+        encode.encodeFinish += ok => finished.Add(ok);
+        encode.Decode(file, 4);
+        Assert.Equal(System.TimeSpan.FromSeconds(2), encode.Length);
+        Assert.Equal(new[] { 0f, 0f, 0.5f, 0.5f }, System.Linq.Enumerable.Select(encode.Peaks, p => (float)System.Math.Round(p, 2)));
+        encode.Encode(file, System.TimeSpan.FromSeconds(0.5), System.TimeSpan.FromSeconds(1.25), cut);
+        using (var reader = new NAudio.Wave.WaveFileReader(cut))
+            Assert.Equal(System.TimeSpan.FromSeconds(0.75), reader.TotalTime);
+        Assert.Equal(new[] { true, true }, finished);
+    }
+
+    [Fact]
+    public void RingMakerReportsAFileItCannotRead()
+    {
+        string file = System.IO.Path.GetTempFileName();
+        System.IO.File.WriteAllText(file, "not a sound");
+        var encode = new PriviZo.Core.Provider.UI.RingEncode();
+        bool? finished = null;
+        encode.decodeFinish += ok => finished = ok;
+        Assert.ThrowsAny<System.Exception>(() => encode.Decode(file, 4));
+        Assert.False(finished);
+    }
 
     // issue 12: the rest
     class FakeDeviceFiles : PriviZo.Core.Device.File.IDeviceFileProvider
