@@ -173,7 +173,7 @@ namespace PriviZo.Core.Provider.UI
         }
 
         /// <summary>
-        /// The albums (the selected one stays selected while it exists), then its photos.
+        /// The albums (the selected one stays selected while it exists, else the first is), then its photos.
         /// </summary>
         void LoadData()
         {
@@ -184,11 +184,11 @@ namespace PriviZo.Core.Provider.UI
             groupTree.Groups.Add(group);
             foreach (string album in mPhotoProvider.GetAlbums())
                 group.Items.Add(new WPFGroupItem { Content = album });
-            WPFGroupItem item = group.Items.FirstOrDefault(i => (string)i.Content == selected);
+            WPFGroupItem item = group.Items.FirstOrDefault(i => (string)i.Content == selected) ?? group.Items.FirstOrDefault();
             if (item != null)
                 item.IsSelected = true;
             else
-                groupTree.Selected = true;
+                imageListView.ListView.Items.Clear();
         }
 
         /// <summary>
