@@ -226,11 +226,14 @@ public class Folder011Tests : IDisposable
         install.Add(new APKInfo(apk, null));
         install.Add(new APKInfo(File("b.apk", "package=com.b"), null));
         var done = new ManualResetEventSlim();
+        var first = new ManualResetEventSlim();
         install.OnAppCompleted += (s, e) => done.Set();
+        install.OnAppInstall += (s, e) => first.Set();
 
         install.Start();
 
-        Assert.False(done.Wait(500));
+        Assert.True(first.Wait(5000));
+        Assert.False(done.Wait(300));
         Assert.Single(phone.ListPackages());
         install.PauseToStart();
         Assert.True(done.Wait(5000));
