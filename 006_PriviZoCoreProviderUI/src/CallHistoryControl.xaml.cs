@@ -1,11 +1,7 @@
 using System.Windows;
 using System.Windows.Controls;
 using WPFUILib;
-using Provider.Component;
-using Framework.Foundation;
-using Framework.Data;
 using System.Collections.ObjectModel;
-using Device;
 using System.Timers;
 namespace PriviZo.Core.Provider.UI
 {

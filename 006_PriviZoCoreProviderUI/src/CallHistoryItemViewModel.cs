@@ -1,11 +1,14 @@
 using System.Text;
 using System.Windows.Media.Imaging;
 using System.ComponentModel;
+using System.Globalization;
+using PriviZo.Core.Provider.CallRecord;
 
 namespace PriviZo.Core.Provider.UI
 {
     /// <summary>
-    /// A read-only view of one call record. It declares PropertyChanged but never raises it here.
+    /// A read-only view of one call record, its texts made by the call-history converters.
+    /// It declares PropertyChanged but never raises it here.
     /// </summary>
     public class CallHistoryItemViewModel : INotifyPropertyChanged
     {
@@ -20,6 +23,23 @@ namespace PriviZo.Core.Provider.UI
         public string Number { get;  }
         public string Location { get;  }
 
+        public CallRecordInfo Record { get; }
+
         public event PropertyChangedEventHandler PropertyChanged;
+
+        /// <param name="location">The number's location, as LocationToStringConverter gives it.</param>
+        public CallHistoryItemViewModel(CallRecordInfo record, string location)
+        {
+            Record = record;
+            _CallType = (BitmapImage)new CallHistoryTypeToImageSourceConverter().Convert(record.Type, typeof(BitmapImage), null, CultureInfo.CurrentCulture);
+            _CallTime = (string)new DateTimeConverter().Convert(record.StartTime, typeof(string), null, CultureInfo.CurrentCulture);
+            _Duration = new StringBuilder((string)DurationConverter.Instance.Convert(record.Duration, typeof(string), null, CultureInfo.CurrentCulture));
+            CallType = _CallType;
+            Name = string.IsNullOrEmpty(record.Name) ? record.Number : record.Name;
+            CallTime = _CallTime;
+            Duration = _Duration.ToString();
+            Number = record.Number;
+            Location = location;
+        }
     }
  }

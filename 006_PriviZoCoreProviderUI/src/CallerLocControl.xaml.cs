@@ -4,6 +4,11 @@ using System.Windows.Controls;
 
 using PriviZo.Core.Provider.Backup;
 using System.Windows.Markup;
+using System.Globalization;
+using PriviZo.Core.Framework;
+using PriviZo.Core.Framework.Service;
+using PriviZo.Core.Provider.CallRecord;
+using LanguageResources = Language.Resources;
 
 namespace PriviZo.Core.Provider.UI
 {
@@ -18,7 +23,22 @@ namespace PriviZo.Core.Provider.UI
         {
             InitializeComponent();
         }
+
+        /// <summary>
+        /// The caller hands in the framework: the look-up goes to its ICallRecordProvider.
+        /// </summary>
+        public CallerLocControl(IApplication application)
+            : this()
+        {
+            mCallRecordProvider = application.GetProvider<ICallRecordProvider>();
+            mLanguageService = application.GetService<LanguageService>();
+            mLanguageService.LanguageChanged += CallHistoryControl_LanguageChanged;
+            SetInterface();
+        }
         #endregion
+
+        private ICallRecordProvider mCallRecordProvider;
+        private LanguageService mLanguageService;
       
         #region private method
    
@@ -33,7 +53,25 @@ namespace PriviZo.Core.Provider.UI
             SetInterface();
         }
 
-     
+        private void SetInterface()
+        {
+            LanguageResources.Culture = mLanguageService.Culture;
+            lblNumber.Text = LanguageResources.SMS_Number;
+            btnQuery.Content = LanguageResources.CallerLoc_Query;
+        }
+
+        /// <summary>
+        /// Shows where the number entered is registered.
+        /// </summary>
+        private void btnQuery_Click(object sender, RoutedEventArgs e)
+        {
+            string number = txtNumber.Text.Trim();
+            if (number.Length == 0)
+                return;
+            CallerLocation location = mCallRecordProvider.GetLocation(number);
+            txtLocation.Text = location == null ? LanguageResources.CallerLoc_Unknown
+                : (string)LocationToStringConverter.Instance.Convert(location, typeof(string), null, CultureInfo.CurrentCulture);
+        }
         #endregion
     }
 }

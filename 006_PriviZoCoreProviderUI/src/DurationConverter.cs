@@ -16,6 +16,15 @@ namespace PriviZo.Core.Provider.UI
     public static DurationConverter Instance = new DurationConverter();
 
     /// <summary>
+    /// Seconds as "m:ss", or "h:mm:ss" from an hour on.
+    /// </summary>
+    public object Convert( object value, Type targetType, object parameter, System.Globalization.CultureInfo culture )
+    {
+      TimeSpan span = TimeSpan.FromSeconds( value is int ? (int)value : 0 );
+      return span.TotalHours >= 1 ? string.Format( "{0}:{1:mm\\:ss}", (int)span.TotalHours, span ) : span.ToString( "m\\:ss" );
+    }
+
+    /// <summary>
     /// This method is not supported and will trough an exception.
     /// </summary>
     public object ConvertBack( object value, Type targetType, object parameter, System.Globalization.CultureInfo culture )

@@ -1,6 +1,7 @@
 using System;
 using System.Globalization;
 using System.Windows.Data;
+using PriviZo.Core.Provider.CallRecord;
 
 namespace PriviZo.Core.Provider.UI
 {
@@ -11,6 +12,17 @@ namespace PriviZo.Core.Provider.UI
         /// resource.
         /// </summary>
         public static LocationToStringConverter Instance = new LocationToStringConverter();
+
+        /// <summary>
+        /// A CallerLocation as "Province City".
+        /// </summary>
+        public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
+        {
+            CallerLocation location = value as CallerLocation;
+            if (location == null)
+                return string.Empty;
+            return (location.Province + " " + location.City).Trim();
+        }
 
         /// <summary>
         /// One-way only: binding a two-way target to this converter throws when the value is

@@ -2,7 +2,8 @@ using System;
 using System.Globalization;
 using System.Windows;
 using System.Windows.Data;
-using PriviZo.Core.Provider;
+using System.Collections.Generic;
+using System.Linq;
 
 
 namespace PriviZo.Core.Provider.UI
@@ -16,6 +17,17 @@ namespace PriviZo.Core.Provider.UI
         /// <summary>
         /// One-way converter: writing a receiver list back through it throws.
         /// </summary>
+        /// <summary>
+        /// The receivers (contacts) as "Name; Name; Number".
+        /// </summary>
+        public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
+        {
+            IEnumerable<Contact> contacts = value as IEnumerable<Contact>;
+            if (contacts == null)
+                return string.Empty;
+            return string.Join("; ", contacts.Select(c => string.IsNullOrEmpty(c.Name) ? c.Number : c.Name));
+        }
+
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
             throw new NotImplementedException();

@@ -2,6 +2,7 @@ using System;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Media;
+using System.Windows.Media.Imaging;
 
 using System.Windows.Markup;
 
@@ -170,6 +171,18 @@ namespace PriviZo.Core.Provider.UI
         {
             // Builds the visual tree from XAML; parts defined there are null until this call.
             InitializeComponent();
+        }
+
+        /// <summary>
+        /// The bubble's arrow image: a blank placeholder (the suite ships no ArrowLeft.png or
+        /// ArrowRight.png), so the static initializer cannot throw; a host may set ArrowLeftImageSource or
+        /// ArrowRightImageSource.
+        /// </summary>
+        static ImageSource GetArrowImg(string name)
+        {
+            BitmapSource image = BitmapSource.Create(1, 1, 96, 96, PixelFormats.Bgra32, null, new byte[4], 4);
+            image.Freeze();
+            return image;
         }
 
     }

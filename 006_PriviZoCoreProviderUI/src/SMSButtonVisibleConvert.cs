@@ -12,6 +12,14 @@ namespace PriviZo.Core.Provider.UI
         /// <summary>
         /// One-way visibility converter; ConvertBack always throws.
         /// </summary>
+        /// <summary>
+        /// True gives Visible, anything else Collapsed.
+        /// </summary>
+        public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
+        {
+            return value is bool && (bool)value ? Visibility.Visible : Visibility.Collapsed;
+        }
+
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
             throw new NotSupportedException("ConvertBack not supported");

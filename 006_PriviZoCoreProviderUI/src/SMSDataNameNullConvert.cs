@@ -11,6 +11,15 @@ namespace PriviZo.Core.Provider.UI
         /// <summary>
         /// One-way only; writing back throws NotSupportedException.
         /// </summary>
+        /// <summary>
+        /// The name, or the stranger text when there is none.
+        /// </summary>
+        public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
+        {
+            string name = value as string;
+            return string.IsNullOrEmpty(name) ? global::Language.Resources.SMS_Stranger : name;
+        }
+
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
             throw new NotSupportedException("ConvertBack not supported");

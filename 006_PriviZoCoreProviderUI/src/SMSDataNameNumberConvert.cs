@@ -1,8 +1,7 @@
 using System;
 using System.Windows.Data;
 using System.Globalization;
-using PriviZo.Core.Provider.Datastore.Kind.DataObject;
-using PriviZo.Core.Provider.Service;
+using PriviZo.Core.Provider.Message;
 
 namespace PriviZo.Core.Provider.UI
 {
@@ -11,6 +10,17 @@ namespace PriviZo.Core.Provider.UI
         /// <summary>
         /// One-way only; ConvertBack always throws.
         /// </summary>
+        /// <summary>
+        /// A message's "Name (Number)", or the number alone for a stranger.
+        /// </summary>
+        public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
+        {
+            SMS sms = value as SMS;
+            if (sms == null)
+                return string.Empty;
+            return string.IsNullOrEmpty(sms.Name) ? sms.Number : string.Format("{0} ({1})", sms.Name, sms.Number);
+        }
+
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
             throw new NotSupportedException("ConvertBack not supported");

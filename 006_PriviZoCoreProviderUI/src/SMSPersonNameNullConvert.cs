@@ -1,6 +1,7 @@
 using System;
 using System.Windows.Data;
 using System.Globalization;
+using PriviZo.Core.Provider.Message;
 
 namespace PriviZo.Core.Provider.UI
 {
@@ -12,6 +13,14 @@ namespace PriviZo.Core.Provider.UI
         /// <summary>
         /// One-way only; a shown name can't be mapped back.
         /// </summary>
+        public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
+        {
+            SMS sms = value as SMS;
+            if (sms == null)
+                return string.Empty;
+            return string.IsNullOrEmpty(sms.Name) ? sms.Number : sms.Name;
+        }
+
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
             throw new NotSupportedException("ConvertBack not supported");

@@ -2,7 +2,7 @@ using System;
 using System.Windows;
 using System.Windows.Data;
 using System.Globalization;
-using PriviZo.Core.Provider.Datastore.Kind.DataObject;
+using System.Windows.Media;
 
 namespace PriviZo.Core.Provider.UI
 {
@@ -14,6 +14,13 @@ namespace PriviZo.Core.Provider.UI
         /// <summary>
         /// One-way only; the photo can't be converted back to data.
         /// </summary>
+        public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
+        {
+            return value as ImageSource ?? DefaultPhoto;
+        }
+
+        private static readonly ImageSource DefaultPhoto = GlyphImage.Get("\U0001F464");
+
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
             throw new NotSupportedException("ConvertBack not supported");

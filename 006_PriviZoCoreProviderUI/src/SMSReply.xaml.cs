@@ -1,13 +1,14 @@
+using System.ComponentModel;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Input;
 using System.Windows.Interop;
-using PriviZo.Core.Provider;
-using PriviZo.Core.Provider.Model.Organizer.SmsInfo;
-using PriviZo.Core.Provider.Model.System.Device;
+using PriviZo.Core.Framework;
+using PriviZo.Core.Framework.Service;
+using PriviZo.Core.Provider.Message;
+using PriviZo.Core.Provider.UI.Common;
 using WPFUILib;
-using PriviZo.Core.Provider.Model.Setting;
-using PriviZo.Core.Provider.Model.Organizer;
+using LanguageResources = Language.Resources;
 
 namespace PriviZo.Core.Provider.UI
 {
@@ -50,8 +51,77 @@ namespace PriviZo.Core.Provider.UI
       set;
     }
 
+    private IApplication mApplication;
+    private ISMSProvider mSMSPrivater;
+    private LanguageService mLanguageService;
+    private string mNumber;
+
+    public SMSReply()
+    {
+      InitializeComponent();
+    }
+
+    /// <summary>
+    /// A reply to number, sent through the framework's ISMSProvider.
+    /// </summary>
+    public SMSReply(IApplication application, string number)
+      : this()
+    {
+      mApplication = application;
+      mNumber = number;
+      mSMSPrivater = mApplication.GetProvider<ISMSProvider>();
+      mLanguageService = mApplication.GetService<LanguageService>();
+      mLanguageService.LanguageChanged += delegate { SetInterface(); };
+      SetInterface();
+    }
+
+    private void SetInterface()
+    {
+      LanguageResources.Culture = mLanguageService.Culture;
+      mTxtLengthFormat = LanguageResources.SMS_LengthFormat;
+      txtNumber.Text = string.Format(LanguageResources.SMS_ReplyTo, StringFormat.GetTelephoneString(mNumber));
+      btnHappySms.Content = LanguageResources.SMS_Happy;
+      btnSend.Content = LanguageResources.SMS_Send;
+      txtContent_TextChanged(null, null);
+    }
+
+    /// <summary>
+    /// Puts the greeting text in at the caret.
+    /// </summary>
     private void btnHappySms_Command(object sender, RichCommandButtonEventArgs e)
     {
+      txtContent.SelectedText = LanguageResources.SMS_HappySms;
+    }
+
+    private void txtContent_TextChanged(object sender, TextChangedEventArgs e)
+    {
+      txtLength.Text = string.Format(mTxtLengthFormat ?? "{0}", txtContent.Text.Length);
+    }
+
+    private void SendSMSCommand_CanExecute(object sender, CanExecuteRoutedEventArgs e)
+    {
+      e.CanExecute = !mIsSending && !string.IsNullOrEmpty(mNumber) && !string.IsNullOrEmpty(SMSContent) && SMSContent.Trim().Length > 0;
+    }
+
+    /// <summary>
+    /// Sends the reply in the background; the form closes once it went.
+    /// </summary>
+    private void SendSMSCommand_Executed(object sender, ExecutedRoutedEventArgs e)
+    {
+      mIsSending = true;
+      string content = SMSContent;
+      BackgroundWorker worker = new BackgroundWorker();
+      worker.DoWork += delegate(object s, DoWorkEventArgs args) { args.Result = mSMSPrivater.SendSMS(mNumber, content); };
+      worker.RunWorkerCompleted += delegate(object s, RunWorkerCompletedEventArgs args)
+      {
+        mIsSending = false;
+        CommandManager.InvalidateRequerySuggested();
+        if (args.Error != null || !(bool)args.Result)
+          MessageBox.Show(LanguageResources.SMS_SendFailed + mNumber, LanguageResources.SMS_Title);
+        else if (OwnerForm != null)
+          OwnerForm.Close();
+      };
+      worker.RunWorkerAsync();
     }
   }
 }

@@ -26,9 +26,9 @@ namespace PriviZo.Core.Provider.UI
         public string Id { get; set; }
 
         /// <summary>
-        /// Get-only auto-property with no setter or initializer, so it is always null.
+        /// The contact's name, or the number for a stranger.
         /// </summary>
-        public string DisplayName { get; }
+        public string DisplayName { get { return string.IsNullOrEmpty(Name) ? Number : Name; } }
 
         public string Name { get; set; }
 

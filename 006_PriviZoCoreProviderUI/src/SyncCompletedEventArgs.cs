@@ -18,6 +18,7 @@ namespace PriviZo.Core.Provider.UI
         public string Text
         {
             // Text is stored as passed and may be null.
+            get { return _text; }
             set { _text = value; }
         }
 
@@ -33,6 +34,7 @@ namespace PriviZo.Core.Provider.UI
         {
             // Nothing ties IsCancel to LastErr. A cancellation may come with or without an
             // exception.
+            get { return _cancel; }
             set { _cancel = value; }
         }
 
@@ -46,6 +48,7 @@ namespace PriviZo.Core.Provider.UI
         /// </summary>
         public Exception LastErr
         {
+            get { return erro; }
             set { erro = value; }
         }
 

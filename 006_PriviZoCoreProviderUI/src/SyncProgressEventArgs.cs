@@ -19,6 +19,7 @@ namespace PriviZo.Core.Provider.UI
         {
             // Nothing ties Step to Total. For example, step 3 with total 10 reads as 30% only if
             // the reader does that arithmetic.
+            get { return _step; }
             set { _step = value; }
         }
 
@@ -34,6 +35,7 @@ namespace PriviZo.Core.Provider.UI
         {
             // Total is 0 after the parameterless constructor, so a reader computing step / total
             // must handle zero.
+            get { return _total; }
             set { _total = value; }
         }
 
@@ -48,6 +50,7 @@ namespace PriviZo.Core.Provider.UI
         public bool Cancel
         {
             // Every constructor leaves Cancel false. No constructor accepts a value for it.
+            get { return _cancel; }
             set { _cancel = value; }
         }
 
@@ -62,6 +65,7 @@ namespace PriviZo.Core.Provider.UI
         public bool Interrupt
         {
             // Interrupt is false unless the four-argument constructor is given true.
+            get { return _interrupt; }
             set { _interrupt = value; }
         }
 
@@ -75,6 +79,7 @@ namespace PriviZo.Core.Provider.UI
         /// </summary>
         public string Text
         {
+            get { return _text; }
             set { _text = value; }
         }
 

@@ -76,6 +76,96 @@ public class Folder006Tests
     }
 
     // issue 8: messages and calls
+    class FakeSms : PriviZo.Core.Provider.Message.ISMSProvider
+    {
+        public System.Collections.Generic.List<PriviZo.Core.Provider.Message.SMS> Messages = new System.Collections.Generic.List<PriviZo.Core.Provider.Message.SMS>();
+        public System.Collections.Generic.List<PriviZo.Core.Provider.Message.SMSFolder> GetFolders() { return new System.Collections.Generic.List<PriviZo.Core.Provider.Message.SMSFolder>(); }
+        public System.Collections.Generic.List<PriviZo.Core.Provider.Message.SMS> GetSMS() { if (Messages == null) throw new System.IO.IOException("phone gone"); return Messages; }
+        public bool SendSMS(string number, string content) { return true; }
+        public bool AddSMS(PriviZo.Core.Provider.Message.SMS sms) { Messages.Add(sms); return true; }
+        public bool UpdateSMS(PriviZo.Core.Provider.Message.SMS sms) { return true; }
+        public bool DeleteSMS(PriviZo.Core.Provider.Message.SMS sms) { return Messages.Remove(sms); }
+    }
+
+    [Fact]
+    public void SmsGetValueConvertsOrFallsBackToTheDefault()
+    {
+        Assert.Equal(12, PriviZo.Core.Provider.UI.SMSHelper.GetValue<int>("12", 0));
+        Assert.Equal(0, PriviZo.Core.Provider.UI.SMSHelper.GetValue<int>("ab", 0));
+        Assert.Equal(5, PriviZo.Core.Provider.UI.SMSHelper.GetValue<int>(System.DBNull.Value, 5));
+        Assert.Equal("x", PriviZo.Core.Provider.UI.SMSHelper.GetValue<string>(null, "x"));
+    }
+
+    [Fact]
+    public void SmsExportThenImportKeepsTheMessagesAndFindsTheFolderByName()
+    {
+        var time = new System.DateTime(2020, 1, 2, 3, 4, 5);
+        var list = new[] {
+            new PriviZo.Core.Provider.Message.SMS { FolderId = new byte[] { 1 }, Number = "138", Name = "Zhang", Content = "a,b\n\"c\"", Time = time },
+            new PriviZo.Core.Provider.Message.SMS { FolderId = new byte[] { 9 }, Number = "139", Content = "x", Time = time, IsSend = true, IsRead = true } };
+        string file = System.IO.Path.GetTempFileName();
+        PriviZo.Core.Provider.UI.SMSHelper.Export(list, new[] { new PriviZo.Core.Provider.Message.SMSFolder { Id = new byte[] { 1 }, Name = "Inbox" } }, file);
+        var back = PriviZo.Core.Provider.UI.SMSHelper.Import(file, new[] { new PriviZo.Core.Provider.Message.SMSFolder { Id = new byte[] { 7 }, Name = "Inbox" } });
+        Assert.Equal(2, back.Count);
+        Assert.Equal(new byte[] { 7 }, back[0].FolderId);
+        Assert.Null(back[1].FolderId);
+        Assert.Equal("a,b\n\"c\"", back[0].Content);
+        Assert.Equal(time, back[0].Time);
+        Assert.False(back[0].IsSend || back[0].IsRead);
+        Assert.True(back[1].IsSend && back[1].IsRead);
+        // A file of other hands: missing or bad values take their defaults.
+        var other = PriviZo.Core.Provider.UI.SMSHelper.Import(TempFile("<SMSs><SMS><Number>10086</Number><IsSend>yes</IsSend></SMS></SMSs>"), new PriviZo.Core.Provider.Message.SMSFolder[0]);
+        Assert.Equal("10086", other[0].Number);
+        Assert.Equal("", other[0].Content);
+        Assert.False(other[0].IsSend);
+        Assert.True(other[0].IsRead);
+    }
+
+    [Fact]
+    public void SmsAreNamedGroupedBySenderAndFiltered()
+    {
+        var a1 = new PriviZo.Core.Provider.Message.SMS { Number = "138-0000 1111", Content = "Hello", Time = new System.DateTime(2020, 1, 1) };
+        var b = new PriviZo.Core.Provider.Message.SMS { Number = "10086", Content = "Bill", Time = new System.DateTime(2020, 1, 2) };
+        var a2 = new PriviZo.Core.Provider.Message.SMS { Number = "13800001111", Content = "Bye", Time = new System.DateTime(2020, 1, 3) };
+        PriviZo.Core.Provider.UI.SMSHelper.FillNames(new[] { a1, b, a2 }, new[] { new PriviZo.Core.Provider.UI.Contact { Name = "Zhang", Number = "138 0000 1111" } });
+        Assert.Equal("Zhang", a2.Name);
+        Assert.Equal("", b.Name);
+        var groups = PriviZo.Core.Provider.UI.SMSHelper.GroupByNumber(new[] { a2, b, a1 });
+        Assert.Equal(new[] { a1, a2 }, groups[0]);
+        Assert.Equal(new[] { b }, groups[1]);
+        Assert.True(PriviZo.Core.Provider.UI.SMSHelper.Match(a1, "zHANG"));
+        Assert.True(PriviZo.Core.Provider.UI.SMSHelper.Match(b, "bill"));
+        Assert.False(PriviZo.Core.Provider.UI.SMSHelper.Match(b, "hello"));
+        Assert.True(PriviZo.Core.Provider.UI.SMSHelper.Match(b, ""));
+    }
+
+    [Fact]
+    public void SmsSyncReportsEachMessageStopsOnCancelAndReportsErrors()
+    {
+        var phone = new FakeSms();
+        phone.AddSMS(new PriviZo.Core.Provider.Message.SMS { Number = "1", Content = "a" });
+        phone.AddSMS(new PriviZo.Core.Provider.Message.SMS { Number = "2", Content = "b" });
+        string file = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.Guid.NewGuid() + ".xml");
+        var helper = new PriviZo.Core.Provider.UI.SMSHelper();
+        var steps = new System.Collections.Generic.List<int>();
+        PriviZo.Core.Provider.UI.SyncCompletedEventArgs done = null;
+        bool cancel = true;
+        helper.SyncProgress += (s, e) => { steps.Add(e.Step); e.Cancel = cancel; };
+        helper.SyncCompleted += (s, e) => done = e;
+        helper.Sync(phone, file);
+        Assert.True(done.IsCancel);
+        Assert.False(System.IO.File.Exists(file));
+        cancel = false;
+        steps.Clear();
+        helper.Sync(phone, file);
+        Assert.Equal(new[] { 0, 1, 2 }, steps);
+        Assert.False(done.IsCancel);
+        Assert.Equal(2, PriviZo.Core.Provider.UI.SMSHelper.Import(file, new PriviZo.Core.Provider.Message.SMSFolder[0]).Count);
+        phone.Messages = null;
+        helper.Sync(phone, file);
+        Assert.True(done.IsCancel);
+        Assert.IsType<System.IO.IOException>(done.LastErr);
+    }
 
     // issue 9: organizer
     static PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode Node(PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode parent, int type)
