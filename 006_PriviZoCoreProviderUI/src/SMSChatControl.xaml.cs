@@ -11,6 +11,7 @@ using System.Windows.Threading;
 using System.Windows.Interop;
 using System.Windows.Markup;
 using PriviZo.Core.Provider.Backup;
+using PriviZo.Core.Device.File;
 using System.Globalization;
 using System.Linq;
 using PriviZo.Core.Framework;
