@@ -11,6 +11,8 @@ native="$packages/sqlitepclraw.lib.e_sqlite3/2.1.11/runtimes/$rid/native"
 export MONO_IOMAP=all
 
 results=$(mktemp -d)
+# Mono's registry (HKEY_LOCAL_MACHINE included) is kept in a scratch folder, so no test needs root.
+export MONO_REGISTRY_PATH="$results/registry"
 mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
     tests/PriviZo.Tests/bin/Debug/PriviZo.Tests.dll \
     tests/PriviZo.VBTests/bin/Debug/PriviZo.VBTests.dll \
