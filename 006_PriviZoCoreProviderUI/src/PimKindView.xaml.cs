@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using System.Linq;
 using System.Windows;
 using System.Windows.Controls;
 using Language;
@@ -55,14 +54,6 @@ namespace PriviZo.Core.Provider.UI
             childrenPanel.Children.Add(editor);
             if (ValueChanged != null)
                 ValueChanged(this, EventArgs.Empty);
-        }
-
-        /// <summary>
-        /// The rows, removed ones included (ActionState.Remove).
-        /// </summary>
-        public List<TypeTextEditor> Items
-        {
-            get { return childrenPanel.Children.OfType<TypeTextEditor>().ToList(); }
         }
 
         #endregion

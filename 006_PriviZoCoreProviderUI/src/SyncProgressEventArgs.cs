@@ -65,7 +65,6 @@ namespace PriviZo.Core.Provider.UI
         public bool Interrupt
         {
             // Interrupt is false unless the four-argument constructor is given true.
-            get { return _interrupt; }
             set { _interrupt = value; }
         }
 
@@ -79,7 +78,6 @@ namespace PriviZo.Core.Provider.UI
         /// </summary>
         public string Text
         {
-            get { return _text; }
             set { _text = value; }
         }
 

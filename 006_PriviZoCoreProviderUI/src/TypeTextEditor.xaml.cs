@@ -82,31 +82,6 @@ namespace PriviZo.Core.Provider.UI
         }
 
         /// <summary>
-        /// The chosen type (a key of the type dictionary).
-        /// </summary>
-        public object Type { get { return _currentType; } }
-
-        /// <summary>
-        /// The label typed for the custom type.
-        /// </summary>
-        public string Label { get { return _label; } }
-
-        /// <summary>
-        /// The texts of the shown boxes.
-        /// </summary>
-        public string[] Contents
-        {
-            get { return _contents ?? new string[0]; }
-            set
-            {
-                _contents = value ?? new string[0];
-                ContactTextBox[] boxes = { txt1, txt2, txt3, txt4 };
-                for (int i = 0; i < boxes.Length; i++)
-                    boxes[i].Text = i < _contents.Length ? _contents[i] : string.Empty;
-            }
-        }
-
-        /// <summary>
         /// Fills the type popup from the type dictionary (shown text by type) and shows the starting type;
         /// choosing customType asks for a label.
         /// </summary>
@@ -166,7 +141,6 @@ namespace PriviZo.Core.Provider.UI
 
         private void OnValueChanged()
         {
-            _contents = new[] { txt1.RealText, txt2.RealText, txt3.RealText, txt4.RealText };
             if (_actionState == ActionState.UnChanged)
                 _actionState = ActionState.Edit;
             if (ValueChanged != null)

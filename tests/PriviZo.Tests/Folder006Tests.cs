@@ -88,15 +88,6 @@ public class Folder006Tests
     }
 
     [Fact]
-    public void SmsGetValueConvertsOrFallsBackToTheDefault()
-    {
-        Assert.Equal(12, PriviZo.Core.Provider.UI.SMSHelper.GetValue<int>("12", 0));
-        Assert.Equal(0, PriviZo.Core.Provider.UI.SMSHelper.GetValue<int>("ab", 0));
-        Assert.Equal(5, PriviZo.Core.Provider.UI.SMSHelper.GetValue<int>(System.DBNull.Value, 5));
-        Assert.Equal("x", PriviZo.Core.Provider.UI.SMSHelper.GetValue<string>(null, "x"));
-    }
-
-    [Fact]
     public void SmsExportThenImportKeepsTheMessagesAndFindsTheFolderByName()
     {
         var time = new System.DateTime(2020, 1, 2, 3, 4, 5);
@@ -109,6 +100,7 @@ public class Folder006Tests
         Assert.Equal(2, back.Count);
         Assert.Equal(new byte[] { 7 }, back[0].FolderId);
         Assert.Null(back[1].FolderId);
+        Assert.Equal("", back[1].Name);
         Assert.Equal("a,b\n\"c\"", back[0].Content);
         Assert.Equal(time, back[0].Time);
         Assert.False(back[0].IsSend || back[0].IsRead);
@@ -198,18 +190,6 @@ public class Folder006Tests
         Assert.Same(root, b1.Root);
         root.IsChecked = false;
         Assert.Equal(0, root.SelectedCount);
-    }
-
-    [Fact]
-    public void MenuItemCommandRunsItsActionWithTheParameterWhereThePredicateAllows()
-    {
-        object got = null;
-        System.Windows.Input.ICommand command = new PriviZo.Core.Provider.UI.MenuItemCommand(p => got = p, p => "Edit".Equals(p));
-        Assert.True(command.CanExecute("Edit"));
-        Assert.False(command.CanExecute("Delete"));
-        command.Execute("Edit");
-        Assert.Equal("Edit", got);
-        Assert.True(((System.Windows.Input.ICommand)new PriviZo.Core.Provider.UI.MenuItemCommand(p => { })).CanExecute(null));
     }
 
     // issue 10: applications

@@ -7,8 +7,6 @@ namespace PriviZo.Core.Provider.CallRecord
     /// </summary>
     public class CallRecordInfo
     {
-        public string Id { get; set; }
-
         public CallType Type { get; set; }
 
         public string Number { get; set; }

@@ -9,8 +9,6 @@ namespace PriviZo.Core.Provider.Contact
 
         public string Name { get; set; }
 
-        public string Note { get; set; }
-
         /// <summary>
         /// The group's members, filled by the screen that shows the group.
         /// </summary>
