@@ -112,8 +112,8 @@ namespace PriviZo.Core.Provider.UI
         private void ChangeLanguage()
         {
             global::Language.Resources.Culture = mLanguageService.Culture;
-            btnEdit.Content = menuEdit.Header = global::Language.Resources.Bookmark_Edit;
-            btnDelete.Content = menuDelete.Header = global::Language.Resources.Bookmark_Delete;
+            btnEdit.Content = menuEdit.Header = global::Language.Resources.ToolBar_Edit;
+            btnDelete.Content = menuDelete.Header = global::Language.Resources.ToolBar_Delete;
             btnSynToPhone.Content = global::Language.Resources.Bookmark_Sync;
             menuRename.Header = global::Language.Resources.Bookmark_Rename;
             colTitle.Header = global::Language.Resources.Bookmark_Title;
@@ -224,21 +224,16 @@ namespace PriviZo.Core.Provider.UI
                     else
                         mBookmarkProvider.UpdateBookmark((IBookmark)state.Tag);
                     break;
-                case "Delete":
-                    List<IBookmark> bookmarks = (List<IBookmark>)state.Tag;
-                    totalCount = bookmarks.Count;
-                    foreach (IBookmark bookmark in bookmarks)
+                default:
+                    // Delete (bookmarks) or Sync (folders), one item at a time.
+                    System.Collections.IList items = (System.Collections.IList)state.Tag;
+                    totalCount = items.Count;
+                    foreach (object item in items)
                     {
-                        mBookmarkProvider.DeleteBookmark(bookmark);
-                        backgroundWorker.ReportProgress(++current * 100 / totalCount);
-                    }
-                    break;
-                case "Sync":
-                    List<IBookmarkFolder> folders = (List<IBookmarkFolder>)state.Tag;
-                    totalCount = folders.Count;
-                    foreach (IBookmarkFolder folder in folders)
-                    {
-                        mBookmarkProvider.SyncToPhone(folder);
+                        if (item is IBookmark)
+                            mBookmarkProvider.DeleteBookmark((IBookmark)item);
+                        else
+                            mBookmarkProvider.SyncToPhone((IBookmarkFolder)item);
                         backgroundWorker.ReportProgress(++current * 100 / totalCount);
                     }
                     break;

@@ -44,8 +44,8 @@ namespace PriviZo.Core.Provider.UI
             global::Language.Resources.Culture = mLanguageService.Culture;
             Title = global::Language.Resources.BookmarkFolderOperateForm_Title;
             lblTitle.Text = global::Language.Resources.Bookmark_FolderName;
-            btnOK.Content = global::Language.Resources.Bookmark_OK;
-            btnCancel.Content = global::Language.Resources.Bookmark_Cancel;
+            btnOK.Content = global::Language.Resources.Common_OK;
+            btnCancel.Content = global::Language.Resources.Common_Cancel;
         }
 
         private void btnOK_Click(object sender, RoutedEventArgs e)

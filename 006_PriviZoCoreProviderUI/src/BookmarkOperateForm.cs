@@ -63,8 +63,8 @@ namespace PriviZo.Core.Provider.UI
             Title = global::Language.Resources.BookmarkOperateForm_Title;
             lblTitle.Text = global::Language.Resources.Bookmark_Title;
             lblUrl.Text = global::Language.Resources.Bookmark_Url;
-            btnOK.Content = global::Language.Resources.Bookmark_OK;
-            btnCancel.Content = global::Language.Resources.Bookmark_Cancel;
+            btnOK.Content = global::Language.Resources.Common_OK;
+            btnCancel.Content = global::Language.Resources.Common_Cancel;
         }
 
         /// <summary>

@@ -353,7 +353,6 @@ namespace PriviZo.Core.Provider.UI
         {
             if (!_isMouseDown)
                 return;
-            _mouseUpPos = e.GetPosition(MainCanvas);
             if (_isAddItem && _tmpEditDayItem != null)
             {
                 double top = Canvas.GetTop(_tmpEditDayItem);

@@ -19,16 +19,6 @@ namespace PriviZo.Core.Provider.UI
 
         #endregion
 
-        public ChangedResult(DataKind kind, ActionState action, object type, string[] values, string label, object tag)
-        {
-            _kind = kind;
-            _action = action;
-            _type = type;
-            _values = values;
-            _label = label;
-            _tag = tag;
-        }
-
         #region Properties
 
         /// <summary>

@@ -35,9 +35,9 @@ namespace PriviZo.Core.Provider.UI
             TextSubjectInfo.Text = global::Language.Resources.Calendar_Subject;
             TextAddressInfo.Text = global::Language.Resources.Calendar_Location;
             lnkDelete.Inlines.Clear();
-            lnkDelete.Inlines.Add(global::Language.Resources.Calendar_Delete);
+            lnkDelete.Inlines.Add(global::Language.Resources.ToolBar_Delete);
             lnkEdit.Inlines.Clear();
-            lnkEdit.Inlines.Add(" " + global::Language.Resources.Calendar_Edit);
+            lnkEdit.Inlines.Add(" " + global::Language.Resources.ToolBar_Edit);
         }
 
         /// <summary>

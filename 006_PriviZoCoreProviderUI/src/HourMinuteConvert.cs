@@ -7,15 +7,11 @@ namespace PriviZo.Core.Provider.UI
     public partial class HourMinuteConvert : IValueConverter
     {
         /// <summary>
-        /// A time (DateTime or TimeSpan) as hours and minutes, "HH:mm".
+        /// A time as hours and minutes, "HH:mm".
         /// </summary>
         public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
         {
-            if (value is DateTime)
-                return ((DateTime)value).ToString("HH:mm", culture);
-            if (value is TimeSpan)
-                return ((TimeSpan)value).ToString(@"hh\:mm", culture);
-            return string.Empty;
+            return value is DateTime ? ((DateTime)value).ToString("HH:mm", culture) : string.Empty;
         }
 
         /// <summary>

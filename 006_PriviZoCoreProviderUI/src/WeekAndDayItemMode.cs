@@ -56,41 +56,31 @@ namespace PriviZo.Core.Provider.UI
     }
 
     /// <summary>
-    /// Sets the group's items side by side in the fewest columns that keep overlapping items apart.
+    /// Sets the group's items (sorted by top) side by side: each goes into the first column whose
+    /// last item has ended, so the column count is the most items that overlap at one time.
     /// </summary>
     public void Arrange(double left, double width)
     {
-      List<double> tops = this._conflictItems.ConvertAll(w => Canvas.GetTop(w));
-      List<double> bottoms = this._conflictItems.ConvertAll(w => Canvas.GetTop(w) + w.Height);
-      int[] columns = AssignColumns(tops, bottoms, out this._maxConflict);
+      List<double> ends = new List<double>();
+      int[] columns = new int[this._conflictItems.Count];
       for (int i = 0; i < columns.Length; i++)
       {
-        this._conflictItems[i].Width = width / this._maxConflict;
-        Canvas.SetLeft(this._conflictItems[i], left + columns[i] * width / this._maxConflict);
-      }
-    }
-
-    /// <summary>
-    /// Intervals sorted by top go each into the first column whose last interval has ended, so the
-    /// column count is the most intervals that overlap at one time.
-    /// </summary>
-    internal static int[] AssignColumns(IList<double> tops, IList<double> bottoms, out int count)
-    {
-      List<double> ends = new List<double>();
-      int[] result = new int[tops.Count];
-      for (int i = 0; i < tops.Count; i++)
-      {
-        int column = ends.FindIndex(end => end <= tops[i]);
+        double top = Canvas.GetTop(this._conflictItems[i]);
+        int column = ends.FindIndex(end => end <= top);
         if (column < 0)
         {
           column = ends.Count;
           ends.Add(0);
         }
-        ends[column] = bottoms[i];
-        result[i] = column;
+        ends[column] = top + this._conflictItems[i].Height;
+        columns[i] = column;
       }
-      count = Math.Max(1, ends.Count);
-      return result;
+      this._maxConflict = Math.Max(1, ends.Count);
+      for (int i = 0; i < columns.Length; i++)
+      {
+        this._conflictItems[i].Width = width / this._maxConflict;
+        Canvas.SetLeft(this._conflictItems[i], left + columns[i] * width / this._maxConflict);
+      }
     }
   }
 

@@ -99,8 +99,8 @@ namespace PriviZo.Core.Provider.UI.Bookmark
             global::Language.Resources.Culture = mLanguageService.Culture;
             Title = _selectorType == SelectorType.Import ? global::Language.Resources.BookmarkSelector_ImportTitle : global::Language.Resources.BookmarkSelector_ExportTitle;
             lblSelected.Text = global::Language.Resources.BookmarkSelector_Selected;
-            btnOK.Content = global::Language.Resources.Bookmark_OK;
-            btnCancel.Content = global::Language.Resources.Bookmark_Cancel;
+            btnOK.Content = global::Language.Resources.Common_OK;
+            btnCancel.Content = global::Language.Resources.Common_Cancel;
         }
 
         private void worker_DoWork(object sender, DoWorkEventArgs e)

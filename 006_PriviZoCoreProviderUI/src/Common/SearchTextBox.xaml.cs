@@ -46,7 +46,6 @@ namespace PriviZo.Core.Provider.UI.Common
         protected override void OnTextChanged(TextChangedEventArgs e)
         {
             base.OnTextChanged(e);
-            beginTime = DateTime.Now;
             changed = true;
             timer.Stop();
             timer.Start();

@@ -18,8 +18,7 @@ namespace PriviZo.Core.Provider.UI.ConnetionGuide
 
     public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
     {
-      BitmapImage image = value as BitmapImage;
-      return image == null ? null : image.UriSource.OriginalString;
+      throw new NotSupportedException();
     }
   }
 }

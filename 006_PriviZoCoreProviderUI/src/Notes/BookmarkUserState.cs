@@ -16,7 +16,6 @@ namespace PriviZo.Core.Provider.UI.Notes
         bool flag;
         public bool Flag
         {
-            get { return flag; }
             set { flag = value; }
         }
 

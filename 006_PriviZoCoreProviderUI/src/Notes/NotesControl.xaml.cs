@@ -96,7 +96,7 @@ namespace PriviZo.Core.Provider.UI.Notes
         {
             global::Language.Resources.Culture = mLanguageService.Culture;
             button_Save.Content = global::Language.Resources.Notes_Save;
-            button_Cancel.Content = global::Language.Resources.Notes_Cancel;
+            button_Cancel.Content = global::Language.Resources.Common_Cancel;
             txtSearch.ToolTip = global::Language.Resources.Notes_Search;
         }
 
