@@ -55,38 +55,17 @@ Public Class Http
     End Sub
 
     ''' <summary>
-    ''' Downloads url into fullFilePath, raising ProgressChanged after each block. A handler that
-    ''' sets Cancel stops it; an unfinished file is deleted. True once the whole file has arrived.
+    ''' Downloads url into fullFilePath through the foundation's Http, raising ProgressChanged after
+    ''' each block. A handler that sets Cancel stops it. True once the whole file has arrived.
     ''' </summary>
     Public Function DownLoad(ByVal url As [String], ByVal fullFilePath As [String]) As [Boolean]
-        Dim completed As [Boolean] = False
-        Try
-            Dim request As HttpWebRequest = CType(WebRequest.Create(url), HttpWebRequest)
-            If mUserReferer Then request.Referer = mReferer
-            Using response As WebResponse = request.GetResponse(), input As Stream = response.GetResponseStream(), _
-                  output As New FileStream(fullFilePath, FileMode.Create)
-                Dim buffer(8191) As Byte
-                Dim received As Long = 0
-                Dim watch As Stopwatch = Stopwatch.StartNew()
-                Do
-                    Dim count As Integer = input.Read(buffer, 0, buffer.Length)
-                    If count <= 0 Then
-                        completed = True
-                        Exit Do
-                    End If
-                    output.Write(buffer, 0, count)
-                    received += count
-                    Dim args As New DownLoadEventArgs(url, fullFilePath, Path.GetFileName(fullFilePath), response.ContentLength, _
-                                                      received, CLng(received / Math.Max(watch.Elapsed.TotalSeconds, 0.001)))
-                    RaiseEvent ProgressChanged(Me, args)
-                    If args.Cancel Then Exit Do
-                Loop
-            End Using
-        Catch ex As Exception
-            completed = False
-        End Try
-        If Not completed AndAlso File.Exists(fullFilePath) Then File.Delete(fullFilePath)
-        Return completed
+        Dim loader As New PriviZo.Misc.Foundation.Http(mUserReferer)
+        AddHandler loader.ProgressChanged, Sub(sender, e)
+                                               Dim args As New DownLoadEventArgs(e.RequestUrl, e.FullFilePath, e.FileName, e.Length, e.ReceiveLength)
+                                               RaiseEvent ProgressChanged(Me, args)
+                                               e.Cancel = args.Cancel
+                                           End Sub
+        Return loader.DownLoad(url, fullFilePath)
     End Function
 
 

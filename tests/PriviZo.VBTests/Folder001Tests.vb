@@ -60,12 +60,16 @@ Public Class Folder001Tests
             Using server As FileServer = Folder018Tests.StartServer(root)
                 Settings.Default("ConnectTestUrl") = server.Url & "Packages"
                 Assert.True(Http.IsConnected)
+                ' Progress and Cancel pass through 018's download: stopping at the last block leaves no file.
                 Dim progress As New List(Of Long)
                 Dim client As New Http()
-                AddHandler client.ProgressChanged, Sub(s, e) progress.Add(e.ReceiveLength)
-                Assert.True(client.DownLoad(server.Url & "Packages", Path.Combine(root, "got")))
+                AddHandler client.ProgressChanged, Sub(s, e)
+                                                       progress.Add(e.ReceiveLength)
+                                                       e.Cancel = e.ReceiveLength = 10000
+                                                   End Sub
+                Assert.False(client.DownLoad(server.Url & "Packages", Path.Combine(root, "got")))
                 Assert.Equal(10000L, progress.Last())
-                Assert.Equal(10000L, New FileInfo(Path.Combine(root, "got")).Length)
+                Assert.False(IO.File.Exists(Path.Combine(root, "got")))
             End Using
             Assert.False(Http.IsConnected)
         Finally
