@@ -7,16 +7,13 @@ Partial Public Class UrlDecoder
     Private Sub DecodeUrl(ByVal url As String)
         m_strUrl = url
         colKeys = New Collection
-        Dim names As New List(Of String)
         If url IsNot Nothing AndAlso url.StartsWith(IDENTIFICATION_MARK, StringComparison.OrdinalIgnoreCase) Then
             For Each pair As String In url.Substring(IDENTIFICATION_MARK.Length).TrimStart("/"c, "?"c).Split("&"c)
                 Dim i As Integer = pair.IndexOf("="c)
                 If i <= 0 OrElse colKeys.Contains(pair.Substring(0, i)) Then Continue For
                 colKeys.Add(Uri.UnescapeDataString(pair.Substring(i + 1).Replace("+", " ")), pair.Substring(0, i))
-                names.Add(pair.Substring(0, i))
             Next
         End If
-        m_strKey = names.ToArray()
     End Sub
 
     ''' <summary>
@@ -26,15 +23,6 @@ Partial Public Class UrlDecoder
         Get
             If colKeys.Contains(key) Then Return CStr(colKeys(key))
             Return ""
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' The keys of the link decoded last, in their order.
-    ''' </summary>
-    Public Shared ReadOnly Property Keys() As String()
-        Get
-            Return m_strKey
         End Get
     End Property
 

@@ -17,15 +17,13 @@ Public Class Folder018Tests
     End Function
 
     <Fact>
-    Public Sub UrlDecoderSplitsTheLinkIntoItsKeys()
+    Public Sub UrlDecoderReadsTheValuesOfTheLink()
         Dim link As New UrlDecoder("91mobile://action=install&name=Panda%20Reader&id=12&action=remove")
-        Assert.Equal({"action", "name", "id"}, UrlDecoder.Keys)
         Assert.Equal("install", link("ACTION"))
         Assert.Equal("Panda Reader", link("name"))
         Assert.Equal("", link("missing"))
 
         Dim other As New UrlDecoder("http://host/?action=install")
-        Assert.Empty(UrlDecoder.Keys)
         Assert.Equal("", other("action"))
     End Sub
 
