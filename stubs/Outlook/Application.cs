@@ -16,10 +16,9 @@ namespace Outlook
 
         public NameSpace GetNamespace(string type) { return mapi; }
 
-        /// <summary>A new item (1 = appointment) that goes to the default calendar when saved.</summary>
+        /// <summary>A new appointment (1) that goes to the default calendar when saved.</summary>
         public AppointmentItem CreateItem(int itemType)
         {
-            if (itemType != 1) throw new COMException("Only appointment items are held.");
             return new AppointmentItem(mapi.GetDefaultFolder(9));
         }
     }
@@ -30,16 +29,12 @@ namespace Outlook
 
         public NameSpace Session { get { return this; } }
 
-        /// <summary>9 = calendar, 10 = contacts, 13 = tasks.</summary>
+        /// <summary>9 = calendar, 10 = contacts.</summary>
         public MAPIFolder GetDefaultFolder(int folderType)
         {
             MAPIFolder folder;
             if (!defaults.TryGetValue(folderType, out folder))
-            {
-                string name = folderType == 9 ? "Calendar" : folderType == 10 ? "Contacts" : folderType == 13 ? "Tasks" : null;
-                if (name == null) throw new COMException("No such default folder: " + folderType);
-                defaults[folderType] = folder = new MAPIFolder(name);
-            }
+                defaults[folderType] = folder = new MAPIFolder(folderType == 9 ? "Calendar" : "Contacts");
             return folder;
         }
     }
