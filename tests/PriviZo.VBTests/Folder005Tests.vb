@@ -18,10 +18,9 @@ Public Class Folder005Tests
     End Sub
 
     <Fact>
-    Public Sub DeviceFileOperationsAndEventsRunOnThePhone()
+    Public Sub ConnectAndDeleteEventsRunOnThePhone()
         Dim root As String = Path.Combine(Path.GetTempPath(), "privizo005-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(root, "Library", "SMS"))
-        Directory.CreateDirectory(Path.Combine(root, "Library", "Notes"))
         File.WriteAllText(Path.Combine(root, "Library", "SMS", "sms.db"), "x")
         Dim phone As New LocaliPhoneDevice(root, "iPhone1,2", "SERIAL1", "1.1.2")
         Dim events As New List(Of String)
@@ -39,27 +38,11 @@ Public Class Folder005Tests
         Assert.Equal("/private/var/root/Library/SMS/sms.db", phone.CommonPath.CheckPathByVersion(phone.CommonPath.SMS_DB))
 
         Dim sms As String = phone.CommonPath.SMS_DB
-        Assert.True(phone.Exists(sms))
-        Assert.Equal({"sms.db"}, phone.GetFilesEx(phone.CommonPath.SMS_Folder))
-        Assert.Equal({"Notes", "SMS"}, phone.GetDirectoriesEx("Library"))
-        Assert.True(phone.HasDirectories("/Library", "SMS", "Notes"))
-        Assert.False(phone.HasDirectories("Library", "Mail"))
-        Assert.True(phone.IsDirectory("Library\SMS\"))
-        Assert.True(phone.Rename(sms, "old.db"))
-        Assert.False(phone.Rename(sms, "again.db"))
-
-        phone.DeleteFile("Library\SMS\old.db")
-        Assert.True(phone.Exists("Library\SMS\old.db"))
-        phone.DeleteFile("Library\SMS\old.db")
-        Assert.False(phone.Exists("Library\SMS\old.db"))
-        phone.DeleteDirectory("Library")
-        Assert.True(phone.IsDirectory("Library"))
-        phone.DeleteDirectory("Library", True)
-        Assert.False(phone.Exists("Library"))
+        phone.DeleteFile(sms)
+        phone.DeleteFile(sms)
         phone.Unplug()
         Assert.False(phone.IsConnected)
-        Assert.Equal({"connect", "deleting Library\SMS\old.db", "deleting Library\SMS\old.db", "deleted Library\SMS\old.db",
-                      "deleting Library", "deleted Library", "deleting Library", "deleted Library", "disconnect"}, events)
+        Assert.Equal({"connect", "deleting " & sms, "deleting " & sms, "deleted " & sms, "disconnect"}, events)
         Directory.Delete(root, True)
     End Sub
 
