@@ -1,4 +1,3 @@
-using System;
 using PriviZo.Platform.Android.AndroidInterface;
 
 namespace PriviZo.Platform.Android.AndroidProvider
@@ -9,7 +8,6 @@ namespace PriviZo.Platform.Android.AndroidProvider
     public class SmsContext : IStreamData
     {
         public static readonly string[] COLUMNS = { "_id", "address", "body", "date", "type", "read" };
-        private static readonly DateTime EPOCH = new DateTime(1970, 1, 1, 0, 0, 0, DateTimeKind.Utc);
 
         private int id;
         private string number = string.Empty;
@@ -23,14 +21,6 @@ namespace PriviZo.Platform.Android.AndroidProvider
         public string Body { get { return body; } }
         public SmsType Type { get { return type; } }
         public bool Read { get { return read; } }
-
-        /// <summary>
-        /// 手机上的时间是 1970 年起的毫秒数（UTC）
-        /// </summary>
-        public DateTime Date
-        {
-            get { return EPOCH.AddMilliseconds(date).ToLocalTime(); }
-        }
 
         public void ToStream(ByteWriter writer)
         {

@@ -49,12 +49,6 @@ namespace PriviZo.Platform.Android.AndroidProvider
             dic[sms.Id] = sms;
         }
 
-        public new bool Remove(SmsContext sms)
-        {
-            dic.Remove(sms.Id);
-            return base.Remove(sms);
-        }
-
         /// <summary>
         /// 按短信 id 查找，没有时为 null
         /// </summary>

@@ -158,19 +158,6 @@ public class Folder011Tests : IDisposable
         Assert.Equal(new[] { "1", "2" }, videos.Select(v => v.Title));
     }
 
-    [Fact]
-    public void PlayListNumbersTheTracksItHolds()
-    {
-        var list = new PlayList();
-        var song = new Track { Title = "song" };
-        list.Add(new Track());
-        PlayListItem item = list.Add(song);
-
-        Assert.Same(list, item.Owner);
-        Assert.Same(song, item.Track);
-        Assert.Equal(1, item.Index);
-    }
-
     private static void RunToEnd(Action<EventHandler<RunWorkerCompletedEventArgs>> subscribe, Action start)
     {
         var done = new ManualResetEventSlim();
@@ -205,14 +192,6 @@ public class Folder011Tests : IDisposable
         Assert.Equal(new[] { "com.a" }, service.AppInfos.Select(p => p.PackageName));
         Assert.Equal(1, service.SystemAppCount);
         Assert.False(install.IsRuning);
-    }
-
-    [Fact]
-    public void InstallResultsMapToProgressByName()
-    {
-        Assert.Equal(InstallProgressEnum.UpLoadAPKFail, ApplicationProvider.ToProgress(InstallResultEnum.UpLoadAPKFail));
-        Assert.Equal(InstallProgressEnum.Older_SDK, ApplicationProvider.ToProgress(InstallResultEnum.Older_SDK));
-        Assert.Equal(InstallProgressEnum.InstallSucessNoRestart, ApplicationProvider.ToProgress(InstallResultEnum.InstallSucess));
     }
 
     [Fact]

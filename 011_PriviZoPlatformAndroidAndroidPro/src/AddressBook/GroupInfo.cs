@@ -6,18 +6,11 @@ namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
     public class GroupInfo
     {
         private int _id;
-        private string _name = string.Empty;
 
         public int ID
         {
             get { return _id; }
             set { _id = value; }
-        }
-
-        public string Name
-        {
-            get { return _name; }
-            set { _name = value; }
         }
     }
 }

@@ -20,11 +20,6 @@ namespace PriviZo.Platform.Android.AndroidProvider.Application
             get { return package.PackageName; }
         }
 
-        public string Path
-        {
-            get { return package.Path; }
-        }
-
         /// <summary>
         /// 装在 /system/ 下的是系统程序
         /// </summary>

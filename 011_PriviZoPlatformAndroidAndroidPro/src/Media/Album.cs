@@ -5,12 +5,5 @@ namespace PriviZo.Platform.Android.AndroidProvider.Media
     /// </summary>
     public class Album : PriviZo.Platform.Android.AndroidProvider.Voice.Album
     {
-        int id;
-
-        public int Id
-        {
-            get { return id; }
-            set { id = value; }
-        }
     }
 }

@@ -5,14 +5,7 @@ namespace PriviZo.Platform.Android.AndroidProvider.Media
     /// </summary>
     public class Artist
     {
-        int id;
         string name = string.Empty;
-
-        public int Id
-        {
-            get { return id; }
-            set { id = value; }
-        }
 
         public string Name
         {

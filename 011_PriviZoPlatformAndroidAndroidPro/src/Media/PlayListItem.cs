@@ -22,19 +22,16 @@ namespace PriviZo.Platform.Android.AndroidProvider.Media
 
         public int Id
         {
-            get { return id; }
             set { id = value; }
         }
 
         public int Index
         {
-            get { return index; }
             set { index = value; }
         }
 
         public Track Track
         {
-            get { return track; }
             set { track = value; }
         }
     }

@@ -5,14 +5,7 @@ namespace PriviZo.Platform.Android.AndroidProvider.Media
     /// </summary>
     public class Video
     {
-        int id;
         string title = string.Empty;
-
-        public int Id
-        {
-            get { return id; }
-            set { id = value; }
-        }
 
         public string Title
         {
