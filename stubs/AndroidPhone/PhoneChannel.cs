@@ -1,12 +1,11 @@
 // Stand-in for a channel to the phone's daemon. A query answers from the phone's tables: an Int32
 // row count, then each asked column of each row in its own type (string, Int32, Int64, Boolean, or
-// Int32 length and bytes). A command is: verb (insert, update, delete), table, condition, Int32
-// count, then count times column, JavaTypes tag, value; it answers the Int32 number of rows it
-// touched and raises Notify. A condition is col=value[ AND ...]; a sort is col [DESC].
+// Int32 length and bytes). A command is: verb (insert), table, condition, Int32 count, then count
+// times column, JavaTypes tag, value; it answers the Int32 number of rows it touched. A condition
+// is col=value[ AND ...]; a sort is col [DESC].
 using System;
 using System.Collections.Generic;
 using System.IO;
-using System.Net.Sockets;
 using PriviZo.Platform.Android.AndroidInterface;
 
 namespace AndroidPhone
@@ -61,7 +60,7 @@ namespace AndroidPhone
             ByteReader command = Reader(writer);
             string verb = command.ReadString();
             string table = command.ReadString();
-            string condition = command.ReadString();
+            command.ReadString();
             var values = new Dictionary<string, object>();
             for (int n = command.ReadInt32(); n > 0; n--)
             {
@@ -69,33 +68,10 @@ namespace AndroidPhone
                 values[column] = Read(command, (JavaTypes)command.ReadByte());
             }
             List<Dictionary<string, object>> rows = Rows(table);
-            int touched = 0;
-            if (verb == "insert")
-            {
-                rows.Add(values);
-                touched = 1;
-            }
-            else if (verb == "update")
-            {
-                foreach (Dictionary<string, object> row in rows.FindAll(r => Matches(r, condition)))
-                {
-                    foreach (KeyValuePair<string, object> value in values) row[value.Key] = value.Value;
-                    touched++;
-                }
-            }
-            else if (verb == "delete")
-                touched = rows.RemoveAll(r => Matches(r, condition));
-            else
-                Fail("unknown command: " + verb);
-
+            if (verb != "insert") Fail("unknown command: " + verb);
+            rows.Add(values);
             var reply = new ByteWriter();
-            reply.Write(touched);
-            if (Notify != null)
-            {
-                var note = new ByteWriter();
-                note.Write(table);
-                Notify(this, new NotifyEventArgs(SocketError.Success, Reader(note)));
-            }
+            reply.Write(1);
             return Reader(reply);
         }
 
