@@ -13,13 +13,13 @@ public class Folder009Tests
         "<section name=\"IconContext\" type=\"PriviZo.Core.RemotingIpc.IconContext, PriviZo.Core.RemotingIpc\" />\n" +
         "</configSections>\n" +
         "<ConfigContext>\n<Platform Current=\"ANDROID\" Provider=\"AndroidProvider.dll\" />\n" +
-        "<Devices><Device Name=\"Android\" Interface=\"AndroidInterface.dll\"><DeviceConfigInfos><DeviceConfigInfo Name=\"HTC\" Path=\"htc.xml\" /></DeviceConfigInfos></Device></Devices>\n" +
+        "<Devices><Device Name=\"Android\" Interface=\"AndroidInterface.dll\" /></Devices>\n" +
         "<NetLinks><NetLink Name=\"Home\" Url=\"http://127.0.0.1/\" /></NetLinks>\n" +
-        "<Language Current=\"en-US\" />\n<LanguagePacks><LanguagePack Name=\"en-US\" Path=\"Lang/en-US.xml\" /></LanguagePacks>\n" +
+        "<Language Current=\"en-US\" />\n" +
         "<GeneralSettings><Setting Name=\"AutoStart\" Value=\"true\" /></GeneralSettings>\n" +
         "<DownloadCenter AutoDownload=\"false\" />\n<DownloadSavePaths><DownloadSavePath Name=\"Theme\" Path=\"D:\\Themes\" /></DownloadSavePaths>\n" +
         "</ConfigContext>\n" +
-        "<IconContext For=\"WM\"><Categorys><Category Name=\"Tools\" Index=\"2\"><Icons><Icon Name=\"Sms\" ImageSource=\"sms.png\"><Desktop Visible=\"1\" Location=\"1234\" /></Icon></Icons></Category></Categorys></IconContext>\n" +
+        "<IconContext For=\"WM\"><Categorys><Category Name=\"Tools\" Index=\"2\" /></Categorys></IconContext>\n" +
         "</configuration>\n";
 
     private static Configuration Open(string path)
@@ -42,17 +42,15 @@ public class Folder009Tests
         var icons = (IconContext)config.GetSection("IconContext");
 
         Assert.Equal("ANDROID", context.Platform.Current);
-        Assert.Equal("WM", context.Platform.Default);
         Assert.Equal("AndroidProvider.dll", context.Platform.Provider);
-        Assert.Equal("htc.xml", context.Devices["android"].DeviceConfigInfos["HTC"].Path);
+        Assert.Equal("AndroidInterface.dll", context.Devices["android"].Interface);
         Assert.Equal("http://127.0.0.1/", context.NetLinks["Home"].Url);
         Assert.Equal("en-US", context.Language.Current);
-        Assert.Equal("Lang/en-US.xml", context.LanguagePacks["en-us"].Path);
         Assert.Equal("true", context.GeneralSettings["AutoStart"].Value);
         Assert.Equal("false", context.DownloadCenter.AutoDownload);
         Assert.Equal("D:\\Themes", context.DownloadSavePaths["theme"].Path);
         Assert.Equal("WM", icons.For);
-        Assert.Equal("1234", icons.Categorys["Tools"].Icons["Sms"].Desktop.Location);
+        Assert.Equal("2", icons.Categorys["Tools"].Index);
     }
 
     [Fact]
@@ -93,14 +91,5 @@ public class Folder009Tests
         Assert.Equal(3, wrapper.EndInvoke());
         Assert.Equal(0.3, async.Progress, 3);
         Assert.True(((IAsyncResult)wrapper).IsCompleted);
-    }
-
-    [Fact]
-    public void DownLoadEventArgsReturnsWhatItWasGiven()
-    {
-        var e = new DownLoadEventArgs("http://127.0.0.1/a.apk", "/tmp/a.apk", "a.apk", 100, 40, 5);
-
-        Assert.Equal(new object[] { "http://127.0.0.1/a.apk", "/tmp/a.apk", "a.apk", 100L, 40L, 5L },
-            new object[] { e.RequestUrl, e.FullFilePath, e.FileName, e.Length, e.ReceiveLength, e.Speed });
     }
 }

@@ -139,7 +139,6 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Path")]
 		public string Path {
-			get { return (string)this["Path"]; }
 			set{
 				this["Path"] = value;
 			}
@@ -364,7 +363,6 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Default", DefaultValue="WM")]
 		public string Default {
-			get { return (string)this["Default"]; }
 			set{
 				this["Default"] = value;
 			}
@@ -381,56 +379,48 @@ namespace PriviZo.Core.RemotingIpc{
 	public class DownloadTaskEventArgs{
 		#region 属性设置 
 		public int ID {
-			get { return _ID; }
 			set {
 				_ID = value;
 			}
 		}
 		
 		public DownloadPriority Priority {
-			get { return _Priority; }
 			set {
 				_Priority = value;
 			}
 		}
 		
 		public long FileSize {
-			get { return _FileSize; }
 			set {
 				_FileSize = value;
 			}
 		}
 		
 		public DateTime CompletedTime {
-			get { return _CompletedTime; }
 			set {
 				_CompletedTime = value;
 			}
 		}
 		
 		public double Progress {
-			get { return _Progress; }
 			set {
 				_Progress = value;
 			}
 		}
 		
 		public double Rate {
-			get { return _Rate; }
 			set {
 				_Rate = value;
 			}
 		}
 		
 		public DownloadState State {
-			get { return _State; }
 			set {
 				_State = value;
 			}
 		}
 
 		public string SavePath {
-			get { return _SavePath; }
 			set {
 				_SavePath = value;
 			}
@@ -568,7 +558,6 @@ namespace PriviZo.Core.RemotingIpc{
 		}
 
 		public bool Installed {
-			get { return _installed; }
 			set {
 				_installed = value;
 			}
@@ -812,7 +801,6 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Location")]
 		public string Location {
-			get { return (string)this["Location"]; }
 			set{
 				this["Location"] = value;
 			}
@@ -837,7 +825,6 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Index")]
 		public string Index {
-			get { return (string)this["Index"]; }
 			set{
 				this["Index"] = value;
 			}
@@ -863,7 +850,6 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Index")]
 		public string Index {
-			get { return (string)this["Index"]; }
 			set{
 				this["Index"] = value;
 			}
@@ -960,7 +946,6 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Menu")]
 		public MenuConfigInfo Menu {
-			get { return (MenuConfigInfo)this["Menu"]; }
 			set{
 				this["Menu"] = value;
 			}
@@ -1045,7 +1030,6 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Icons")]
 		public IconConfigInfoCollection Icons {
-			get { return (IconConfigInfoCollection)this["Icons"]; }
 			set{
 				this["Icons"] = value;
 			}
@@ -1173,7 +1157,6 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("AssemblyBinding")]
 		public AssemblyBinding AssemblyBinding {
-			get { return (AssemblyBinding)this["AssemblyBinding"]; }
 			set{
 				this["AssemblyBinding"] = value;
 			}
@@ -1203,7 +1186,6 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("PrivatePath")]
 		public string PrivatePath {
-			get { return (string)this["PrivatePath"]; }
 			set{
 				this["PrivatePath"] = value;
 			}
@@ -1333,7 +1315,6 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Path")]
 		public string Path {
-			get { return (string)this["Path"]; }
 			set{
 				this["Path"] = value;
 			}
@@ -1382,7 +1363,6 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Path")]
 		public string Path {
-			get { return (string)this["Path"]; }
 			set{
 				this["Path"] = value;
 			}
@@ -1489,7 +1469,6 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("DeviceConnectModes")]
 		public DeviceConnectModeCollection DeviceConnectModes {
-			get { return (DeviceConnectModeCollection)this["DeviceConnectModes"]; }
 			set{
 				this["DeviceConnectModes"] = value;
 			}
@@ -1638,7 +1617,6 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		[ConfigurationProperty("Default", DefaultValue="zh-CN")]
 		public string Default {
-			get { return (string)this["Default"]; }
 			set{
 				this["Default"] = value;
 			}
@@ -1932,21 +1910,18 @@ namespace PriviZo.Core.RemotingIpc{
 		}
 
 		public long ReceiveLength {
-			get { return _receiveLength; }
 			set {
 				this._receiveLength = value;
 			}
 		}
 
 		public long Speed {
-			get { return _speed; }
 			set {
 				this._speed = value;
 			}
 		}
 		
 		public bool Cancel {
-			get { return _cancel; }
 			set {
 				this._cancel = value;
 			}
