@@ -21,5 +21,19 @@ namespace PriviZo.Platform.Android.AndroidInterface
             // NotSupportedException.
             get { return BaseStream.Length - BaseStream.Position; }
         }
+
+        /// <summary>
+        /// True when the next bytes equal the given marker; the read position is left where it was.
+        /// </summary>
+        public bool Peek(byte[] marker)
+        {
+            if (Available < marker.Length) return false;
+            long position = BaseStream.Position;
+            byte[] next = ReadBytes(marker.Length);
+            BaseStream.Seek(position, SeekOrigin.Begin);
+            for (int i = 0; i < marker.Length; i++)
+                if (next[i] != marker[i]) return false;
+            return true;
+        }
     }
 }

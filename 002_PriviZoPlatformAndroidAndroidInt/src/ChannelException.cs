@@ -42,7 +42,7 @@ namespace PriviZo.Platform.Android.AndroidInterface {
         public void ToStream(ByteWriter writer) {
             writer.Write(TOKEN);
             writer.Write(errorCode);
-            writer.Write(message ?? string.Empty);
+            writer.Write(message);
         }
     }
 }
