@@ -14,13 +14,12 @@ namespace MobileDeviceHelper
 {
     /// <summary>
     /// The helper's IPC server: on the PcSuiteServer port it publishes itself as the IIPCMessage
-    /// server and its download manager; it keeps the registered suite processes with their state
-    /// and phone, and tells every subscriber of devices, suites and resources.
+    /// server and its download manager; it keeps the phones the suites registered and tells every
+    /// subscriber of devices, suites and resources.
     /// </summary>
     public class DeamonManager : MarshalByRefObject, IIPCMessage
     {
         private IpcChannel mChannel;
-        private readonly Dictionary<int, PCSuiteState> mSuites = new Dictionary<int, PCSuiteState>();
         private readonly Dictionary<int, IDeviceProxy> mDevices = new Dictionary<int, IDeviceProxy>();
 
         public event EventHandler<DeviceActivedEventArgs> DeviceActived;
@@ -38,9 +37,6 @@ namespace MobileDeviceHelper
         public ConfigManager Config { get; private set; }
 
         public DownloadManager DownloadManager { get; private set; }
-
-        /// <summary>The registered suites and their state.</summary>
-        public Dictionary<int, PCSuiteState> Suites { get { lock (mSuites) return new Dictionary<int, PCSuiteState>(mSuites); } }
 
         /// <summary>The phones the suites registered, by process id.</summary>
         public Dictionary<int, IDeviceProxy> Devices { get { lock (mDevices) return new Dictionary<int, IDeviceProxy>(mDevices); } }
@@ -102,14 +98,9 @@ namespace MobileDeviceHelper
                     Raise(DeviceActived, new DeviceActivedEventArgs { ProcessId = device.Key, SerialNo = proxy.DisplayName });
         }
 
-        /// <summary>UNKNOW means the suite has closed: it and its phone are forgotten.</summary>
+        /// <summary>UNKNOW means the suite has closed: its phone is forgotten.</summary>
         public void SendMessage(int processId, PCSuiteState state)
         {
-            lock (mSuites)
-            {
-                if (state == PCSuiteState.UNKNOW) mSuites.Remove(processId);
-                else mSuites[processId] = state;
-            }
             if (state == PCSuiteState.UNKNOW)
                 RegisterDataTransport(processId, null);
         }
@@ -128,9 +119,7 @@ namespace MobileDeviceHelper
             switch ((MessageId)id)
             {
                 case MessageId.Register:
-                    int processId = (int)ht["ProcessId"];
-                    SendMessage(processId, PCSuiteState.FREE);
-                    Raise(SuiteActived, new SuiteActivedEventArgs(processId));
+                    Raise(SuiteActived, new SuiteActivedEventArgs((int)ht["ProcessId"]));
                     break;
                 case MessageId.InstallOrSettingOrUpload:
                     SendResource((string)ht["FileName"], (Catagory)ht["Catagory"], (ResourcesAction)ht["ResourcesAction"]);

@@ -15,15 +15,10 @@ namespace MobileDeviceHelper
 
         public static void WriteLog(Exception ex)
         {
-            WriteLog(LogLevel.Error, ex.ToString());
-        }
-
-        public static void WriteLog(LogLevel level, string text)
-        {
             lock (mLock)
             {
                 Directory.CreateDirectory(Path.GetDirectoryName(LogFile));
-                File.AppendAllText(LogFile, string.Format("{0:yyyy-MM-dd HH:mm:ss} [{1}] {2}{3}", DateTime.Now, level, text, Environment.NewLine));
+                File.AppendAllText(LogFile, string.Format("{0:yyyy-MM-dd HH:mm:ss} [{1}] {2}{3}", DateTime.Now, LogLevel.Error, ex, Environment.NewLine));
             }
         }
     }

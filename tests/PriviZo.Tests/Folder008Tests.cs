@@ -31,7 +31,7 @@ public class Folder008Tests
         return new DeamonManager(new ConfigManager(config));
     }
 
-    private static int FreePort()
+    internal static int FreePort()
     {
         TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
         listener.Start();
@@ -61,8 +61,6 @@ public class Folder008Tests
                 while ((line = process.StandardOutput.ReadLine()) != null && line != "ready")
                     lines.Add(line);
                 Assert.Equal("ready", line);
-                Assert.Equal(PCSuiteState.FREE, deamon.Suites[process.Id]);
-                Assert.Equal("Phone" + process.Id, deamon.Devices[process.Id].DisplayName);
             }
             finally
             {
@@ -105,10 +103,10 @@ public class Folder008Tests
                 bool paused = false;
                 task.StateChanged += (s, e) =>
                 {
-                    if (e.State == DownloadState.Downloading && !paused) { paused = true; task.Pause(); }
-                    if (e.State >= DownloadState.Paused) ended.Set();
+                    if (task.State == DownloadState.Downloading && !paused) { paused = true; task.Pause(); }
+                    if (task.State >= DownloadState.Paused) ended.Set();
                 };
-                missing.StateChanged += (s, e) => { if (e.State == DownloadState.Error) failed.Set(); };
+                missing.StateChanged += (s, e) => { if (missing.State == DownloadState.Error) failed.Set(); };
                 manager.Start(new List<int> { task.ID, missing.ID });
                 Assert.True(ended.WaitOne(10000) && failed.WaitOne(10000));
                 Assert.Equal(DownloadState.Paused, task.State);

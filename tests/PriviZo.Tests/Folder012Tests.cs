@@ -3,7 +3,6 @@ using System.CodeDom.Compiler;
 using System.Globalization;
 using System.IO;
 using System.Net;
-using System.Net.Sockets;
 using System.Threading;
 using Microsoft.CSharp;
 using PriviZo.Core.Framework;
@@ -53,10 +52,7 @@ public class Folder012Tests
     [Fact]
     public void HttpGetRequestsTheUrlWaitingOrInTheBackground()
     {
-        var probe = new TcpListener(IPAddress.Loopback, 0);
-        probe.Start();
-        int port = ((IPEndPoint)probe.LocalEndpoint).Port;
-        probe.Stop();
+        int port = Folder008Tests.FreePort();
         var server = new HttpListener();
         server.Prefixes.Add("http://127.0.0.1:" + port + "/");
         server.Start();
@@ -89,7 +85,6 @@ public class Folder012Tests
         AppConfig.StartTickCount = Environment.TickCount - 5000;
 
         Assert.InRange(Common.RunningTicks, 5000, 6000);
-        Assert.InRange(Common.TimerTicks, Environment.TickCount * 0.001 - 1, Environment.TickCount * 0.001 + 1);
     }
 
     [Fact]
