@@ -93,20 +93,10 @@ namespace PriviZo.Core.Provider.UI
             this.Cursor = System.Windows.Input.Cursors.Hand;
         }
         /// <summary>
-        /// The texts in the language of the LanguageService where one is handed in.
-        /// </summary>
-        public LanguageService LanguageService
-        {
-            set { _languageService = value; }
-        }
-
-        /// <summary>
         /// Shows the track's titles and its album picture.
         /// </summary>
         private void InitControls()
         {
-            if (_languageService != null)
-                global::Language.Resources.Culture = _languageService.Culture;
             Title = global::Language.Resources.AlbumProperty_Title;
             txtTrackTitle.Text = _trackTitle;
             txtAlbumTitle.Text = _albumTitle;

@@ -38,8 +38,7 @@ namespace PriviZo.Core.Provider.UI
             this.wbWebSite.ScriptErrorsSuppressed = true;
             this.wbWebSite.Navigating += wbWebSite_Navigating;
             this.wbWebSite.DocumentCompleted += wbWebSite_DocumentCompleted;
-            // Commands from the back end, and the replies sent to it, which the store page gets too.
-            ResourceService.ResourceServices.XmlReceived += element => this.Dispatcher.Invoke(new ThreadStart(() => XmlReceiver_App(element)));
+            // The replies sent to the back end, which the store page gets too.
             ResourceService.ResourceServices.CommandSent += element => this.Dispatcher.Invoke(new ThreadStart(() => PostToBrowser(element.Name, element.Xml)));
             NetworkChange.NetworkAvailabilityChanged += (s, e) => { if (e.IsAvailable) ConnectionReconnected(); else connection_Disconnetted(); };
             ShowHtmlCode();

@@ -33,15 +33,6 @@ namespace PriviZo.Core.Provider.UI
             set { _height = value; }
         }
 
-        public bool IsChecked
-        {
-            get { return _isChecked; }
-            set
-            {
-                _isChecked = value;
-                if (PropertyChanged != null)
-                    PropertyChanged(this, new PropertyChangedEventArgs("IsChecked"));
-            }
-        }
+        public bool IsChecked { get; set; }
     }
 }

@@ -494,8 +494,6 @@ namespace PriviZo.Core.Provider.UI
         private void SelectCutSize(CutSizeItem item)
         {
             if (item == null || !_hasImage) return;
-            foreach (CutSizeItem size in lstCutSize.Items)
-                size.IsChecked = size == item;
             _cutMode = item.Text;
             _isStartCut = true;
             mode_Label.Content = item.Text;

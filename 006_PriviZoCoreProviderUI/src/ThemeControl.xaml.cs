@@ -100,13 +100,13 @@ namespace PriviZo.Core.Provider.UI
             btnDownToPhone.Click += delegate { DownToPhone(); };
             btnClearHistory.Click += delegate { ClearHistory(); };
             rightMenu = new ContextMenu();
-            AddMenuItem(rightMenu, global::Language.Resources.Theme_Active, SetTheme);
-            AddMenuItem(rightMenu, global::Language.Resources.ToolBar_Export, Export);
-            AddMenuItem(rightMenu, global::Language.Resources.ToolBar_Delete, Delete);
+            WallpaperControl.AddMenuItem(rightMenu, global::Language.Resources.Theme_Active, SetTheme);
+            WallpaperControl.AddMenuItem(rightMenu, global::Language.Resources.ToolBar_Export, Export);
+            WallpaperControl.AddMenuItem(rightMenu, global::Language.Resources.ToolBar_Delete, Delete);
             customerPViewer.ListView.ContextMenu = rightMenu;
             luckyRightMenu = new ContextMenu();
-            AddMenuItem(luckyRightMenu, global::Language.Resources.Wallpaper_DownToPhone, DownToPhone);
-            AddMenuItem(luckyRightMenu, global::Language.Resources.Wallpaper_ClearHistory, ClearHistory);
+            WallpaperControl.AddMenuItem(luckyRightMenu, global::Language.Resources.Wallpaper_DownToPhone, DownToPhone);
+            WallpaperControl.AddMenuItem(luckyRightMenu, global::Language.Resources.Wallpaper_ClearHistory, ClearHistory);
             lucklyPViewer.ListView.ContextMenu = luckyRightMenu;
         }
 
@@ -117,13 +117,6 @@ namespace PriviZo.Core.Provider.UI
         {
             mDeviceService = application.GetProvider<DeviceService>();
             LoadCustomerThemes();
-        }
-
-        private static void AddMenuItem(ContextMenu menu, string header, Action action)
-        {
-            MenuItem item = new MenuItem { Header = header };
-            item.Click += delegate { action(); };
-            menu.Items.Add(item);
         }
 
         private void LoadCustomerThemes()

@@ -12,7 +12,7 @@ namespace PriviZo.Core.Provider.UI
         /// The Tag field starts as a boxed false, not null, until a value is set.
         /// </summary>
         private object _obj = false;
-        public bool isEvaluate { get { return _isevaluate; } set { _isevaluate = value; } }
+        public bool isEvaluate { set { _isevaluate = value; } }
         /// <summary>
         /// 保存数据类型
         /// </summary>

@@ -563,7 +563,7 @@ namespace PriviZo.Core.Provider.UI
     }
 
     /// <summary>
-    /// A size in bytes as FileSizeConverter writes it, and such a text back to bytes.
+    /// A size in bytes as FileSizeConverter writes it; one way only.
     /// </summary>
     public partial class FileSizeToStringConverter : System.Windows.Data.IValueConverter
     {
@@ -574,9 +574,7 @@ namespace PriviZo.Core.Provider.UI
 
         public object ConvertBack(object value, Type targetType, object parameter, System.Globalization.CultureInfo culture)
         {
-            string[] parts = ((string)value).Split(' ');
-            int unit = Array.IndexOf(new[] { "B", "KB", "MB", "GB" }, parts[1]);
-            return (long)(double.Parse(parts[0], culture) * Math.Pow(1024, unit));
+            throw new NotSupportedException();
         }
     }
 

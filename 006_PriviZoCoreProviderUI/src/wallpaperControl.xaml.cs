@@ -257,7 +257,7 @@ namespace PriviZo.Core.Provider.UI
             luckPViewer.ListView.ContextMenu = luckRightMenu;
         }
 
-        private static void AddMenuItem(ContextMenu menu, string header, Action action)
+        internal static void AddMenuItem(ContextMenu menu, string header, Action action)
         {
             MenuItem item = new MenuItem { Header = header };
             item.Click += delegate { action(); };

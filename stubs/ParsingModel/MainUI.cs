@@ -34,12 +34,7 @@ namespace ParsingModel.MainUI
     /// <summary>The store's web applications that are being downloaded.</summary>
     public class WebAppCategory
     {
-        public WebAppCategory()
-        {
-            DownLoadingApps = new List<ApplicationItem>();
-        }
-
-        public List<ApplicationItem> DownLoadingApps { get; private set; }
+        private readonly List<ApplicationItem> DownLoadingApps = new List<ApplicationItem>();
 
         /// <summary>Cancels the download of the application with this ID; false when none was downloading.</summary>
         public bool GetCancelApp(string id)

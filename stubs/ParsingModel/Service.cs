@@ -20,11 +20,6 @@ namespace ParsingModel.Provider.Service
         public DateTime DownloadTime { get; set; }
         /// <summary>Checked in a list to be uninstalled.</summary>
         public bool IsChecked { get; set; }
-
-        public override string ToString()
-        {
-            return Name;
-        }
     }
 
     public class AppUpdateInfo
@@ -130,16 +125,8 @@ namespace ParsingModel.Provider.Service
         /// <summary>Installs an application from its package file on the phone; set by the host.</summary>
         public static Action<ApplicationItem, string> InstallApp;
 
-        /// <summary>A command for the screens.</summary>
-        public event Action<NdXmlElement> XmlReceived;
         /// <summary>A command or reply a screen sent.</summary>
         public event Action<NdXmlElement> CommandSent;
-
-        public void ReceiveCommand(NdXmlElement element)
-        {
-            Action<NdXmlElement> handler = XmlReceived;
-            if (handler != null) handler(element);
-        }
 
         public void SendCommand(NdXmlElement element)
         {

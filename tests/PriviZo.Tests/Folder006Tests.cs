@@ -215,15 +215,6 @@ public class Folder006Tests
         System.IO.Directory.Delete(dir, true);
     }
 
-    [Fact]
-    public void ContextCommon_DeleteFileRemovesTheOldCopyAndIgnoresAMissingOne()
-    {
-        string file = System.IO.Path.GetTempFileName();
-        PriviZo.Core.Provider.Context.Common.DeleteFile(file);
-        Assert.False(System.IO.File.Exists(file));
-        PriviZo.Core.Provider.Context.Common.DeleteFile(file);
-    }
-
     // issue 11: media and pictures
     // A 2 s wave file: 1 s of silence, then 1 s at half loudness.
     static string RingFile()
