@@ -76,7 +76,6 @@ namespace MobileDeviceHelper
             row.Rate = task.Rate;
             row.State = task.State;
             row.StateInfo = task.StateInfo;
-            row.CompletedTime = task.CompletedTime;
         }
 
         /// <summary>Reloads the rows from the download manager.</summary>
@@ -91,9 +90,6 @@ namespace MobileDeviceHelper
                 row.FileName = task.FileName;
                 row.SavePath = task.SavePath;
                 row.Catagory = task.Catagory;
-                row.CreateTime = task.CreateTime;
-                row.URL = task.URL;
-                row.Priority = task.Priority;
                 Fill(row, task);
                 row.Endinit();
                 mlstInfo.Add(row);
