@@ -1403,10 +1403,9 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		/// <param name="name">元素的名称</param>
 		public Device(string name, string inter, string provider, string ui, string wifi, string usb, string deviceconfig):base(name){
-			// The wifi and usb arguments are not kept: no property holds them.
+			// Only Interface and CurrentDeviceConfig are stored; the provider, ui, wifi and usb
+			// arguments are accepted but not kept.
 			Interface          = inter;
-			Provider           = provider;
-			UI                 = ui;
 			CurrentDeviceConfig= deviceconfig; 
 		}
 
@@ -1895,18 +1894,18 @@ namespace PriviZo.Core.RemotingIpc{
 	[Serializable]
 	public class DownLoadEventArgs:EventArgs {
 		#region 属性 
-		public string RequestUrl { get { return _requestUrl; } }
+		public string RequestUrl { get; }
 
 		public string FullFilePath {
-			get { return _fullFilePath; }
+			get;
 		}
 
 		public string FileName {
-			get { return _fileName; }
+			get;
 		}
 
 		public long Length { 
-			get { return _length; }
+			get;
 		}
 
 		public long ReceiveLength {
