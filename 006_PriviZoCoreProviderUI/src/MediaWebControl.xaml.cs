@@ -56,7 +56,6 @@ namespace PriviZo.Core.Provider.UI
         /// </summary>
         public string MediaUrl
         {
-            get { return _mediaUrl; }
             set
             {
                 _mediaUrl = value;
