@@ -5,8 +5,6 @@ namespace PriviZo.Core.Framework {
 	/// 程序配置: the program sets StartTickCount when it starts (Common.RunningTicks counts from it)
 	/// </summary>
 	public static class AppConfig {
-		private static int startTickCount = Environment.TickCount;
-
-		public static int StartTickCount { get { return startTickCount; } set { startTickCount = value; } }
+		public static int StartTickCount = Environment.TickCount;
 	}
 }

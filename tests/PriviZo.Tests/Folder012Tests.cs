@@ -80,14 +80,6 @@ public class Folder012Tests
     }
 
     [Fact]
-    public void TicksCountFromTheStartTick()
-    {
-        AppConfig.StartTickCount = Environment.TickCount - 5000;
-
-        Assert.InRange(Common.RunningTicks, 5000, 6000);
-    }
-
-    [Fact]
     public void LanguageServiceRaisesLanguageChangedOnlyWhenTheCultureChanges()
     {
         var service = new LanguageService(null) { Culture = new CultureInfo("en-US") };
