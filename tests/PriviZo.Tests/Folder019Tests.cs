@@ -15,10 +15,7 @@ public class Folder019Tests
     [Fact]
     public void SocketServerHandsOnTheAgentsFrames()
     {
-        var listener = new TcpListener(IPAddress.Loopback, 0);
-        listener.Start();
-        int port = ((IPEndPoint)listener.LocalEndpoint).Port;
-        listener.Stop();
+        int port = Folder008Tests.FreePort();
         var server = SocketServer.Instance;
         var frames = new List<SocketArgs>();
         ConnectArgs connect = null;
