@@ -96,11 +96,11 @@ namespace PriviZo.Core.Provider.UI
 
         /// <summary>
         /// Despite its name, this handler takes key event arguments and raises
-        /// DeleteContactKeyDown.
+        /// DeleteContactKeyDown on the Delete key.
         /// </summary>
         private void ContactDeleteButton_Click(object sender, System.Windows.Input.KeyEventArgs e)
         {
-            if (this.DeleteContactKeyDown != null)
+            if (e.Key == Key.Delete && this.DeleteContactKeyDown != null)
                 this.DeleteContactKeyDown(this, new EventArgs());
         }
 

@@ -48,10 +48,10 @@ namespace PriviZo.Core.Provider.UI
         {
             InitializeComponent();
 
+            _menuItemCommand = new MenuItemCommand(MenuItem_Execute);
             // The control binds to itself, so XAML bindings such as MenuItemCommand resolve
             // against this instance.
             this.DataContext = this;
-            _menuItemCommand = new MenuItemCommand(MenuItem_Execute);
 
             backgroundWorker = new BackgroundWorker();
             // Cancellation and progress are switched on here; calling CancelAsync or

@@ -228,7 +228,7 @@ namespace PriviZo.Core.Provider.UI
             string file = Path.Combine(mApplication.GetProvider<IBackupProvider>().DefaultBackupFolder,
                 "CallRecord_" + DateTime.Now.ToString("yyyyMMddHHmmss") + ".xml");
             Write(mAllItems, file);
-            MessageBox.Show(string.Format(LanguageResources.SMS_Synced, file), LanguageResources.CallHistory_Title);
+            MessageBox.Show(string.Format(LanguageResources.CallHistory_Synced, file), LanguageResources.CallHistory_Title);
         }
 
         private static void Write(IEnumerable<CallHistoryItemViewModel> items, string file)

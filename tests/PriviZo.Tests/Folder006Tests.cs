@@ -16,13 +16,18 @@ public class Folder006Tests
     {
         var contacts = PriviZo.Core.Provider.UI.AddressBook.ContactHelper.ReadVcard(TempFile(
             "BEGIN:VCARD\r\nVERSION:3.0\r\nFN:Zhang\r\n San\r\nitem1.TEL;TYPE=CELL:13812345678\r\nTEL:010-1234\r\nCATEGORIES:Family\r\nEND:VCARD\r\n" +
-            "BEGIN:VCARD\nN:Li;Si;;;\nEND:VCARD\n"));
-        Assert.Equal(2, contacts.Count);
+            "BEGIN:VCARD\nN:Li;Si;;;\nEND:VCARD\n" +
+            "BEGIN:VCARD\r\nVERSION:2.1\r\nN;CHARSET=UTF-8;ENCODING=QUOTED-PRINTABLE:=E8=B5=B5=\r\n=E5=85=AD;;;;\r\nEND:VCARD\r\n" +
+            "BEGIN:VCARD\r\nVERSION:3.0\r\nFN:Wang\\, Wu\r\nCATEGORIES:a\\;b\\\\c\r\nEND:VCARD\r\n"));
+        Assert.Equal(4, contacts.Count);
         Assert.Equal("ZhangSan", contacts[0].Name);
         Assert.Equal("13812345678", contacts[0].Number);
         Assert.Equal("Family", contacts[0].Category);
         Assert.Equal("Si Li", contacts[1].Name);
         Assert.Equal("", contacts[1].Number);
+        Assert.Equal("\u8D75\u516D", contacts[2].Name);
+        Assert.Equal("Wang, Wu", contacts[3].Name);
+        Assert.Equal("a;b\\c", contacts[3].Category);
     }
 
     [Fact]
@@ -37,6 +42,32 @@ public class Folder006Tests
         Assert.Equal("line\nbreak", contacts[1].Number);
         var plain = PriviZo.Core.Provider.UI.AddressBook.ContactHelper.ReadCsv(TempFile("Qian,137\nSun,136\n"));
         Assert.Equal(new[] { "Qian", "Sun" }, plain.ConvertAll(c => c.Name));
+        // Excel on a Chinese system: code page 936 without a byte-order mark; a mark wins over the code page.
+        var gbk = System.Text.Encoding.GetEncoding(936);
+        string file = System.IO.Path.GetTempFileName();
+        System.IO.File.WriteAllText(file, "\u8D75\u516D,137\n", gbk);
+        Assert.Equal("\u8D75\u516D", PriviZo.Core.Provider.UI.AddressBook.ContactHelper.ReadCsv(file, gbk)[0].Name);
+        System.IO.File.WriteAllText(file, "\u8D75\u516D,137\n", System.Text.Encoding.UTF8);
+        Assert.Equal("\u8D75\u516D", PriviZo.Core.Provider.UI.AddressBook.ContactHelper.ReadCsv(file, gbk)[0].Name);
+    }
+
+    [Theory]
+    [InlineData(PriviZo.Core.Provider.UI.ExportType.VCard)]
+    [InlineData(PriviZo.Core.Provider.UI.ExportType.Xml)]
+    [InlineData(PriviZo.Core.Provider.UI.ExportType.Csv)]
+    public void ContactExportIsReadBackByTheImport(PriviZo.Core.Provider.UI.ExportType type)
+    {
+        var contacts = new[] {
+            new PriviZo.Core.Provider.UI.Contact { Name = "Wang, \"Wu\"; \u8D75\\", Number = "138", Category = "Work" },
+            new PriviZo.Core.Provider.UI.Contact { Name = "Li", Number = "139" } };
+        string file = System.IO.Path.GetTempFileName();
+        PriviZo.Core.Provider.UI.AddressBook.ContactHelper.Export(contacts, type, file);
+        var back = type == PriviZo.Core.Provider.UI.ExportType.VCard ? PriviZo.Core.Provider.UI.AddressBook.ContactHelper.ReadVcard(file)
+            : type == PriviZo.Core.Provider.UI.ExportType.Xml ? PriviZo.Core.Provider.UI.AddressBook.ContactHelper.ReadXml(file)
+            : PriviZo.Core.Provider.UI.AddressBook.ContactHelper.ReadCsv(file);
+        Assert.Equal(new[] { contacts[0].Name, "Li" }, back.ConvertAll(c => c.Name));
+        Assert.Equal(new[] { "138", "139" }, back.ConvertAll(c => c.Number));
+        Assert.Equal(new[] { "Work", "" }, back.ConvertAll(c => c.Category));
     }
 
     [Fact]

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Collections.ObjectModel;
 using System.ComponentModel;
 using System.Data;
 using System.Data.SQLite;
@@ -13,7 +14,9 @@ using WPFUILib;
 using Microsoft.Win32;
 using PriviZo.Core.Framework;
 using PriviZo.Core.Framework.Service;
+using PriviZo.Core.Provider.CallRecord;
 using PriviZo.Core.Provider.Contact;
+using PriviZo.Core.Provider.Message;
 using PriviZo.SDK.Utility;
 using LanguageResources = Language.Resources;
 namespace PriviZo.Core.Provider.UI.AddressBook
@@ -22,6 +25,8 @@ namespace PriviZo.Core.Provider.UI.AddressBook
     {
         IApplication mApplication;
         IAddressBookProvider mAddressBookProvider;
+        ISMSProvider mSMSProvider;
+        ICallRecordProvider mCallRecordProvider;
         LanguageService mLanguageService;
         Contacts mContacts = new Contacts();
         List<ContactGroup> mGroups = new List<ContactGroup>();
@@ -32,8 +37,8 @@ namespace PriviZo.Core.Provider.UI.AddressBook
         public event EventHandler<SendSmsEventArgs> SendSmsEvent;
 
         /// <summary>
-        /// The caller hands in the framework: the contacts come from its IAddressBookProvider, the
-        /// texts follow its LanguageService.
+        /// The caller hands in the framework: the contacts come from its IAddressBookProvider, their
+        /// messages and calls from its ISMSProvider and ICallRecordProvider, the texts follow its LanguageService.
         /// </summary>
         public ContactBaseForm(IApplication application)
         {
@@ -41,6 +46,8 @@ namespace PriviZo.Core.Provider.UI.AddressBook
             InitContextMenu();
             mApplication = application;
             mAddressBookProvider = mApplication.GetProvider<IAddressBookProvider>();
+            mSMSProvider = mApplication.GetProvider<ISMSProvider>();
+            mCallRecordProvider = mApplication.GetProvider<ICallRecordProvider>();
             mLanguageService = mApplication.GetService<LanguageService>();
             mLanguageService.LanguageChanged += ContactBaseForm_LanguageChanged;
             SetInterface();
@@ -79,7 +86,10 @@ namespace PriviZo.Core.Provider.UI.AddressBook
             myGroupList.DataContextChanged += tvGroup_DataContextChanged;
             lstCalls.SelectionChanged += lstCalls_SelectionChanged;
             TxtSearch.TextChanged += txtSearch_TextChanged;
-            lstAllContact.SelectionChanged += delegate { if (SelectChanged != null) SelectChanged(this, EventArgs.Empty); };
+            lstAllContact.SelectionChanged += delegate { ShowSmsAndCalls(); if (SelectChanged != null) SelectChanged(this, EventArgs.Empty); };
+            lstAllContact.DeleteContactKeyDown += delegate { DeleteContacts(); };
+            btn_Delete.Command += delegate { DeleteContacts(); };
+            btn_Export.Command += delegate { Export(); };
             myGroupList.SelectionChanged += delegate { if (GroupChanged != null) GroupChanged(this, EventArgs.Empty); };
             btn_Add.Command += delegate { if (NewContact != null) NewContact(this, EventArgs.Empty); };
             btn_Refresh.Command += delegate { ReloadData(); };
@@ -136,6 +146,59 @@ namespace PriviZo.Core.Provider.UI.AddressBook
             btn_AllContactFilter.Content = shown;
             btn_MyGroupFilter.Content = mGroups.Count;
             lblContactCount.Text = string.Format(LanguageResources.ContactBaseForm_ContactCount, shown, mContacts.Count);
+        }
+
+        /// <summary>
+        /// The selected contact's messages (oldest first) and calls (newest first), matched by number.
+        /// </summary>
+        private void ShowSmsAndCalls()
+        {
+            Contact contact = lstAllContact.lstContact.SelectedItem as Contact;
+            string key = contact == null ? string.Empty : SMSHelper.NumberKey(contact.Number);
+            List<SMS> messages = key.Length == 0 ? new List<SMS>()
+                : mSMSProvider.GetSMS().Where(s => SMSHelper.NumberKey(s.Number) == key).OrderBy(s => s.Time).ToList();
+            smsRichList.ItemsSource = messages;
+            emptySmsGrid.Visibility = messages.Count == 0 ? Visibility.Visible : Visibility.Collapsed;
+            _ViewModelCollection = new ObservableCollection<CallHistoryItemViewModel>(key.Length == 0 ? new List<CallHistoryItemViewModel>()
+                : mCallRecordProvider.GetCallRecords().Where(r => SMSHelper.NumberKey(r.Number) == key).OrderByDescending(r => r.StartTime).Select(r => new CallHistoryItemViewModel(r, string.Empty)));
+            lstCalls.ItemsSource = _ViewModelCollection;
+        }
+
+        private List<Contact> SelectedContacts()
+        {
+            return lstAllContact.lstContact.SelectedItems.Cast<Contact>().ToList();
+        }
+
+        /// <summary>
+        /// Deletes the selected contacts from the phone and reads the contacts again.
+        /// </summary>
+        private void DeleteContacts()
+        {
+            List<Contact> contacts = SelectedContacts();
+            if (contacts.Count == 0)
+                return;
+            foreach (Contact contact in contacts)
+                mAddressBookProvider.DeleteContact(contact);
+            ReloadData();
+        }
+
+        /// <summary>
+        /// Writes the selected contacts (all where none is selected) in the format chosen in
+        /// ExportTypeSelector, which offers the formats that the import reads back.
+        /// </summary>
+        private void Export()
+        {
+            List<Contact> contacts = SelectedContacts();
+            if (contacts.Count == 0)
+                contacts = mContacts.ToList();
+            ExportTypeSelector selector = new ExportTypeSelector(ExportType.VCard | ExportType.Xml | ExportType.Csv, ExportType.VCard) { Description = LanguageResources.ContactBaseForm_Export };
+            selector.Closed += delegate
+            {
+                string filter = selector.ExportType == ExportType.VCard ? "vCard (*.vcf)|*.vcf" : selector.ExportType == ExportType.Xml ? "XML (*.xml)|*.xml" : "CSV (*.csv)|*.csv";
+                SaveFileDialog dialog = new SaveFileDialog { Filter = filter };
+                if (selector.ExportType != ExportType.None && dialog.ShowDialog() == true)
+                    ContactHelper.Export(contacts, selector.ExportType, dialog.FileName);
+            };
         }
 
         private void SendSms(Contact contact)

@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Text;
+using System.Text.RegularExpressions;
 using System.Xml.Linq;
 using ExcelDataReader;
 using Microsoft.VisualBasic;
@@ -43,7 +44,8 @@ namespace PriviZo.Core.Provider.UI.AddressBook
 
         /// <summary>
         /// vCard 2.1/3.0: FN (else N's given and family name) is the name, the first TEL the number,
-        /// CATEGORIES the category.
+        /// CATEGORIES the category; QUOTED-PRINTABLE values (in their CHARSET, else UTF-8) and
+        /// backslash escapes are decoded.
         /// </summary>
         public static List<Contact> ReadVcard(string file)
         {
@@ -52,8 +54,12 @@ namespace PriviZo.Core.Provider.UI.AddressBook
             List<string> lines = new List<string>();
             foreach (string line in File.ReadAllLines(file))
             {
+                string last = lines.Count > 0 ? lines[lines.Count - 1] : string.Empty;
+                // A quoted-printable line that ends with = (a soft line break) goes on in the next line.
+                if (last.EndsWith("=") && last.ToUpperInvariant().Contains("QUOTED-PRINTABLE"))
+                    lines[lines.Count - 1] = last.Substring(0, last.Length - 1) + line;
                 // A line that starts with a space or a tab goes on from the line before.
-                if (lines.Count > 0 && line.Length > 0 && (line[0] == ' ' || line[0] == '\t'))
+                else if (lines.Count > 0 && line.Length > 0 && (line[0] == ' ' || line[0] == '\t'))
                     lines[lines.Count - 1] += line.Substring(1);
                 else
                     lines.Add(line);
@@ -63,9 +69,11 @@ namespace PriviZo.Core.Provider.UI.AddressBook
                 int colon = line.IndexOf(':');
                 if (colon < 0)
                     continue;
-                string key = line.Substring(0, colon).Split(';')[0].ToUpperInvariant();
-                key = key.Substring(key.LastIndexOf('.') + 1);
+                string[] parameters = line.Substring(0, colon).ToUpperInvariant().Split(';');
+                string key = parameters[0].Substring(parameters[0].LastIndexOf('.') + 1);
                 string value = line.Substring(colon + 1).Trim();
+                if (parameters.Any(p => p.EndsWith("QUOTED-PRINTABLE")))
+                    value = DecodeQuotedPrintable(value, parameters.Where(p => p.StartsWith("CHARSET=")).Select(p => p.Substring(8)).FirstOrDefault() ?? "UTF-8");
                 if (key == "BEGIN")
                     contact = new Contact();
                 else if (contact == null)
@@ -76,18 +84,61 @@ namespace PriviZo.Core.Provider.UI.AddressBook
                     contact = null;
                 }
                 else if (key == "FN")
-                    contact.Name = value;
+                    contact.Name = Unescape(value);
                 else if (key == "N" && contact.Name.Length == 0)
                 {
-                    string[] parts = value.Split(';');
+                    string[] parts = Regex.Split(value, @"(?<!\\);").Select(Unescape).ToArray();
                     contact.Name = ((parts.Length > 1 ? parts[1] : string.Empty) + " " + parts[0]).Trim();
                 }
                 else if (key == "TEL" && contact.Number.Length == 0)
-                    contact.Number = value;
+                    contact.Number = Unescape(value);
                 else if (key == "CATEGORIES")
-                    contact.Category = value;
+                    contact.Category = Unescape(value);
             }
             return contacts;
+        }
+
+        private static string DecodeQuotedPrintable(string value, string charset)
+        {
+            List<byte> bytes = new List<byte>();
+            for (int i = 0; i < value.Length; i++)
+            {
+                if (value[i] == '=' && i + 2 < value.Length && Uri.IsHexDigit(value[i + 1]) && Uri.IsHexDigit(value[i + 2]))
+                {
+                    bytes.Add(Convert.ToByte(value.Substring(i + 1, 2), 16));
+                    i += 2;
+                }
+                else
+                    bytes.Add((byte)value[i]);
+            }
+            return Encoding.GetEncoding(charset).GetString(bytes.ToArray());
+        }
+
+        /// <summary>
+        /// vCard 3.0: \n is a line break, a backslash before any other character stands for that character.
+        /// </summary>
+        private static string Unescape(string value)
+        {
+            return Regex.Replace(value, @"\\(.)", m => m.Groups[1].Value == "n" || m.Groups[1].Value == "N" ? "\n" : m.Groups[1].Value);
+        }
+
+        /// <summary>
+        /// Writes the contacts in a format that the import reads back: vCard 3.0, XML, or CSV
+        /// (UTF-8 with its byte-order mark).
+        /// </summary>
+        public static void Export(IEnumerable<Contact> contacts, ExportType type, string file)
+        {
+            if (type == ExportType.Xml)
+                new XElement("Contacts", contacts.Select(c => new XElement("Contact", new XElement("Name", c.Name), new XElement("Number", c.Number), new XElement("Category", c.Category)))).Save(file);
+            else if (type == ExportType.Csv)
+                File.WriteAllLines(file, new[] { "Name,Number,Category" }.Concat(contacts.Select(c => string.Join(",", new[] { c.Name, c.Number, c.Category }.Select(v => "\"" + (v ?? string.Empty).Replace("\"", "\"\"") + "\"")))), Encoding.UTF8);
+            else if (type == ExportType.VCard)
+                File.WriteAllText(file, string.Concat(contacts.Select(c => "BEGIN:VCARD\r\nVERSION:3.0\r\nFN:" + Escape(c.Name) + "\r\nTEL:" + Escape(c.Number) + "\r\nCATEGORIES:" + Escape(c.Category) + "\r\nEND:VCARD\r\n")));
+        }
+
+        private static string Escape(string value)
+        {
+            return Regex.Replace(value ?? string.Empty, @"[\\,;]", @"\$0").Replace("\r\n", "\\n").Replace("\n", "\\n");
         }
 
         /// <summary>
@@ -104,14 +155,16 @@ namespace PriviZo.Core.Provider.UI.AddressBook
         }
 
         /// <summary>
-        /// A CSV file whose first row names the columns (see ReadTable); fields may be quoted.
+        /// A CSV file whose first row names the columns (see ReadTable); fields may be quoted. Its
+        /// byte-order mark gives the encoding; without one it is read in the encoding given, by
+        /// default the system's code page (Excel saves CSV so).
         /// </summary>
-        public static List<Contact> ReadCsv(string file)
+        public static List<Contact> ReadCsv(string file, Encoding encoding = null)
         {
             List<string[]> rows = new List<string[]>();
             List<string> row = new List<string>();
             StringBuilder cell = new StringBuilder();
-            string text = File.ReadAllText(file);
+            string text = File.ReadAllText(file, encoding ?? Encoding.Default);
             bool quoted = false;
             for (int i = 0; i < text.Length; i++)
             {

@@ -20,5 +20,10 @@ namespace PriviZo.Core.Provider.Contact
         /// Adds the contact; false when it could not be added.
         /// </summary>
         bool AddContact(UI.Contact contact);
+
+        /// <summary>
+        /// Deletes the contact; false when it could not be deleted.
+        /// </summary>
+        bool DeleteContact(UI.Contact contact);
     }
 }
