@@ -134,6 +134,11 @@ namespace PriviZo.Core.Provider.UI
                 PostInfomation(param);
                 return;
             }
+            if (IDENTIFY_DOWNLOAD == element.Name)
+            {
+                SoftWare_DownLoad(element.GetAttribute("Title"), element.GetAttribute("Desc"), element.GetAttribute("ApiName"), Convert.ToInt64(element.GetAttribute("Size")), element.GetAttribute("Url"), element.GetAttribute(AttributeMacro.ID));
+                return;
+            }
             if (ProtocolActionMacro.CancelApp == element.Name)
             {
                 // The message is shown only when GetCancelApp reports success for that ID.
@@ -229,6 +234,7 @@ namespace PriviZo.Core.Provider.UI
             {
                 title = title.Substring(0, title.Length - 1);
             }
+            webAppCategory.DownLoadApp(new ApplicationItem { Id = int.Parse(downloadID), Name = title, Size = size });
         }
 
         //文件更新

@@ -408,6 +408,16 @@ namespace PriviZo.Core.Provider.UI
             get { return _pnlInstallEdList; }
         }
 
+        public DownLoadingList DownLoadingList
+        {
+            get { return _downLoadingList; }
+        }
+
+        public DownLoadList DownLoadList
+        {
+            get { return _downLoadList; }
+        }
+
         public System.Windows.Controls.ListView lstTest
         {
             get;

@@ -35,8 +35,13 @@ namespace PriviZo.Core.Provider.UI
             wbWebSite.ProgressChanged += new System.Windows.Forms.WebBrowserProgressChangedEventHandler(wbWebSite_ProgressChanged);
             wbWebSite.DocumentCompleted -= new System.Windows.Forms.WebBrowserDocumentCompletedEventHandler(wbWebSite_DocumentCompleted);
             wbWebSite.DocumentCompleted += new System.Windows.Forms.WebBrowserDocumentCompletedEventHandler(wbWebSite_DocumentCompleted);
-            // DoWork reports back to the UI thread itself.
+            // The completion, on the UI thread, ends the wait and reports a failed download.
             worker.DoWork += new DoWorkEventHandler(worker_DoWork);
+            worker.RunWorkerCompleted += delegate(object sender, RunWorkerCompletedEventArgs e)
+            {
+                mediaControl.OnMediaDownloaded(e.Error == null ? (string)e.Result : null);
+                if (e.Error != null) System.Windows.MessageBox.Show(e.Error.Message);
+            };
         }
 
         #endregion Constructor
@@ -96,22 +101,15 @@ namespace PriviZo.Core.Provider.UI
         }
 
         /// <summary>
-        /// Downloads the file, then tells the MediaControl on the UI thread (null: it failed).
+        /// Downloads the file into MediaSavePath; its path is the result.
         /// </summary>
         private void worker_DoWork(object sender, DoWorkEventArgs e)
         {
             Uri url = (Uri)e.Argument;
             string path = Path.Combine(mediaSavePath, Path.GetFileName(Uri.UnescapeDataString(url.AbsolutePath)));
-            try
-            {
-                using (WebClient client = new WebClient())
-                    client.DownloadFile(url, path);
-            }
-            catch (WebException)
-            {
-                path = null;
-            }
-            Dispatcher.BeginInvoke(new Action(delegate { mediaControl.OnMediaDownloaded(path); }));
+            using (WebClient client = new WebClient())
+                client.DownloadFile(url, path);
+            e.Result = path;
         }
 
         private void Window_Error(object sender, System.Windows.Forms.HtmlElementErrorEventArgs e)

@@ -281,7 +281,7 @@ namespace PriviZo.Core.Provider.UI
             if (photo == null) return;
             EditImage(photo, image =>
             {
-                image.Save(photo);
+                image.Save(photo, FormatOf(photo));
                 mPhotoProvider.SavePhoto(photo);
                 LoadPhotos();
             });
@@ -299,9 +299,18 @@ namespace PriviZo.Core.Provider.UI
                 if (!mWallpaperSize.IsEmpty)
                     image = new System.Drawing.Bitmap(image, mWallpaperSize);
                 string file = Path.Combine(Path.GetTempPath(), "wallpaper" + Path.GetExtension(photo));
-                image.Save(file);
+                image.Save(file, FormatOf(file));
                 mPhotoProvider.SetWallpaper(file);
             });
+        }
+
+        /// <summary>
+        /// The format a file's extension names, as the encoders list theirs (*.JPG, *.PNG, ...); PNG for any other.
+        /// </summary>
+        private static System.Drawing.Imaging.ImageFormat FormatOf(string file)
+        {
+            System.Drawing.Imaging.ImageCodecInfo codec = System.Drawing.Imaging.ImageCodecInfo.GetImageEncoders().FirstOrDefault(c => c.FilenameExtension.Split(';').Contains("*" + Path.GetExtension(file).ToUpperInvariant()));
+            return codec == null ? System.Drawing.Imaging.ImageFormat.Png : new System.Drawing.Imaging.ImageFormat(codec.FormatID);
         }
 
         private void ExportPhotoList()

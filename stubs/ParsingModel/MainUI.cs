@@ -36,6 +36,12 @@ namespace ParsingModel.MainUI
     {
         private readonly List<ApplicationItem> DownLoadingApps = new List<ApplicationItem>();
 
+        /// <summary>The store starts downloading the application; it is downloading until cancelled.</summary>
+        public void DownLoadApp(ApplicationItem item)
+        {
+            lock (DownLoadingApps) DownLoadingApps.Add(item);
+        }
+
         /// <summary>Cancels the download of the application with this ID; false when none was downloading.</summary>
         public bool GetCancelApp(string id)
         {

@@ -54,12 +54,13 @@ namespace PriviZo.Core.Provider.UI.ProgressReporter
         }
 
         /// <summary>
-        /// Closing goes through the owner form's dialog handling, so owner must be set before this
-        /// is called.
+        /// Closing goes through the owner form's dialog handling; without an owner form the form
+        /// closes itself.
         /// </summary>
         void IProgressReporter.Close()
         {
-            owner.CloseDialogForm();
+            if (owner != null) owner.CloseDialogForm();
+            else Close();
         }
 
         /// <summary>
