@@ -1894,18 +1894,18 @@ namespace PriviZo.Core.RemotingIpc{
 	[Serializable]
 	public class DownLoadEventArgs:EventArgs {
 		#region 属性 
-		public string RequestUrl { get; }
+		public string RequestUrl { get { return _requestUrl; } }
 
 		public string FullFilePath {
-			get;
+			get { return _fullFilePath; }
 		}
 
 		public string FileName {
-			get;
+			get { return _fileName; }
 		}
 
 		public long Length { 
-			get;
+			get { return _length; }
 		}
 
 		public long ReceiveLength {
