@@ -80,6 +80,15 @@ public class Folder012Tests
     }
 
     [Fact]
+    public void TicksCountFromTheStartTick()
+    {
+        AppConfig.StartTickCount = Environment.TickCount - 5000;
+
+        Assert.InRange(Common.RunningTicks, 5000, 5500);
+        Assert.InRange(Common.TimerTicks - Environment.TickCount * 0.001, -0.5, 0.001);
+    }
+
+    [Fact]
     public void LanguageServiceRaisesLanguageChangedOnlyWhenTheCultureChanges()
     {
         var service = new LanguageService(null) { Culture = new CultureInfo("en-US") };
