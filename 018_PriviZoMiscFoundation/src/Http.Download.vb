@@ -14,11 +14,13 @@ Partial Public Class Http
     ''' </summary>
     Public Function DownLoad(ByVal url As String, ByVal fullFilePath As String) As Boolean
         Dim completed As Boolean = False
+        Dim written As Boolean = False
         Try
             Dim request As HttpWebRequest = CType(WebRequest.Create(url), HttpWebRequest)
             If Me.referer Then request.Referer = Me.referer_ndLink
             Using response As WebResponse = request.GetResponse(), input As Stream = response.GetResponseStream(), _
                   output As New FileStream(fullFilePath, FileMode.Create)
+                written = True
                 Dim buffer(8191) As Byte
                 Dim received As Long = 0
                 Dim watch As Stopwatch = Stopwatch.StartNew()
@@ -39,7 +41,7 @@ Partial Public Class Http
         Catch ex As Exception
             completed = False
         End Try
-        If Not completed AndAlso File.Exists(fullFilePath) Then File.Delete(fullFilePath)
+        If Not completed AndAlso written Then File.Delete(fullFilePath)
         Return completed
     End Function
 

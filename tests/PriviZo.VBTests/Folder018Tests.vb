@@ -50,8 +50,9 @@ Public Class Folder018Tests
             AddHandler stopper.ProgressChanged, Sub(s, e) e.Cancel = True
             Assert.False(stopper.DownLoad(server.Url & "pkg.bin", target))
             Assert.False(File.Exists(target))
+            File.WriteAllText(target, "keep")
             Assert.False(http.DownLoad(server.Url & "missing.bin", target))
-            Assert.False(File.Exists(target))
+            Assert.Equal("keep", File.ReadAllText(target))
         End Using
         Directory.Delete(root, True)
     End Sub
