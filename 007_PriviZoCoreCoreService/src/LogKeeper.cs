@@ -20,6 +20,8 @@ namespace PriviZo.Core.CoreService
         /// </summary>
         private ILogFormater mFormatter = null;
 
+        private static readonly object mLock = new object();
+
         #region Constructor methods.
         /// <summary>
         /// Stores both arguments as given, with no null check, so a null path or formatter reaches
@@ -65,7 +67,7 @@ namespace PriviZo.Core.CoreService
         {
             string folder = Path.GetDirectoryName(Path.GetFullPath(mSavePath));
             Directory.CreateDirectory(folder);
-            File.AppendAllText(mSavePath, mFormatter.Format(logType, data) + Environment.NewLine);
+            lock (mLock) File.AppendAllText(mSavePath, mFormatter.Format(logType, data) + Environment.NewLine);
         }
         #endregion
     }

@@ -2,6 +2,7 @@ using System;
 using System.Diagnostics;
 using System.IO;
 using System.Threading;
+using System.Threading.Tasks;
 using PriviZo.Core.CoreService;
 using Xunit;
 
@@ -28,6 +29,9 @@ public class Folder007Tests
         var lines = File.ReadAllLines(path);
         Assert.EndsWith("[Infomation] started", lines[0]);
         Assert.Contains("[Exception] System.InvalidOperationException: no device", lines[1]);
+
+        Parallel.For(0, 1600, i => keeper.SaveLog((int)LogType.Infomation, "busy"));
+        Assert.Equal(1602, File.ReadAllLines(path).Length);
     }
 
     [Fact]
