@@ -1,5 +1,6 @@
 // Stand-in for Outlook (its COM object model): an in-memory store of default folders,
-// subfolders and appointments, reached late-bound by CreateObject("Outlook.Application").
+// subfolders, appointments and contacts, reached late-bound by CreateObject("Outlook.Application").
+// Outlook is one per machine, so every Application of a process shares one store.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -12,14 +13,14 @@ namespace Outlook
     [ProgId("Outlook.Application")]
     public class Application
     {
-        private readonly NameSpace mapi = new NameSpace();
+        private static readonly NameSpace mapi = new NameSpace();
 
         public NameSpace GetNamespace(string type) { return mapi; }
 
-        /// <summary>A new appointment (1) that goes to the default calendar when saved.</summary>
-        public AppointmentItem CreateItem(int itemType)
+        /// <summary>A new appointment (1) that goes to the default calendar when saved, or contact (2) to the default contacts.</summary>
+        public object CreateItem(int itemType)
         {
-            return new AppointmentItem(mapi.GetDefaultFolder(9));
+            return itemType == 2 ? (object)new ContactItem(mapi.GetDefaultFolder(10)) : new AppointmentItem(mapi.GetDefaultFolder(9));
         }
     }
 
@@ -67,7 +68,7 @@ namespace Outlook
     public class Items : IEnumerable
     {
         private readonly MAPIFolder folder;
-        internal readonly List<AppointmentItem> Saved = new List<AppointmentItem>();
+        internal readonly List<object> Saved = new List<object>();
         internal Items(MAPIFolder folder) { this.folder = folder; }
 
         public int Count { get { return Saved.Count; } }
@@ -81,7 +82,7 @@ namespace Outlook
                 .Select(m => new { Field = typeof(AppointmentItem).GetProperty(m.Groups[1].Value), Value = m.Groups[2].Value.Replace("''", "'") })
                 .ToList();
             if (terms.Count == 0 || terms.Any(t => t.Field == null)) throw new COMException("Cannot parse the filter: " + filter);
-            return Saved.FirstOrDefault(i => terms.All(t => Convert.ToString(t.Field.GetValue(i, null)) == t.Value));
+            return Saved.OfType<AppointmentItem>().FirstOrDefault(i => terms.All(t => Convert.ToString(t.Field.GetValue(i, null)) == t.Value));
         }
 
         public IEnumerator GetEnumerator() { return Saved.ToList().GetEnumerator(); }
@@ -103,6 +104,23 @@ namespace Outlook
 
         /// <summary>As in Outlook, asking for the pattern makes the appointment recurring.</summary>
         public RecurrencePattern GetRecurrencePattern() { return pattern ?? (pattern = new RecurrencePattern()); }
+
+        public void Save()
+        {
+            if (!parent.Items.Saved.Contains(this)) parent.Items.Saved.Add(this);
+        }
+    }
+
+    public class ContactItem
+    {
+        private readonly MAPIFolder parent;
+        internal ContactItem(MAPIFolder parent) { this.parent = parent; }
+
+        /// <summary>olContact.</summary>
+        public int Class { get { return 40; } }
+        public string FullName { get; set; } = "";
+        public string MobileTelephoneNumber { get; set; } = "";
+        public string Categories { get; set; } = "";
 
         public void Save()
         {

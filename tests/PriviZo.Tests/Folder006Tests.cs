@@ -324,4 +324,17 @@ public class Folder006Tests
         Assert.Equal("/a", history.Back());
         Assert.Equal(9, moves);
     }
+
+    // issue 17: the contacts import from Outlook reads a contact saved there
+    [Fact]
+    public void ContactImportReadsOutlookContacts()
+    {
+        var contact = (Outlook.ContactItem)new Outlook.Application().CreateItem(2);
+        contact.FullName = "Zhou";
+        contact.MobileTelephoneNumber = "139";
+        contact.Categories = "Friends";
+        contact.Save();
+        var read = System.Linq.Enumerable.Single(PriviZo.Core.Provider.UI.AddressBook.ContactHelper.ReadOutlook(), c => c.Name == "Zhou");
+        Assert.Equal(new[] { "139", "Friends" }, new[] { read.Number, read.Category });
+    }
 }

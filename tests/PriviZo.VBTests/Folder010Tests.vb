@@ -8,6 +8,8 @@ Public Class Folder010Tests
     Public Sub DtosGoToTheDefaultCalendarAndComeBackWithProgressAndCancel()
         Dim helper As New CalendarSyncHelper()
         Assert.True(helper.Enable)
+        ' Outlook's store is one per process: count from what is already there.
+        Dim before As Integer = helper.ExportCalendarToDTO().Count
         Dim seen As New List(Of Integer)
         AddHandler helper.ImportCalendar, Sub(s, e)
                                               seen.Add(e.Current)
@@ -22,7 +24,7 @@ Public Class Folder010Tests
         ' The same subject and location overwrite the appointment; a missing date keeps Outlook's.
         Assert.True(helper.ImportCalendarFromDTO(New List(Of CalendarDTO) From {New CalendarDTO With {.Summary = "Bob's lunch", .Location = "Cafe", .Description = "moved"}}))
 
-        Dim back As List(Of CalendarDTO) = helper.ExportCalendarToDTO()
+        Dim back As List(Of CalendarDTO) = helper.ExportCalendarToDTO().Skip(before).ToList()
         Assert.Equal({"Bob's lunch", "Gym"}, back.Select(Function(d) d.Summary))
         Assert.Equal("moved", back(0).Description)
         Assert.Equal(#5/1/2024 12:00:00 PM#, back(0).StartDate.Value)
@@ -36,6 +38,7 @@ Public Class Folder010Tests
     <Fact>
     Public Sub CalendarsGoToOneOutlookFolderEachAndComeBackWithRepeatAndAlert()
         Dim helper As New CalendarSyncHelper()
+        Dim before As Integer = helper.Outlook2iPhone()(0).EventList.Count
         Dim work As New CalendarEntity With {.Title = "Work"}
         work.EventList.Add(New CalendarEventEntity With {.Name = "Standup", .Location = "Room 1",
             .Start = #6/3/2024 9:00:00 AM#, .End = #6/3/2024 9:15:00 AM#, .Repeat = RepeatTypes.Daily,
@@ -49,15 +52,15 @@ Public Class Folder010Tests
 
         Dim back As List(Of CalendarEntity) = helper.Outlook2iPhone()
         Assert.Equal({"Default", "Work"}, back.Select(Function(c) c.Title))
-        Assert.Equal({"Dinner"}, back(0).EventList.Select(Function(e) e.Name))
+        Assert.Equal({"Dinner"}, back(0).EventList.Skip(before).Select(Function(e) e.Name))
         Dim standup As CalendarEventEntity = back(1).EventList.Single()
         Assert.Equal(RepeatTypes.Daily, standup.Repeat)
         Assert.Equal(#6/30/2024#, standup.EndRepeatDate)
         Assert.False(standup.RepeatForever)
         Assert.True(standup.Alert)
         Assert.Equal({-10, -5}, {standup.AlertBefore, standup.ReAlertBefore})
-        Assert.Equal(RepeatTypes.None, back(0).EventList(0).Repeat)
-        Assert.False(back(0).EventList(0).Alert)
+        Assert.Equal(RepeatTypes.None, back(0).EventList(before).Repeat)
+        Assert.False(back(0).EventList(before).Alert)
     End Sub
 
 End Class
