@@ -204,6 +204,7 @@ public class Folder011Tests : IDisposable
         var install = new APKInstall(new ApplicationService(provider), provider);
         install.Add(new APKInfo(apk, null));
         install.Add(new APKInfo(File("b.apk", "package=com.b"), null));
+        install.Add(new APKInfo(apk, null));
         var done = new ManualResetEventSlim();
         var first = new ManualResetEventSlim();
         install.OnAppCompleted += (s, e) => done.Set();
@@ -217,6 +218,12 @@ public class Folder011Tests : IDisposable
         install.PauseToStart();
         Assert.True(done.Wait(5000));
         Assert.Equal(2, phone.ListPackages().Count);
+        // The queue ended on an existing app; the next Start does not wait for the user.
+        done.Reset();
+        install.RemoveAll();
+        install.Add(new APKInfo(File("c.apk", "package=com.c"), null));
+        install.Start();
+        Assert.True(done.Wait(5000));
     }
 
     [Fact]
@@ -277,6 +284,10 @@ public class Folder011Tests : IDisposable
         Assert.Equal(new[] { "a", "b" }, favourites.BookMarks.Select(b => b.Title));
         Assert.Equal(new[] { "news" }, service.Categories.Single(c => c.Name == "Daily").BookMarks.Select(b => b.Title));
         Assert.Equal(2, service.Categories.Count);
+        // Without unfiled bookmarks no folder is taken for the favourites.
+        phone.Table("bookmarks").RemoveAll(r => (string)r["folder"] == "");
+        service.GetBookMarks();
+        Assert.DoesNotContain(service.Categories, c => c.ID == service.FavoriteCatID);
     }
 
     [Fact]

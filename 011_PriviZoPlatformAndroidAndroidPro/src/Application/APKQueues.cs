@@ -29,6 +29,7 @@ namespace PriviZo.Platform.Android.AndroidProvider.Application
             if (isRuning) return;
             isRuning = true;
             isCancel = false;
+            isPauseWaitforUser = false;
             worker = new BackgroundWorker();
             worker.WorkerReportsProgress = true;
             worker.DoWork += worker_DoWork;

@@ -23,6 +23,7 @@ namespace PriviZo.Platform.Android.AndroidProvider.Bookmark
             StreamDataList<BookMarksInfo> marks = channel.QueryEntities<StreamDataList<BookMarksInfo>>("bookmarks", BookMarksInfo.COLUMNS, "bookmark=1", "title");
             _categorys = new List<BookMarkCategory>();
             tmpCatID = 0;
+            _favoriteCatID = -1;
             foreach (BookMarksInfo mark in marks)
             {
                 string folder = mark.Folder == string.Empty ? systemFavName : mark.Folder;
