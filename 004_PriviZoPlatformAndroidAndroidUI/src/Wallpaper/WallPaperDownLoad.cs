@@ -48,8 +48,15 @@ namespace PriviZo.Platform.Android.AndroidUI.Wallpaper
             while (wallPapers.Count > 0)
             {
                 WallPaperDowmLoadInfo info = wallPapers.Dequeue();
-                DownLoad(info);
-                info.DowmComplete = true;
+                try
+                {
+                    DownLoad(info);
+                    info.DowmComplete = true;
+                }
+                catch (Exception)
+                {
+                    info.DowmComplete = false;
+                }
                 done++;
                 worker.ReportProgress(done * 100 / (done + wallPapers.Count), info);
             }
