@@ -54,6 +54,30 @@ public class Folder013Tests
         Assert.Equal(cab, cabinet.FileName);
     }
 
+    // notes.cab with the header's optional fields: a reserve area (4 bytes in the header, 2 a
+    // folder, 3 a data block, as signed cabinets have) and previous and next cabinet and disk names.
+    [Fact]
+    public void CabinetSkipsTheReserveAreaAndCabinetNames()
+    {
+        byte[] plain = File.ReadAllBytes(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../Data/013/notes.cab"));
+        byte[] extra = { 4, 0, 2, 3, 9, 9, 9, 9, (byte)'a', 0, (byte)'b', 0, (byte)'c', 0, (byte)'d', 0 };
+        int data = BitConverter.ToInt32(plain, 36);
+        byte[] cab = plain.Take(36).Concat(extra).Concat(plain.Skip(36).Take(8)).Concat(new byte[2])
+            .Concat(plain.Skip(44).Take(data + 8 - 44)).Concat(new byte[3]).Concat(plain.Skip(data + 8)).ToArray();
+        // flags, cbCabinet, coffFiles and the folder's coffCabStart
+        cab[30] = 7;
+        BitConverter.GetBytes(cab.Length).CopyTo(cab, 8);
+        BitConverter.GetBytes(44 + extra.Length + 2).CopyTo(cab, 16);
+        BitConverter.GetBytes(data + extra.Length + 2).CopyTo(cab, 36 + extra.Length);
+        string file = Path.GetTempFileName();
+        File.WriteAllBytes(file, cab);
+
+        var cabinet = new Cabinet(file);
+
+        Assert.Equal("Notes", cabinet.ApplicationName);
+        Assert.Equal("Acme", cabinet.CompanyName);
+    }
+
     [Fact]
     public void ContactMapTableListsThePropertyLabels()
     {

@@ -55,7 +55,16 @@ namespace PriviZo.Platform.WM.WMProvider.Application
         /// </summary>
         private static byte[] ReadFolder(byte[] cab, int folder, int need)
         {
-            int entry = 36 + folder * 8;
+            // The header's flags (at 30) add optional fields after its 36 bytes: 4, a reserve area
+            // (its size, then each folder's and each data block's reserve size); 1 and 2, the
+            // previous and the next cabinet's and disk's names.
+            int flags = BitConverter.ToUInt16(cab, 30);
+            bool reserve = (flags & 4) != 0;
+            int entry = reserve ? 40 + BitConverter.ToUInt16(cab, 36) : 36;
+            for (int names = ((flags & 1) != 0 ? 2 : 0) + ((flags & 2) != 0 ? 2 : 0); names > 0; names--)
+                entry = Array.IndexOf(cab, (byte)0, entry) + 1;
+            int folderReserve = reserve ? cab[38] : 0, dataReserve = reserve ? cab[39] : 0;
+            entry += folder * (8 + folderReserve);
             int pos = BitConverter.ToInt32(cab, entry);
             int blocks = BitConverter.ToUInt16(cab, entry + 4);
             bool zip = (cab[entry + 6] & 0x0F) == 1;
@@ -63,7 +72,7 @@ namespace PriviZo.Platform.WM.WMProvider.Application
             for (int i = 0; i < blocks && output.Length < need; i++)
             {
                 int packed = BitConverter.ToUInt16(cab, pos + 4);
-                int start = pos + 8;
+                int start = pos + 8 + dataReserve;
                 pos = start + packed;
                 if (!zip)
                 {
