@@ -25,6 +25,12 @@ namespace PriviZo.Platform.iPhone.iPhoneUI
         /// <summary>The device file's name, for the title.</summary>
         public string FileName { get; set; }
 
+        /// <summary>The text: as given, or as edited once Save kept it.</summary>
+        public string FileText { get { return fileText; } }
+
+        /// <summary>True once Save kept the edited text.</summary>
+        public bool IsChange { get { return isChange; } }
+
         /// <summary>
         /// The constructors set the text after InitializeComponent, so it goes into the editor here.
         /// </summary>
@@ -33,6 +39,7 @@ namespace PriviZo.Platform.iPhone.iPhoneUI
             rtbEdit.Text = fileText;
             if (FileName.Length > 0)
                 Title = FileName;
+            mniSave = AddMenuItem("Save", mniSave_Click);
             mniCut = AddMenuItem("Cut", (s, a) => rtbEdit.Cut());
             mniCopy = AddMenuItem("Copy", (s, a) => rtbEdit.Copy());
             mniPaste = AddMenuItem("Paste", (s, a) => rtbEdit.Paste());

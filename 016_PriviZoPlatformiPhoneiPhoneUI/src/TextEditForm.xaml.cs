@@ -91,6 +91,27 @@ namespace PriviZo.Platform.iPhone.iPhoneUI
         /// </summary>
         private void btn_FindRepalce_Click(object sender, EventArgs e)
         {
+            // Each click replaces the next txtFind from StartIndex with txtReplace; when none is
+            // left StartIndex goes back to -1, so the next click starts from the top.
+            if (txtFind.Text.Length == 0) return;
+            int found = rtbEdit.Find(txtFind.Text, Math.Min(Math.Max(StartIndex, 0), rtbEdit.TextLength), RichTextBoxFinds.None);
+            if (found < 0)
+            {
+                StartIndex = -1;
+                return;
+            }
+            rtbEdit.SelectedText = txtReplace.Text;   // Find selected the match
+            StartIndex = found + txtReplace.Text.Length;
+        }
+
+        /// <summary>
+        /// Save: keeps the edited text for the caller (FileText, IsChange) and closes the form.
+        /// </summary>
+        private void mniSave_Click(object sender, EventArgs e)
+        {
+            fileText = rtbEdit.Text;
+            isChange = true;
+            Close();
         }
 
         /// <summary>
