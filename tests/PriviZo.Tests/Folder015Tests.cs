@@ -1,24 +1,22 @@
-using PriviZo.Core.DownloadCenter;
+using MobileDeviceHelper.DownloadCenter;
+using PriviZo.Core.RemotingIpc;
 using Xunit;
 
 public class Folder015Tests
 {
-    private class EditedTask : DownloadTask
-    {
-        public bool Editing { get { return isEdit; } }
-        public long Completed { get { return completedSize; } }
-    }
-
     [Fact]
-    public void AnEditKeepsItsValuesAndEndsAtEndEdit()
+    public void AnEditKeepsItsValuesAndRaisesNothingUntilEndEdit()
     {
-        var task = new EditedTask();
+        var task = new TaskItem(null);
+        int raised = 0;
+        task.StateChanged += (sender, e) => raised++;
         task.BeginEdit();
-        task.CompletedSize = 1024;
-        Assert.True(task.Editing);
+        task.State = DownloadState.Paused;
+        Assert.Equal(0, raised);
 
         task.EndEdit();
-        Assert.False(task.Editing);
-        Assert.Equal(1024, task.Completed);
+        Assert.Equal(DownloadState.Paused, task.State);
+        task.State = DownloadState.Waitinging;
+        Assert.Equal(1, raised);
     }
 }
