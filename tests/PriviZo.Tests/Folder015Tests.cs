@@ -7,7 +7,7 @@ public class Folder015Tests
     [Fact]
     public void AnEditKeepsItsValuesAndRaisesNothingUntilEndEdit()
     {
-        var task = new TaskItem(null);
+        var task = new TaskItem(null) { SavePath = "Downloads", FileName = "a.apk" };
         int raised = 0;
         task.StateChanged += (sender, e) => raised++;
         task.BeginEdit();
