@@ -92,7 +92,7 @@ namespace MobileDeviceHelper
 
         public void Save()
         {
-            mConfig.Save(ConfigurationSaveMode.Modified);
+            mConfig.Save(ConfigurationSaveMode.Full);
         }
     }
 }

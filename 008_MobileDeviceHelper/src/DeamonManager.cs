@@ -21,6 +21,7 @@ namespace MobileDeviceHelper
     {
         private IpcChannel mChannel;
         private readonly Dictionary<int, IDeviceProxy> mDevices = new Dictionary<int, IDeviceProxy>();
+        private readonly List<int> mOrder = new List<int>();
 
         public event EventHandler<DeviceActivedEventArgs> DeviceActived;
         public event EventHandler<DeviceActivedEventArgs> DeviceUnActived;
@@ -77,8 +78,9 @@ namespace MobileDeviceHelper
             lock (mDevices)
             {
                 mDevices.TryGetValue(processId, out old);
+                mOrder.Remove(processId);
                 if (deviceProxy == null) mDevices.Remove(processId);
-                else mDevices[processId] = deviceProxy;
+                else { mDevices[processId] = deviceProxy; mOrder.Add(processId); }
             }
             if (old != null)
                 Raise(DeviceUnActived, new DeviceActivedEventArgs { ProcessId = processId, SerialNo = old.DisplayName });
@@ -136,10 +138,15 @@ namespace MobileDeviceHelper
         /// <summary>Asks the suite whose phone registered last to install, upload or set a resource, or to open its manager.</summary>
         public void SendResource(string fileName, Catagory catagory, ResourcesAction action)
         {
-            int processId = 0;
-            foreach (int id in Devices.Keys)
-                processId = id;
+            int processId;
+            lock (mDevices) processId = mOrder.Count == 0 ? 0 : mOrder[mOrder.Count - 1];
             SendInstallInfo(processId, fileName, catagory, action, false);
+        }
+
+        /// <summary>Forgets a suite whose phone can no longer be reached (it ended without a word).</summary>
+        internal void Drop(int processId)
+        {
+            lock (mDevices) { mDevices.Remove(processId); mOrder.Remove(processId); }
         }
 
         private void ShowForm(MessageId id)

@@ -125,11 +125,11 @@ namespace MobileDeviceHelper
             mManager.Remove(mManager.GetCompletedItemList().Select(t => t.ID).ToList());
         }
 
-        /// <summary>Opens the folder of the selected download, else the download folder.</summary>
+        /// <summary>Opens the folder of the selected download, else the download folder (made first if need be).</summary>
         private void Browse()
         {
             NdTaskItem row = SelectedRows().FirstOrDefault();
-            Process.Start(row != null ? row.SavePath : mDeamon.Config.GetSavePath(Catagory.Other));
+            Process.Start(Directory.CreateDirectory(row != null ? row.SavePath : mDeamon.Config.GetSavePath(Catagory.Other)).FullName);
         }
 
         /// <summary>Asks the suite to open its manager of the selected download's kind of resource.</summary>

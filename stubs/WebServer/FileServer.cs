@@ -56,6 +56,12 @@ namespace WebServer
                     if (range != null && range.StartsWith("bytes="))
                     {
                         input.Position = long.Parse(range.Substring(6).Split('-')[0]);
+                        if (input.Position >= input.Length)
+                        {
+                            response.StatusCode = 416;
+                            response.AddHeader("Content-Range", "bytes */" + input.Length);
+                            return;
+                        }
                         response.StatusCode = 206;
                         response.AddHeader("Content-Range", "bytes " + input.Position + "-" + (input.Length - 1) + "/" + input.Length);
                     }

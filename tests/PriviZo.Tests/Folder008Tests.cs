@@ -53,6 +53,7 @@ public class Folder008Tests
             UseShellExecute = false, RedirectStandardOutput = true
         };
         List<string> lines = new List<string>();
+        Process gone = null;
         using (Process process = Process.Start(start))
         {
             try
@@ -61,6 +62,14 @@ public class Folder008Tests
                 while ((line = process.StandardOutput.ReadLine()) != null && line != "ready")
                     lines.Add(line);
                 Assert.Equal("ready", line);
+                // A second suite ends without a word: its phone is dropped where the devices are read.
+                start.Arguments = start.Arguments.Substring(0, start.Arguments.IndexOf("InstallOrSettingOrUpload"));
+                gone = Process.Start(start);
+                while ((line = gone.StandardOutput.ReadLine()) != null && line != "ready") { }
+                gone.Kill();
+                gone.WaitForExit();
+                Assert.Equal(new[] { "Phone" + process.Id }, TransportManager.CreateInstance(deamon).GetDevices().Select(d => d.DisplayName));
+                Assert.Equal(new[] { process.Id }, deamon.Devices.Keys);
             }
             finally
             {
@@ -73,6 +82,8 @@ public class Folder008Tests
                 "SuiteActived " + process.Id,
                 "DeviceActived " + process.Id + " Phone" + process.Id,
                 "ResourcesActived " + process.Id + " game.apk Software Install",
+                "SuiteActived " + gone.Id,
+                "DeviceActived " + gone.Id + " Phone" + gone.Id,
                 "DeamonClosing",
             }, lines);
         }
@@ -88,8 +99,10 @@ public class Folder008Tests
         Directory.CreateDirectory(Path.Combine(mDir, "web"));
         Directory.CreateDirectory(Path.Combine(mDir, "save"));
         File.WriteAllBytes(Path.Combine(mDir, "web", "game.apk"), data);
-        // Half the file is already there: the download goes on from it.
+        // A file of that name is already there: it stays, the task and a same-name url get files of their own.
         File.WriteAllBytes(Path.Combine(mDir, "save", "game.apk"), data.Take(100000).ToArray());
+        Func<ITaskItem, string> row = t => t.FileName + " " + t.FileSize + " " + t.Progress + " " + t.StateInfo;
+        List<string> rows;
         using (FileServer web = new FileServer(Path.Combine(mDir, "web"), FreePort()))
         {
             web.Start();
@@ -97,10 +110,13 @@ public class Folder008Tests
             {
                 var manager = deamon.DownloadManager;
                 ITaskItem task = manager.Add(web.Url + "game.apk", Catagory.Software);
-                ITaskItem missing = manager.Add(web.Url + "none.apk", Catagory.Software);
+                ITaskItem missing = manager.Add(web.Url + "b/game.apk", Catagory.Software);
+                Assert.Equal(new[] { task, missing }, manager.GetTaskList(DownloadState.Waitinging, DownloadPriority.Lowest));
                 AutoResetEvent ended = new AutoResetEvent(false);
                 ManualResetEvent failed = new ManualResetEvent(false);
                 bool paused = false;
+                // A subscriber that fails is passed over; the others still hear.
+                task.StateChanged += (s, e) => { throw new InvalidOperationException("suite gone"); };
                 task.StateChanged += (s, e) =>
                 {
                     if (task.State == DownloadState.Downloading && !paused) { paused = true; task.Pause(); }
@@ -113,20 +129,31 @@ public class Folder008Tests
                 Assert.Equal(new[] { task }, manager.GetTaskList(DownloadState.Paused | DownloadState.Completed, DownloadPriority.Lowest));
                 Assert.Contains("404", missing.StateInfo);
 
+                // The paused task's own part: the download goes on from it.
+                File.WriteAllBytes(Path.Combine(mDir, "save", "game(1).apk"), data.Take(100000).ToArray());
                 manager.Resume(new List<int> { task.ID });
                 Assert.True(ended.WaitOne(10000));
                 Assert.Equal(DownloadState.Completed, task.State);
                 Assert.Equal(100.0, task.Progress);
-                Assert.Equal(data, File.ReadAllBytes(Path.Combine(mDir, "save", "game.apk")));
+                Assert.Equal(data, File.ReadAllBytes(Path.Combine(mDir, "save", "game(1).apk")));
+                Assert.Equal(100000, new FileInfo(Path.Combine(mDir, "save", "game.apk")).Length);
                 Assert.Equal(new[] { task }, manager.GetCompletedItemList());
                 Assert.Equal(new[] { missing }, manager.GetTaskList(DownloadState.Error, DownloadPriority.Lowest));
                 Assert.Empty(manager.GetTaskList(DownloadState.Completed, DownloadPriority.High));
+                rows = manager.GetTaskList().Select(row).ToList();
+                Assert.Equal("game(1).apk 300000 100 已完成", rows[0]);
+                Assert.StartsWith("game(2).apk 0 0 出错：", rows[1]);
             }
             finally
             {
                 deamon.Close();
             }
         }
+        // The next start shows the list as it was.
+        DeamonManager again = NewDeamon();
+        again.Start();
+        again.Close();
+        Assert.Equal(rows, again.DownloadManager.GetTaskList().Select(row));
     }
 
     [Fact]
@@ -156,5 +183,13 @@ public class Folder008Tests
         Assert.Equal("Tom 123", File.ReadAllText(Path.Combine(mDir, "b", "AddressBook.txt")));
         Assert.False(File.Exists(Path.Combine(mDir, "b", "MSG.txt")));
         Assert.False(File.Exists(Path.Combine(mDir, "b", "Note.txt")));
+
+        // Resources go to the suite whose phone registered last, also once another has left.
+        int to = 0;
+        deamon.ResourcesActived += (s, e) => to = e.ProcessId;
+        deamon.SendMessage(1, PCSuiteState.UNKNOW);
+        deamon.RegisterDataTransport(4, source);
+        deamon.SendResource("game.apk", Catagory.Software, ResourcesAction.Install);
+        Assert.Equal(4, to);
     }
 }

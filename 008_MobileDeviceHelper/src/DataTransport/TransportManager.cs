@@ -1,6 +1,6 @@
+using System;
 using System.Collections.Generic;
 using System.IO;
-using System.Linq;
 using PriviZo.Core.RemotingIpc;
 
 namespace MobileDeviceHelper.DataTransport
@@ -36,10 +36,23 @@ namespace MobileDeviceHelper.DataTransport
         /// <summary>Why the last transfer failed; null when it succeeded.</summary>
         public string Error { get; set; }
 
-        /// <summary>The registered phones that are connected.</summary>
+        /// <summary>The registered phones that are connected; a suite whose phone fails is dropped.</summary>
         public List<IDeviceProxy> GetDevices()
         {
-            return mDeamon.Devices.Values.Where(d => d.IsDeviceReady).ToList();
+            List<IDeviceProxy> devices = new List<IDeviceProxy>();
+            foreach (KeyValuePair<int, IDeviceProxy> device in mDeamon.Devices)
+            {
+                try
+                {
+                    if (device.Value.IsDeviceReady) devices.Add(device.Value);
+                }
+                catch (Exception ex)
+                {
+                    LogHelper.WriteLog(ex);
+                    mDeamon.Drop(device.Key);
+                }
+            }
+            return devices;
         }
 
         /// <summary>The functions that the source can export and the target can import.</summary>

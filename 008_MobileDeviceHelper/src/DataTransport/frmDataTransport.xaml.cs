@@ -51,11 +51,11 @@ namespace MobileDeviceHelper.DataTransport
             return Go(mIndex - 1);
         }
 
-        /// <summary>The import page goes on by itself; the last page finishes.</summary>
+        /// <summary>The import page goes on by itself once done; the last page finishes.</summary>
         public bool Next()
         {
             if (Current == ucFinish) return Finish();
-            if (Current is Inporting || !TransportManager.Instance.CanTransport) return false;
+            if ((Current is Inporting && Current.Status != GuideItemStatus.Done) || !TransportManager.Instance.CanTransport) return false;
             Current.Done();
             return Go(mIndex + 1);
         }

@@ -35,7 +35,11 @@ namespace MobileDeviceHelper.DownloadCenter
             return null;
         }
 
-        /// <summary>Queues the file at url for download into its category's folder; it starts at once when AutoDownload is on.</summary>
+        /// <summary>
+        /// Queues the file at url for download into its category's folder (Waiting); it starts at once
+        /// when AutoDownload is on. A name already taken there, by a file or by another task, gets a
+        /// number: each task keeps its own file.
+        /// </summary>
         public ITaskItem Add(string url, Catagory catagory)
         {
             TaskItem item = new TaskItem(this);
@@ -43,9 +47,13 @@ namespace MobileDeviceHelper.DownloadCenter
             item.Catagory = catagory;
             item.SavePath = mConfig.GetSavePath(catagory);
             item.InitialItem(url);
+            item.State = DownloadState.Waitinging;
+            string name = item.FileName;
             lock (mTasks)
             {
                 item.ID = ++mLastId;
+                for (int n = 1; File.Exists(item.FullPath) || mTasks.Any(t => t.FullPath.Equals(item.FullPath, StringComparison.OrdinalIgnoreCase)); n++)
+                    item.FileName = Path.GetFileNameWithoutExtension(name) + "(" + n + ")" + Path.GetExtension(name);
                 mTasks.Add(item);
             }
             item.EndEdit();
@@ -121,11 +129,11 @@ namespace MobileDeviceHelper.DownloadCenter
             return mMaxDownNum;
         }
 
-        /// <summary>Pauses every task, starts no other and saves the list.</summary>
+        /// <summary>Ends the running downloads, starts no other and saves the list once their threads are done; what ran or waited starts again with the next start.</summary>
         public void Stop()
         {
             mStopped = true;
-            Pause();
+            foreach (TaskItem item in Find(null)) item.Stop();
             Save();
         }
 
@@ -144,14 +152,15 @@ namespace MobileDeviceHelper.DownloadCenter
             }
         }
 
-        /// <summary>Writes the list: url, folder, tag, category, state, priority and times of every task.</summary>
+        /// <summary>Writes the list: url, file, folder, tag, category, state, priority, times, size, progress and error of every task.</summary>
         internal void Save()
         {
             XElement list = new XElement("DownloadTasks", Find(null).Select(t => new XElement("Task",
-                new XAttribute("ID", t.ID), new XAttribute("URL", t.URL), new XAttribute("SavePath", t.SavePath),
+                new XAttribute("ID", t.ID), new XAttribute("URL", t.URL), new XAttribute("FileName", t.FileName), new XAttribute("SavePath", t.SavePath),
                 new XAttribute("Tag", t.Tag ?? ""), new XAttribute("Catagory", t.Catagory),
                 new XAttribute("State", t.IsRunning ? DownloadState.Waitinging : t.State), new XAttribute("Priority", t.Priority),
-                new XAttribute("CreateTime", t.CreateTime), new XAttribute("CompletedTime", t.CompletedTime))));
+                new XAttribute("CreateTime", t.CreateTime), new XAttribute("CompletedTime", t.CompletedTime),
+                new XAttribute("FileSize", t.FileSize), new XAttribute("Progress", t.Progress), new XAttribute("Error", t.mError ?? ""))));
             lock (this) list.Save(ListFile);
         }
 
@@ -165,6 +174,7 @@ namespace MobileDeviceHelper.DownloadCenter
                 item.BeginEdit();
                 item.InitialItem((string)task.Attribute("URL"));
                 item.ID = (int)task.Attribute("ID");
+                item.FileName = (string)task.Attribute("FileName");
                 item.SavePath = (string)task.Attribute("SavePath");
                 item.Tag = (string)task.Attribute("Tag");
                 item.Catagory = (Catagory)Enum.Parse(typeof(Catagory), (string)task.Attribute("Catagory"));
@@ -172,6 +182,9 @@ namespace MobileDeviceHelper.DownloadCenter
                 item.Priority = (DownloadPriority)Enum.Parse(typeof(DownloadPriority), (string)task.Attribute("Priority"));
                 item.CreateTime = (DateTime)task.Attribute("CreateTime");
                 item.CompletedTime = (DateTime)task.Attribute("CompletedTime");
+                item.FileSize = (long)task.Attribute("FileSize");
+                item.Progress = (double)task.Attribute("Progress");
+                item.mError = (string)task.Attribute("Error");
                 item.EndEdit();
                 lock (mTasks)
                 {

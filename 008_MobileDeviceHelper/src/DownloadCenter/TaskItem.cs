@@ -18,7 +18,9 @@ namespace MobileDeviceHelper.DownloadCenter
         private DownloadState mState = DownloadState.Unknown;
         private DownloadPriority mPriority = DownloadPriority.Normal;
         private volatile bool mPause;
-        private string mError;
+        private volatile bool mStop;
+        internal string mError;
+        private Thread mThread;
 
         public event DownloadTaskChangedEventHandler StateChanged;
         public event DownloadTaskChangedEventHandler PriorityChanged;
@@ -54,7 +56,7 @@ namespace MobileDeviceHelper.DownloadCenter
             {
                 mState = value;
                 if (!isEdit && StateChanged != null)
-                    StateChanged(this, new DownloadTaskEventArgs(ID, value, Progress, Rate, FileSize, FullPath, CompletedTime));
+                    Raise(StateChanged, new DownloadTaskEventArgs(ID, value, Progress, Rate, FileSize, FullPath, CompletedTime));
             }
         }
 
@@ -65,7 +67,7 @@ namespace MobileDeviceHelper.DownloadCenter
             {
                 mPriority = value;
                 if (!isEdit && PriorityChanged != null)
-                    PriorityChanged(this, new DownloadTaskEventArgs(ID, value));
+                    Raise(PriorityChanged, new DownloadTaskEventArgs(ID, value));
             }
         }
 
@@ -140,14 +142,21 @@ namespace MobileDeviceHelper.DownloadCenter
         internal void Run()
         {
             started = true;
-            mPause = false;
-            State = DownloadState.Connecting;
-            new Thread(Download) { IsBackground = true }.Start();
+            mStop = mPause = false;
+            (mThread = new Thread(Download) { IsBackground = true }).Start();
+        }
+
+        /// <summary>Ends a running download and waits for its thread; the task is left Waiting, to go on at the next start.</summary>
+        internal void Stop()
+        {
+            mStop = mPause = true;
+            if (mThread != null) mThread.Join();
         }
 
         private void Download()
         {
             DownloadState end;
+            State = DownloadState.Connecting;
             try
             {
                 Directory.CreateDirectory(SavePath);
@@ -182,7 +191,7 @@ namespace MobileDeviceHelper.DownloadCenter
                     }
                 }
                 UpdateProgress(0);
-                end = mPause ? DownloadState.Paused : DownloadState.Completed;
+                end = mPause ? (mStop ? DownloadState.Waitinging : DownloadState.Paused) : DownloadState.Completed;
                 if (end == DownloadState.Completed) CompletedTime = DateTime.Now;
             }
             catch (Exception ex)
@@ -205,7 +214,23 @@ namespace MobileDeviceHelper.DownloadCenter
             Rate = seconds > 0 ? received / seconds : 0;
             Progress = FileSize > 0 ? completedSize * 100.0 / FileSize : 0;
             if (ProgressChanged != null)
-                ProgressChanged(this, new DownloadTaskEventArgs(ID, State, Progress, Rate));
+                Raise(ProgressChanged, new DownloadTaskEventArgs(ID, State, Progress, Rate));
+        }
+
+        /// <summary>Calls each subscriber in turn; one that has gone away is logged and the rest still hear of it.</summary>
+        private void Raise(DownloadTaskChangedEventHandler handlers, DownloadTaskEventArgs e)
+        {
+            foreach (DownloadTaskChangedEventHandler handler in handlers.GetInvocationList())
+            {
+                try
+                {
+                    handler(this, e);
+                }
+                catch (Exception ex)
+                {
+                    LogHelper.WriteLog(ex);
+                }
+            }
         }
     }
 }
