@@ -66,8 +66,8 @@ namespace PriviZo.Core.Provider.UI.AddressBook
         public event RefreshDataHandler DoRefresh;
         public AddressBookPlat Plat
         {
-            get { return _plat; }
-            set { _plat = value; }
+            get;
+            set;
         }
         /// <summary>
         /// The platform's contact editor, shown in the edit tab.

@@ -29,10 +29,6 @@ namespace PriviZo.Core.Provider.UI.Bookmark
 
     internal BookmarkTreeNode Parent
     {
-      get
-      {
-        return this._parent;
-      }
       set
       {
         this._parent = value;

@@ -12,10 +12,10 @@ namespace PriviZo.Core.Provider.Context
         private static readonly string StoreRoot = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "PriviZo", "AppStore");
 
         /// <summary>下载目录: the store's downloads; ends with a separator.</summary>
-        public static string AppStoreDownLoadFilePath { get; set; } = Path.Combine(StoreRoot, "DownLoad") + Path.DirectorySeparatorChar;
+        public static string AppStoreDownLoadFilePath { get; } = Path.Combine(StoreRoot, "DownLoad") + Path.DirectorySeparatorChar;
 
         /// <summary>安装目录: the files of the installed applications; ends with a separator.</summary>
-        public static string AppStoreFilePath { get; set; } = Path.Combine(StoreRoot, "Install") + Path.DirectorySeparatorChar;
+        public static string AppStoreFilePath { get; } = Path.Combine(StoreRoot, "Install") + Path.DirectorySeparatorChar;
 
         public static bool NetWorkIsAvailable()
         {

@@ -1,5 +1,3 @@
-using System;
-
 namespace PriviZo.Core.Device.File
 {
     /// <summary>
@@ -13,7 +11,5 @@ namespace PriviZo.Core.Device.File
         /// </summary>
         public string Path { get; set; }
         public bool IsFolder { get; set; }
-        public long Length { get; set; }
-        public DateTime LastWriteTime { get; set; }
     }
 }

@@ -6,7 +6,6 @@ using System.Windows;
 using System.Windows.Media;
 using System.Windows.Threading;
 using WPFUILib;
-using PriviZo.Core.Device.File;
 
 namespace PriviZo.Core.Provider.UI.FileManager.ViewModel
 {
@@ -42,48 +41,8 @@ namespace PriviZo.Core.Provider.UI.FileManager.ViewModel
         /// </summary>
         private readonly ObservableCollection<FileItemViewModel> _Children = new ObservableCollection<FileItemViewModel>();
 
-        [NonSerialized]
-        private readonly IDeviceFileProvider _Provider;
-
         #endregion
         public FileItemViewModel() { }
-
-        /// <summary>
-        /// A node for a file or folder of the phone; a folder's children load on LoadChildren.
-        /// </summary>
-        public FileItemViewModel(FileItemViewModel parent, DeviceFileInfo file, IDeviceFileProvider provider)
-        {
-            _Dispatcher = Dispatcher.CurrentDispatcher;
-            _Parent = parent;
-            _Provider = provider;
-            FileName = file.Name;
-            FilePath = file.Path;
-            _DisplayName = file.Name;
-            _IsLazyLoadChildren = file.IsFolder;
-            _FileType = file.IsFolder ? global::Language.Resources.FileItem_Folder : System.IO.Path.GetExtension(file.Name).TrimStart('.').ToUpper();
-            _FileSize = file.IsFolder ? "" : FormatSize(file.Length);
-            _LastWriteTime = file.LastWriteTime.ToString("yyyy-MM-dd HH:mm");
-            if (_IsLazyLoadChildren)
-                _Children.Add(DummyChild);
-        }
-
-        /// <summary>
-        /// Replaces the placeholder by the folder's entries; a loaded folder is left as it is.
-        /// </summary>
-        public void LoadChildren()
-        {
-            if (!HasDummyChild) return;
-            _Children.Clear();
-            foreach (DeviceFileInfo file in _Provider.GetFiles(FilePath))
-                _Children.Add(new FileItemViewModel(this, file, _Provider));
-        }
-
-        private static string FormatSize(long length)
-        {
-            if (length < 1024) return length + " B";
-            if (length < 1024 * 1024) return (length / 1024.0).ToString("0.#") + " KB";
-            return (length / (1024.0 * 1024)).ToString("0.#") + " MB";
-        }
 
         #region 属性
 
@@ -110,7 +69,6 @@ namespace PriviZo.Core.Provider.UI.FileManager.ViewModel
         }
         public String DisplayName
         {
-            get { return _DisplayName; }
             set { _DisplayName = value; }
         }
 
