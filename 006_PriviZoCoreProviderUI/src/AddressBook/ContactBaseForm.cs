@@ -191,7 +191,7 @@ namespace PriviZo.Core.Provider.UI.AddressBook
             List<Contact> contacts = SelectedContacts();
             if (contacts.Count == 0)
                 contacts = mContacts.ToList();
-            ExportTypeSelector selector = new ExportTypeSelector(ExportType.VCard | ExportType.Xml | ExportType.Csv, ExportType.VCard) { Description = LanguageResources.ContactBaseForm_Export };
+            ExportTypeSelector selector = new ExportTypeSelector(ExportType.VCard | ExportType.Xml | ExportType.Csv, ExportType.VCard) { Description = LanguageResources.ToolBar_Export };
             selector.Closed += delegate
             {
                 string filter = selector.ExportType == ExportType.VCard ? "vCard (*.vcf)|*.vcf" : selector.ExportType == ExportType.Xml ? "XML (*.xml)|*.xml" : "CSV (*.csv)|*.csv";
@@ -212,14 +212,14 @@ namespace PriviZo.Core.Provider.UI.AddressBook
             LanguageResources.Culture = mLanguageService.Culture;
             tabPageAllContact_HeaderText.Text = LanguageResources.ContactBaseForm_AllContact;
             tabPageMyGroup_HeaderText.Text = LanguageResources.ContactBaseForm_MyGroup;
-            tabPageEdit_HeaderText.Text = LanguageResources.ContactBaseForm_Edit;
+            tabPageEdit_HeaderText.Text = LanguageResources.ToolBar_Edit;
             tabPageSms_HeaderText.Text = LanguageResources.ContactBaseForm_Sms;
             tabPageCalls_HeaderText.Text = LanguageResources.ContactBaseForm_Calls;
             btn_Add.Content = LanguageResources.ContactBaseForm_Add;
-            btn_Delete.Content = LanguageResources.ContactBaseForm_Delete;
-            btn_Refresh.Content = LanguageResources.ContactBaseForm_Refresh;
-            btn_Import.Content = LanguageResources.ContactBaseForm_Import;
-            btn_Export.Content = LanguageResources.ContactBaseForm_Export;
+            btn_Delete.Content = LanguageResources.ToolBar_Delete;
+            btn_Refresh.Content = LanguageResources.ToolBar_Refresh;
+            btn_Import.Content = LanguageResources.ToolBar_Import;
+            btn_Export.Content = LanguageResources.ToolBar_Export;
             btnSyncPhone.Content = LanguageResources.ContactBaseForm_SyncPhone;
             btnSendSMS.Content = btnSendsms.Content = LanguageResources.ContactBaseForm_SendSms;
             btnSave.Content = LanguageResources.ContactBaseForm_Save;
