@@ -5,7 +5,6 @@ using Microsoft.Win32;
 
 using PriviZo.Core.Provider.Backup;
 using System.Windows.Markup;
-using WPFUILib;
 
 namespace PriviZo.Core.Provider.UI
 {

@@ -129,7 +129,6 @@ namespace PriviZo.Core.Provider.UI
 
         private void Run(BookmarkUserState state)
         {
-            currentItem = state;
             currentCommand = state.Command;
             isRunning = true;
             current = totalCount = 0;

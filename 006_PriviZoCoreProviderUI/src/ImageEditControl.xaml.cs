@@ -495,7 +495,6 @@ namespace PriviZo.Core.Provider.UI
         {
             if (item == null || !_hasImage) return;
             _cutMode = item.Text;
-            _isStartCut = true;
             mode_Label.Content = item.Text;
             if (item.Text == _AUTOMODE)
             {
