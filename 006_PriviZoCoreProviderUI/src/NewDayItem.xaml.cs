@@ -9,7 +9,7 @@ namespace PriviZo.Core.Provider.UI
     /// <summary>
     /// NewDayItem.xaml 的交互逻辑
     /// </summary>
-    public partial class NewDayItem : UserControl, IEditCalendar
+    public partial class NewDayItem : UserControl
     {
         #region Events
         public event EventHandler OnExit;

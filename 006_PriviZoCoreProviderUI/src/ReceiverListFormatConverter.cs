@@ -15,9 +15,6 @@ namespace PriviZo.Core.Provider.UI
 
 
         /// <summary>
-        /// One-way converter: writing a receiver list back through it throws.
-        /// </summary>
-        /// <summary>
         /// The receivers (contacts) as "Name; Name; Number".
         /// </summary>
         public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
@@ -28,6 +25,9 @@ namespace PriviZo.Core.Provider.UI
             return string.Join("; ", contacts.Select(c => string.IsNullOrEmpty(c.Name) ? c.Number : c.Name));
         }
 
+        /// <summary>
+        /// One-way converter: writing a receiver list back through it throws.
+        /// </summary>
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
             throw new NotImplementedException();

@@ -10,9 +10,6 @@ namespace PriviZo.Core.Provider.UI
         #region IValueConverter Members
 
         /// <summary>
-        /// One-way visibility converter; ConvertBack always throws.
-        /// </summary>
-        /// <summary>
         /// True gives Visible, anything else Collapsed.
         /// </summary>
         public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
@@ -20,6 +17,9 @@ namespace PriviZo.Core.Provider.UI
             return value is bool && (bool)value ? Visibility.Visible : Visibility.Collapsed;
         }
 
+        /// <summary>
+        /// One-way visibility converter; ConvertBack always throws.
+        /// </summary>
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
             throw new NotSupportedException("ConvertBack not supported");

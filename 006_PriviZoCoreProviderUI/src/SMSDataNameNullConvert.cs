@@ -9,9 +9,6 @@ namespace PriviZo.Core.Provider.UI
         #region IValueConverter Members
 
         /// <summary>
-        /// One-way only; writing back throws NotSupportedException.
-        /// </summary>
-        /// <summary>
         /// The name, or the stranger text when there is none.
         /// </summary>
         public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
@@ -20,6 +17,9 @@ namespace PriviZo.Core.Provider.UI
             return string.IsNullOrEmpty(name) ? global::Language.Resources.SMS_Stranger : name;
         }
 
+        /// <summary>
+        /// One-way only; writing back throws NotSupportedException.
+        /// </summary>
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
             throw new NotSupportedException("ConvertBack not supported");

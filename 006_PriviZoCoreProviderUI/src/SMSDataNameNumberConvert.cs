@@ -8,9 +8,6 @@ namespace PriviZo.Core.Provider.UI
     public partial class SMSDataNameNumberConvert : IValueConverter
     {
         /// <summary>
-        /// One-way only; ConvertBack always throws.
-        /// </summary>
-        /// <summary>
         /// A message's "Name (Number)", or the number alone for a stranger.
         /// </summary>
         public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
@@ -21,6 +18,9 @@ namespace PriviZo.Core.Provider.UI
             return string.IsNullOrEmpty(sms.Name) ? sms.Number : string.Format("{0} ({1})", sms.Name, sms.Number);
         }
 
+        /// <summary>
+        /// One-way only; ConvertBack always throws.
+        /// </summary>
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
             throw new NotSupportedException("ConvertBack not supported");

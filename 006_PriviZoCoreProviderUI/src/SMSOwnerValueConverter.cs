@@ -11,9 +11,6 @@ namespace PriviZo.Core.Provider.UI
      
 
         /// <summary>
-        /// One-way converter; a TwoWay binding on it throws.
-        /// </summary>
-        /// <summary>
         /// IsSend to the bubble's side: Right for a message the owner sent, Left for one received.
         /// With the parameter "Left" or "Right", the visibility of that side's arrow.
         /// </summary>
@@ -25,6 +22,9 @@ namespace PriviZo.Core.Provider.UI
             return side.ToString() == parameter.ToString() ? Visibility.Visible : Visibility.Collapsed;
         }
 
+        /// <summary>
+        /// One-way converter; a TwoWay binding on it throws.
+        /// </summary>
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
             throw new NotSupportedException("ConvertBack not supported");

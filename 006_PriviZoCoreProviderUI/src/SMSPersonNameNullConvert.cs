@@ -10,9 +10,6 @@ namespace PriviZo.Core.Provider.UI
     /// </summary>
     public partial class SMSPersonNameNullConvert : IValueConverter
     {
-        /// <summary>
-        /// One-way only; a shown name can't be mapped back.
-        /// </summary>
         public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
         {
             SMS sms = value as SMS;
@@ -21,6 +18,9 @@ namespace PriviZo.Core.Provider.UI
             return string.IsNullOrEmpty(sms.Name) ? sms.Number : sms.Name;
         }
 
+        /// <summary>
+        /// One-way only; a shown name can't be mapped back.
+        /// </summary>
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
             throw new NotSupportedException("ConvertBack not supported");

@@ -11,9 +11,6 @@ namespace PriviZo.Core.Provider.UI
     /// </summary>
     public partial class SMSPersonPhotoNullConvert : IValueConverter
     {
-        /// <summary>
-        /// One-way only; the photo can't be converted back to data.
-        /// </summary>
         public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
         {
             return value as ImageSource ?? DefaultPhoto;
@@ -21,6 +18,9 @@ namespace PriviZo.Core.Provider.UI
 
         private static readonly ImageSource DefaultPhoto = GlyphImage.Get("\U0001F464");
 
+        /// <summary>
+        /// One-way only; the photo can't be converted back to data.
+        /// </summary>
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
             throw new NotSupportedException("ConvertBack not supported");

@@ -100,7 +100,7 @@ namespace PriviZo.Core.Provider.UI
 
     private void SendSMSCommand_CanExecute(object sender, CanExecuteRoutedEventArgs e)
     {
-      e.CanExecute = !mIsSending && !string.IsNullOrEmpty(mNumber) && !string.IsNullOrEmpty(SMSContent) && SMSContent.Trim().Length > 0;
+      e.CanExecute = !mIsSending && !string.IsNullOrEmpty(mNumber) && !string.IsNullOrWhiteSpace(SMSContent);
     }
 
     /// <summary>

@@ -214,7 +214,6 @@ namespace PriviZo.Core.Provider.UI
                     Name = f.Name,
                     Path = f.Path,
                     SMSCount = inFolder.Count,
-                    LastSMSDateTime = inFolder.Count == 0 ? DateTime.MinValue : inFolder.Max(s => s.Time),
                     HasUnReadSMS = inFolder.Any(s => !s.IsRead)
                 };
             }));

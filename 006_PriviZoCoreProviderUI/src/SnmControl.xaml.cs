@@ -241,8 +241,6 @@ namespace PriviZo.Core.Provider.UI
         /// </summary>
         public int SMSCount { get { return mSMSCount; } set { mSMSCount = value; } }
 
-        public DateTime LastSMSDateTime { get { return mLastSMSDateTime; } set { mLastSMSDateTime = value; } }
-
         public bool HasUnReadSMS { get { return mHasUndReadSMS; } set { mHasUndReadSMS = value; } }
 
         private int mSMSCount;
