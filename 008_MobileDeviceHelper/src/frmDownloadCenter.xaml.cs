@@ -36,7 +36,6 @@ namespace MobileDeviceHelper
             mDeamon = dm;
             mManager = dm.DownloadManager;
             this.Dispatcher.UnhandledExceptionFilter += Dispatcher_UnhandledExceptionFilter;
-            mlstInfo.CollectionChanged += mlstInfo_CollectionChanged;
             lvwTask.ItemsSource = mlstInfo;
             mManager.ListChanged += Manager_ListChanged;
             dm.DeamonClosing += (s, e) => Dispatcher.BeginInvoke(new Action(CloseDialogCallback));
