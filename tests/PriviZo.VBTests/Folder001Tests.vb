@@ -60,7 +60,7 @@ Public Class Folder001Tests
             Using server As FileServer = Folder018Tests.StartServer(root)
                 Settings.Default("ConnectTestUrl") = server.Url & "Packages"
                 Assert.True(Http.IsConnected)
-                ' Progress and Cancel pass through 018's download: stopping at the last block leaves no file.
+                ' Progress and Cancel pass through 018's download (which tests what a cancel leaves).
                 Dim progress As New List(Of Long)
                 Dim client As New Http()
                 AddHandler client.ProgressChanged, Sub(s, e)
@@ -69,7 +69,6 @@ Public Class Folder001Tests
                                                    End Sub
                 Assert.False(client.DownLoad(server.Url & "Packages", Path.Combine(root, "got")))
                 Assert.Equal(10000L, progress.Last())
-                Assert.False(IO.File.Exists(Path.Combine(root, "got")))
             End Using
             Assert.False(Http.IsConnected)
         Finally
