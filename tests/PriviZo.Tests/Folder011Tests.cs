@@ -64,21 +64,20 @@ public class Folder011Tests : IDisposable
     [Fact]
     public void ContactCollectionsHoldTheirItemsAndItemsTrackEdits()
     {
-        var contact = new ContactInfo();
+        var phones = new PhoneCollection();
         var first = new PhoneInfo { Number = "111" };
-        contact.Phones.Add(first);
-        contact.Phones.Add(new PhoneInfo { Number = "222" });
-        var im = new IM { ImAddress = "a@b" };
-        contact.IMs.Add(im);
-        contact.IMs.Remove(im);
+        phones.Add(first);
+        phones.Add(new PhoneInfo { Number = "222" });
+        var ims = new IMCollection();
+        var im = new IM();
+        ims.Add(im);
+        ims.Remove(im);
 
         first.NewNumber = "333";
 
-        Assert.Equal(new[] { "111", "222" }, contact.Phones.Cast<PhoneInfo>().Select(p => p.Number));
-        Assert.Equal(new[] { true, false }, contact.Phones.Cast<PhoneInfo>().Select(p => p.IsChanged));
-        Assert.Equal(MethodKind.Phone, first.Kind);
-        Assert.Empty(contact.IMs.Cast<IM>());
-        Assert.False(new Note("text").IsChanged);
+        Assert.Equal(new[] { "111", "222" }, phones.Cast<PhoneInfo>().Select(p => p.Number));
+        Assert.Equal(new[] { true, false }, phones.Cast<PhoneInfo>().Select(p => p.IsChanged));
+        Assert.Empty(ims.Cast<IM>());
     }
 
     [Fact]

@@ -1,7 +1,5 @@
 using System.Windows;
 using System.Windows.Controls;
-using PriviZo.Platform.Android.AndroidProvider.Calendar;
-using PriviZo.Platform.Android.AndroidProvider.Media;
 using WPFUILib;
 using System.Windows.Resources;
 

@@ -11,19 +11,16 @@ namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
 
         public bool DoNotBother
         {
-            get { return doNotBother; }
             set { doNotBother = value; }
         }
 
         public ContactInfo Source
         {
-            get { return source; }
             set { source = value; }
         }
 
         public ContactInfo Aim
         {
-            get { return aim; }
             set { aim = value; }
         }
     }

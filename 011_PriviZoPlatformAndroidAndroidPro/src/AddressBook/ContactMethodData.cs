@@ -3,8 +3,8 @@ using System.Collections.Generic;
 
 namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
 {
-    // The rest of the contact items: the values read from the phone, and the _new* values of an edit,
-    // whose setters mark the item as changed.
+    // The fields of the contact items (the values read from the phone and the _new* values of an
+    // edit); a new number marks the phone as changed.
 
     public partial class EmailCollection
     {
@@ -62,30 +62,6 @@ namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
         private EmailType _newType;
         private string _emailAddress;
         private string _newEmailAddress;
-
-        public EmailType Type
-        {
-            get { return _type; }
-            set { _type = value; }
-        }
-
-        public EmailType NewType
-        {
-            get { return _newType; }
-            set { _newType = value; _isChanged = true; }
-        }
-
-        public string EmailAddress
-        {
-            get { return _emailAddress; }
-            set { _emailAddress = value; }
-        }
-
-        public string NewEmailAddress
-        {
-            get { return _newEmailAddress; }
-            set { _newEmailAddress = value; _isChanged = true; }
-        }
     }
 
     public partial class PhoneInfo
@@ -95,18 +71,6 @@ namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
         private string _number;
         private string _numberKey;
         private string _newNumber;
-
-        public PhoneType Type
-        {
-            get { return _type; }
-            set { _type = value; }
-        }
-
-        public PhoneType NewType
-        {
-            get { return _newType; }
-            set { _newType = value; _isChanged = true; }
-        }
 
         public string Number
         {
@@ -135,78 +99,6 @@ namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
         private string _newCity;
         private string _newState;
         private string _newZipCode;
-
-        public AddressType Type
-        {
-            get { return _type; }
-            set { _type = value; }
-        }
-
-        public AddressType NewType
-        {
-            get { return _newType; }
-            set { _newType = value; _isChanged = true; }
-        }
-
-        public string DisplayAddress
-        {
-            get { return _displayAddress; }
-            set { _displayAddress = value; }
-        }
-
-        public string Street
-        {
-            get { return _street; }
-            set { _street = value; }
-        }
-
-        public string City
-        {
-            get { return _city; }
-            set { _city = value; }
-        }
-
-        public string State
-        {
-            get { return _state; }
-            set { _state = value; }
-        }
-
-        public string ZipCode
-        {
-            get { return _zipCode; }
-            set { _zipCode = value; }
-        }
-
-        public string NewDisplayAddress
-        {
-            get { return _newDisplayAddress; }
-            set { _newDisplayAddress = value; _isChanged = true; }
-        }
-
-        public string NewStreet
-        {
-            get { return _newStreet; }
-            set { _newStreet = value; _isChanged = true; }
-        }
-
-        public string NewCity
-        {
-            get { return _newCity; }
-            set { _newCity = value; _isChanged = true; }
-        }
-
-        public string NewState
-        {
-            get { return _newState; }
-            set { _newState = value; _isChanged = true; }
-        }
-
-        public string NewZipCode
-        {
-            get { return _newZipCode; }
-            set { _newZipCode = value; _isChanged = true; }
-        }
     }
 
     public partial class OrganizationInfo
@@ -217,42 +109,6 @@ namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
         private string _position;
         private string _newCompany;
         private string _newPosition;
-
-        public OrganizationType Type
-        {
-            get { return _type; }
-            set { _type = value; }
-        }
-
-        public OrganizationType NewType
-        {
-            get { return _newType; }
-            set { _newType = value; _isChanged = true; }
-        }
-
-        public string Company
-        {
-            get { return _company; }
-            set { _company = value; }
-        }
-
-        public string Position
-        {
-            get { return _position; }
-            set { _position = value; }
-        }
-
-        public string NewCompany
-        {
-            get { return _newCompany; }
-            set { _newCompany = value; _isChanged = true; }
-        }
-
-        public string NewPosition
-        {
-            get { return _newPosition; }
-            set { _newPosition = value; _isChanged = true; }
-        }
     }
 
     public partial class IM
@@ -261,30 +117,6 @@ namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
         private ImType _newType;
         private string _imAddress;
         private string _newImAddress;
-
-        public ImType Type
-        {
-            get { return _type; }
-            set { _type = value; }
-        }
-
-        public ImType NewType
-        {
-            get { return _newType; }
-            set { _newType = value; _isChanged = true; }
-        }
-
-        public string ImAddress
-        {
-            get { return _imAddress; }
-            set { _imAddress = value; }
-        }
-
-        public string NewImAddress
-        {
-            get { return _newImAddress; }
-            set { _newImAddress = value; _isChanged = true; }
-        }
     }
 
     public partial class GroupMembership
@@ -292,12 +124,6 @@ namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
         private int _id;
         private int _personId;
         private int _groupId;
-
-        public int ID
-        {
-            get { return _id; }
-            set { _id = value; }
-        }
     }
 
     public partial class NickName
@@ -324,14 +150,7 @@ namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
 
         public string Data
         {
-            get { return _data; }
             set { _data = value; }
-        }
-
-        public string NewData
-        {
-            get { return _newData; }
-            set { _newData = value; _isChanged = true; }
         }
     }
 
@@ -341,33 +160,5 @@ namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
         private byte[] _tempData;
         private bool _isPhotoChanged;
         private bool _photoLoaded;
-
-        /// <summary>
-        /// 手机上的头像
-        /// </summary>
-        public byte[] Data
-        {
-            get { return _data; }
-            set { _data = value; _photoLoaded = true; }
-        }
-
-        /// <summary>
-        /// 修改后的头像（null 表示删除）；设置即标记为已修改
-        /// </summary>
-        public byte[] TempData
-        {
-            get { return _tempData; }
-            set { _tempData = value; _isPhotoChanged = true; }
-        }
-
-        public bool IsPhotoChanged
-        {
-            get { return _isPhotoChanged; }
-        }
-
-        public bool PhotoLoaded
-        {
-            get { return _photoLoaded; }
-        }
     }
 }

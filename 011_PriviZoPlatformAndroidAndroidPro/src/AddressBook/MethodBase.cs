@@ -17,24 +17,6 @@ namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
         }
 
         /// <summary>
-        /// 手机上的标签
-        /// </summary>
-        public string Label
-        {
-            get { return _label; }
-            set { _label = value; }
-        }
-
-        /// <summary>
-        /// 修改后的标签；设置即标记为已修改
-        /// </summary>
-        public string NewLabel
-        {
-            get { return _newLabel; }
-            set { _newLabel = value; _isChanged = true; }
-        }
-
-        /// <summary>
         /// 是否有待写回手机的修改
         /// </summary>
         public bool IsChanged

@@ -14,9 +14,7 @@ namespace PriviZo.Platform.Android.AndroidProvider.Bookmark
         private string url = string.Empty;
         private string folder = string.Empty;
 
-        public int ID { get { return id; } }
         public string Title { get { return title; } }
-        public string Url { get { return url; } }
         public string Folder { get { return folder; } }
 
         public void ToStream(ByteWriter writer)

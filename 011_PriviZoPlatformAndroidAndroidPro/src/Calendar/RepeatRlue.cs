@@ -18,7 +18,6 @@ namespace PriviZo.Platform.Android.AndroidProvider.Calendar
 
         public int Count
         {
-            get { return count; }
             set { count = value; }
         }
 
@@ -30,19 +29,16 @@ namespace PriviZo.Platform.Android.AndroidProvider.Calendar
 
         public string WeekStart
         {
-            get { return wkst; }
             set { wkst = value; }
         }
 
         public string Until
         {
-            get { return until; }
             set { until = value; }
         }
 
         public DateTime RepeatEnd
         {
-            get { return repeatEnd; }
             set { repeatEnd = value; }
         }
 
@@ -60,13 +56,11 @@ namespace PriviZo.Platform.Android.AndroidProvider.Calendar
 
         public string StrByDay
         {
-            get { return strByDay; }
             set { strByDay = value; }
         }
 
         public int ByMonthday
         {
-            get { return byMonthday; }
             set { byMonthday = value; }
         }
 

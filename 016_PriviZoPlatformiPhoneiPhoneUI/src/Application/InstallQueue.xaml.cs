@@ -11,6 +11,12 @@ namespace PriviZo.Platform.iPhone.iPhoneUI.Application
     public partial class InstallQueue : UserControl
     {
         private ContextMenu menu;
+
+        public InstallQueue()
+        {
+            InitializeComponent();
+        }
+
         /// <summary>
         /// Public field that outside code assigns so it is notified when an app is deleted from the
         /// queue.
