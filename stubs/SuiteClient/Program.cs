@@ -64,8 +64,7 @@ namespace SuiteClient
                 server.Send((int)id, ht);
             }
             Console.WriteLine("ready");
-            WaitHandle.WaitAny(new WaitHandle[] { sink.Closing }, 30000);
-            if (!sink.Closing.WaitOne(0))
+            if (!sink.Closing.WaitOne(30000))
                 server.SendMessage(processId, PCSuiteState.UNKNOW);
         }
     }

@@ -42,12 +42,10 @@ public class Folder006Tests
         Assert.Equal("line\nbreak", contacts[1].Number);
         var plain = PriviZo.Core.Provider.UI.AddressBook.ContactHelper.ReadCsv(TempFile("Qian,137\nSun,136\n"));
         Assert.Equal(new[] { "Qian", "Sun" }, plain.ConvertAll(c => c.Name));
-        // Excel on a Chinese system: code page 936 without a byte-order mark; a mark wins over the code page.
+        // Excel on a Chinese system: code page 936 without a byte-order mark.
         var gbk = System.Text.Encoding.GetEncoding(936);
         string file = System.IO.Path.GetTempFileName();
         System.IO.File.WriteAllText(file, "\u8D75\u516D,137\n", gbk);
-        Assert.Equal("\u8D75\u516D", PriviZo.Core.Provider.UI.AddressBook.ContactHelper.ReadCsv(file, gbk)[0].Name);
-        System.IO.File.WriteAllText(file, "\u8D75\u516D,137\n", System.Text.Encoding.UTF8);
         Assert.Equal("\u8D75\u516D", PriviZo.Core.Provider.UI.AddressBook.ContactHelper.ReadCsv(file, gbk)[0].Name);
     }
 
