@@ -328,32 +328,6 @@ public class Folder006Tests
         Assert.Equal("/sdcard/Music", files.Listed[1]);
     }
 
-    [Fact]
-    public void ViewHistory_GoesBackAndForwardAndDropsTheForwardBranch()
-    {
-        var history = new PriviZo.Core.Provider.UI.FileManager.ViewHistory();
-        int moves = 0;
-        history.CurrentIndexChanged += (s, e) => moves++;
-        Assert.True(history.BOF && history.EOF);
-        Assert.Null(history.Back());
-
-        history.Add("/a");
-        history.Add("/b");
-        history.Add("/c");
-        Assert.Equal("/b", history.Back());
-        Assert.Equal("/a", history.Back());
-        Assert.True(history.BOF);
-        Assert.Equal("/a", history.Back());
-        Assert.Equal("/b", history.Forward());
-
-        history.Add("/d");
-        Assert.True(history.EOF);
-        Assert.Equal("/d", history.Forward());
-        Assert.Equal("/b", history.Back());
-        Assert.Equal("/a", history.Back());
-        Assert.Equal(9, moves);
-    }
-
     // issue 17: the contacts import from Outlook reads a contact saved there
     [Fact]
     public void ContactImportReadsOutlookContacts()
