@@ -234,7 +234,7 @@ namespace PriviZo.Core.Provider.UI
             {
                 title = title.Substring(0, title.Length - 1);
             }
-            webAppCategory.DownLoadApp(new ApplicationItem { Id = int.Parse(downloadID), Name = title, Size = size });
+            webAppCategory.DownLoadApp(new ApplicationItem { Id = int.Parse(downloadID), Name = title, Size = size, Filepath = PriviZo.Core.Provider.Context.Common.AppStoreDownLoadFilePath, Filename = Path.GetFileName(new Uri(url).LocalPath) }, url);
         }
 
         //文件更新

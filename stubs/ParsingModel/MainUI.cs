@@ -1,6 +1,9 @@
 // Stand-in for the maker's app-store library ParsingModel (not served by any registry): only the members the suite calls.
 using System;
 using System.Collections.Generic;
+using System.IO;
+using System.Net;
+using System.Threading;
 using ParsingModel.Provider.Service;
 
 namespace ParsingModel.MainUI
@@ -34,19 +37,41 @@ namespace ParsingModel.MainUI
     /// <summary>The store's web applications that are being downloaded.</summary>
     public class WebAppCategory
     {
-        private readonly List<ApplicationItem> DownLoadingApps = new List<ApplicationItem>();
+        private readonly Dictionary<string, Action> DownLoadingApps = new Dictionary<string, Action>();
 
-        /// <summary>The store starts downloading the application; it is downloading until cancelled.</summary>
-        public void DownLoadApp(ApplicationItem item)
+        /// <summary>Downloads url into the application's Filepath + Filename on its own thread; it is listed
+        /// until it ends. A failed or cancelled download leaves no file.</summary>
+        public void DownLoadApp(ApplicationItem item, string url)
         {
-            lock (DownLoadingApps) DownLoadingApps.Add(item);
+            string id = item.Id.ToString(), file = item.Filepath + item.Filename;
+            HttpWebRequest request = (HttpWebRequest)WebRequest.Create(url);
+            Thread thread = new Thread(() =>
+            {
+                try
+                {
+                    using (WebResponse response = request.GetResponse())
+                    using (Stream input = response.GetResponseStream())
+                    using (FileStream output = File.Create(file))
+                        input.CopyTo(output);
+                }
+                catch (Exception)
+                {
+                    if (File.Exists(file)) File.Delete(file);
+                }
+                lock (DownLoadingApps) DownLoadingApps.Remove(id);
+            }) { IsBackground = true };
+            lock (DownLoadingApps) DownLoadingApps[id] = () => { request.Abort(); thread.Join(); };
+            thread.Start();
         }
 
-        /// <summary>Cancels the download of the application with this ID; false when none was downloading.</summary>
+        /// <summary>Stops the download of the application with this ID and removes its part file; false when none was downloading.</summary>
         public bool GetCancelApp(string id)
         {
+            Action cancel;
             lock (DownLoadingApps)
-                return DownLoadingApps.RemoveAll(a => a.Id.ToString() == id) > 0;
+                if (!DownLoadingApps.TryGetValue(id, out cancel)) return false;
+            cancel();
+            return true;
         }
     }
 }

@@ -1,9 +1,9 @@
-// Tests of 006's logic that is not WPF and loads under Mono, one section an issue.
+// Tests of 006's logic that is not WPF and loads under Mono, one section a group of screens.
 using Xunit;
 
 public class Folder006Tests
 {
-    // issue 7: contacts
+    // contacts
     static string TempFile(string text)
     {
         string file = System.IO.Path.GetTempFileName();
@@ -104,7 +104,7 @@ public class Folder006Tests
         Assert.Equal("", PriviZo.Core.Provider.UI.Common.StringFormat.GetTelephoneString(null));
     }
 
-    // issue 8: messages and calls
+    // messages and calls
     class FakeSms : PriviZo.Core.Provider.Message.ISMSProvider
     {
         public System.Collections.Generic.List<PriviZo.Core.Provider.Message.SMS> Messages = new System.Collections.Generic.List<PriviZo.Core.Provider.Message.SMS>();
@@ -188,7 +188,7 @@ public class Folder006Tests
         Assert.IsType<System.IO.IOException>(done.LastErr);
     }
 
-    // issue 9: organizer
+    // organizer
     static PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode Node(PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode parent, int type)
     {
         var node = new PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode { NodeType = type };
@@ -221,7 +221,7 @@ public class Folder006Tests
         Assert.Equal(0, root.SelectedCount);
     }
 
-    // issue 10: applications
+    // applications
     [Fact]
     public void ContextCommon_StorePathsEndWithASeparator()
     {
@@ -244,7 +244,7 @@ public class Folder006Tests
         System.IO.Directory.Delete(dir, true);
     }
 
-    // issue 11: media and pictures
+    // media and pictures
     // A 2 s wave file: 1 s of silence, then 1 s at half loudness.
     static string RingFile()
     {
@@ -284,7 +284,7 @@ public class Folder006Tests
         Assert.False(finished);
     }
 
-    // issue 12: the rest
+    // the rest
     class FakeDeviceFiles : PriviZo.Core.Device.File.IDeviceFileProvider
     {
         public System.Collections.Generic.List<string> Listed = new System.Collections.Generic.List<string>();
@@ -328,7 +328,7 @@ public class Folder006Tests
         Assert.Equal("/sdcard/Music", files.Listed[1]);
     }
 
-    // issue 17: the contacts import from Outlook reads a contact saved there
+    // the contacts import from Outlook reads a contact saved there
     [Fact]
     public void ContactImportReadsOutlookContacts()
     {

@@ -111,7 +111,10 @@ public class Folder008Tests
                 var manager = deamon.DownloadManager;
                 ITaskItem task = manager.Add(web.Url + "game.apk", Catagory.Software);
                 ITaskItem missing = manager.Add(web.Url + "b/game.apk", Catagory.Software);
-                Assert.Equal(new[] { task, missing }, manager.GetTaskList(DownloadState.Waitinging, DownloadPriority.Lowest));
+                // With AutoDownload off an added task waits for its own start: none other, no new maximum, no restart starts it.
+                ITaskItem queued = manager.Add(web.Url + "c/game.apk", Catagory.Software);
+                manager.SetMaxDownNum(2);
+                Assert.Equal(new[] { task, missing, queued }, manager.GetTaskList(DownloadState.Paused, DownloadPriority.Lowest));
                 AutoResetEvent ended = new AutoResetEvent(false);
                 ManualResetEvent failed = new ManualResetEvent(false);
                 bool paused = false;
@@ -126,7 +129,7 @@ public class Folder008Tests
                 manager.Start(new List<int> { task.ID, missing.ID });
                 Assert.True(ended.WaitOne(10000) && failed.WaitOne(10000));
                 Assert.Equal(DownloadState.Paused, task.State);
-                Assert.Equal(new[] { task }, manager.GetTaskList(DownloadState.Paused | DownloadState.Completed, DownloadPriority.Lowest));
+                Assert.Equal(new[] { task, queued }, manager.GetTaskList(DownloadState.Paused | DownloadState.Completed, DownloadPriority.Lowest));
                 Assert.Contains("404", missing.StateInfo);
 
                 // The paused task's own part: the download goes on from it.
@@ -143,6 +146,7 @@ public class Folder008Tests
                 rows = manager.GetTaskList().Select(row).ToList();
                 Assert.Equal("game(1).apk 300000 100 已完成", rows[0]);
                 Assert.StartsWith("game(2).apk 0 0 出错：", rows[1]);
+                Assert.Equal("game(3).apk 0 0 已暂停", rows[2]);
             }
             finally
             {

@@ -36,9 +36,9 @@ namespace MobileDeviceHelper.DownloadCenter
         }
 
         /// <summary>
-        /// Queues the file at url for download into its category's folder (Waiting); it starts at once
-        /// when AutoDownload is on. A name already taken there, by a file or by another task, gets a
-        /// number: each task keeps its own file.
+        /// Lists the file at url for download into its category's folder; it starts at once when
+        /// AutoDownload is on, else it stays Paused until it is started. A name already taken there,
+        /// by a file or by another task, gets a number: each task keeps its own file.
         /// </summary>
         public ITaskItem Add(string url, Catagory catagory)
         {
@@ -47,7 +47,7 @@ namespace MobileDeviceHelper.DownloadCenter
             item.Catagory = catagory;
             item.SavePath = mConfig.GetSavePath(catagory);
             item.InitialItem(url);
-            item.State = DownloadState.Waitinging;
+            item.State = DownloadState.Paused;
             string name = item.FileName;
             lock (mTasks)
             {
@@ -144,7 +144,7 @@ namespace MobileDeviceHelper.DownloadCenter
             {
                 if (mStopped) return;
                 int running = mTasks.Count(t => t.IsRunning);
-                foreach (TaskItem item in mTasks.Where(t => t.State == DownloadState.Waitinging).OrderByDescending(t => t.Priority).ToList())
+                foreach (TaskItem item in mTasks.Where(t => t.State == DownloadState.Waitinging && !t.IsRunning).OrderByDescending(t => t.Priority).ToList())
                 {
                     if (running++ >= mMaxDownNum) break;
                     item.Run();
