@@ -31,13 +31,6 @@ namespace PriviZo.Core.Provider.UI.Common
         public static readonly DependencyProperty SortFieldProperty =
             DependencyProperty.RegisterAttached("SortField", typeof(string), typeof(ListViewBehavior));
 
-        /// <summary>
-        /// The direction a sort arrow shows.
-        /// </summary>
-        public static readonly DependencyProperty SortDirectionProperty =
-            DependencyProperty.RegisterAttached("SortDirection", typeof(ListSortDirection), typeof(ListViewBehavior),
-            new FrameworkPropertyMetadata(ListSortDirection.Ascending));
-
         public static bool GetHeaderSort(DependencyObject obj) { return (bool)obj.GetValue(HeaderSortProperty); }
         public static void SetHeaderSort(DependencyObject obj, bool value) { obj.SetValue(HeaderSortProperty, value); }
         public static string GetSortField(DependencyObject obj) { return (string)obj.GetValue(SortFieldProperty); }
@@ -92,6 +85,16 @@ namespace PriviZo.Core.Provider.UI.Common
             info.LastSortColumn = header;
             info.CurrentAdorner = adorner;
         }
+    }
+
+    public static class ListBoxBehavior
+    {
+        /// <summary>
+        /// The direction a sort arrow shows.
+        /// </summary>
+        public static readonly DependencyProperty SortDirectionProperty =
+            DependencyProperty.RegisterAttached("SortDirection", typeof(ListSortDirection), typeof(ListBoxBehavior),
+            new FrameworkPropertyMetadata(ListSortDirection.Ascending));
     }
 
     /// <summary>
@@ -198,11 +201,11 @@ namespace PriviZo.Core.Provider.UI.Common
         }
 
         /// <summary>
-        /// Shares the SortDirection property registered on ListViewBehavior, so both types use the
+        /// Shares the SortDirection property registered on ListBoxBehavior, so both types use the
         /// same property and the same metadata.
         /// </summary>
         public static readonly DependencyProperty SortDirectionProperty =
-            ListViewBehavior.SortDirectionProperty.AddOwner(typeof(ListSortDecorator));
+            ListBoxBehavior.SortDirectionProperty.AddOwner(typeof(ListSortDecorator));
 
         public ListSortDirection SortDirection
         {
