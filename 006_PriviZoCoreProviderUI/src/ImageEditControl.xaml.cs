@@ -5,9 +5,8 @@ using System.Windows.Controls;
 using System.Windows.Controls.Primitives;
 using System.Windows.Forms;
 using System.Windows.Media;
-using System.Drawing.Imaging;
 using System.IO;
-using System.Windows.Media.Imaging;
+using PriviZo.Core.Provider.UI.Application;
 using WPFUILib;
 using Image = System.Drawing.Image;
 using Point = System.Drawing.Point;
@@ -537,12 +536,7 @@ namespace PriviZo.Core.Provider.UI
         {
             if (image == null || width <= 0 || height <= 0) return null;
             using (Bitmap bitmap = new Bitmap(image, width, height))
-            using (MemoryStream stream = new MemoryStream())
-            {
-                bitmap.Save(stream, ImageFormat.Png);
-                stream.Position = 0;
-                return BitmapFrame.Create(stream, BitmapCreateOptions.None, BitmapCacheOption.OnLoad);
-            }
+                return (ImageSource)ImageToBitmapImageConverter.Instance.Convert(bitmap, typeof(ImageSource), null, null);
         }
 
         /// <summary>

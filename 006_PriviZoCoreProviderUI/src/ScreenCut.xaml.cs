@@ -8,8 +8,7 @@ using DrawingRectangle = System.Drawing.Rectangle;
 using Screen = System.Windows.Forms.Screen;
 using System.Drawing;
 using System.Drawing.Imaging;
-using System.IO;
-using System.Windows.Media.Imaging;
+using PriviZo.Core.Provider.UI.Application;
 namespace PriviZo.Core.Provider.UI
 {
   /// <summary>
@@ -121,12 +120,7 @@ namespace PriviZo.Core.Provider.UI
       using (Graphics g = Graphics.FromImage(bitmap))
         g.CopyFromScreen(screenRect.Location, System.Drawing.Point.Empty, screenRect.Size);
       screenImage = bitmap;
-      using (MemoryStream stream = new MemoryStream())
-      {
-        bitmap.Save(stream, ImageFormat.Png);
-        stream.Position = 0;
-        Background = new ImageBrush(BitmapFrame.Create(stream, BitmapCreateOptions.None, BitmapCacheOption.OnLoad));
-      }
+      Background = new ImageBrush((ImageSource)ImageToBitmapImageConverter.Instance.Convert(bitmap, typeof(ImageSource), null, null));
       Left = screenRect.Left;
       Top = screenRect.Top;
       Width = screenRect.Width;
