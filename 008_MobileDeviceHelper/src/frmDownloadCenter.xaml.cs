@@ -97,7 +97,7 @@ namespace MobileDeviceHelper
                 task.ProgressChanged -= Task_Changed;
                 task.ProgressChanged += Task_Changed;
             }
-            Dispatcher.BeginInvoke(new Action(UpdateCategoryCountHandler));
+            UpdateCategoryCountHandler();
         }
 
         /// <summary>The checked rows, else the rows selected in the list.</summary>
