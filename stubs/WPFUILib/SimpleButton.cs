@@ -1,10 +1,7 @@
-// Stand-in for WPFUILib.SimpleButton of the maker's WPF control library (not served by any registry):
-// a plain button (Click, MouseEnter, MouseLeave, MouseDown as a Button has them).
+// Stand-in for WPFUILib.SimpleButton of the maker's WPF control library (not served by any registry).
 using System.Windows.Controls;
 
 namespace WPFUILib
 {
-    public class SimpleButton : Button
-    {
-    }
+    public class SimpleButton : Button { }
 }
