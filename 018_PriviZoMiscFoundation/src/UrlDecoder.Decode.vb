@@ -5,7 +5,6 @@ Partial Public Class UrlDecoder
     ''' value (the first of a repeated key wins). A link without the 91mobile: mark holds no keys.
     ''' </summary>
     Private Sub DecodeUrl(ByVal url As String)
-        m_strUrl = url
         colKeys = New Collection
         If url IsNot Nothing AndAlso url.StartsWith(IDENTIFICATION_MARK, StringComparison.OrdinalIgnoreCase) Then
             For Each pair As String In url.Substring(IDENTIFICATION_MARK.Length).TrimStart("/"c, "?"c).Split("&"c)

@@ -43,7 +43,7 @@ namespace Outlook
     public class MAPIFolder
     {
         public MAPIFolder(string name) { Name = name; Items = new Items(this); Folders = new Folders(); }
-        public string Name { get; set; }
+        public string Name { get; }
         public Items Items { get; }
         public Folders Folders { get; }
     }

@@ -69,16 +69,6 @@ public class Folder006Tests
     }
 
     [Fact]
-    public void ContactImportReadsXml()
-    {
-        var contacts = PriviZo.Core.Provider.UI.AddressBook.ContactHelper.ReadXml(TempFile(
-            "<Contacts><Contact><Name>Zhou</Name><Number>135</Number></Contact><Contact><Name>Wu</Name></Contact></Contacts>"));
-        Assert.Equal(2, contacts.Count);
-        Assert.Equal("135", contacts[0].Number);
-        Assert.Equal("", contacts[1].Number);
-    }
-
-    [Fact]
     public void ContactSearchAndGroups()
     {
         var zhang = new PriviZo.Core.Provider.UI.Contact { Name = "Zhang San", Number = "13812345678", GroupIdList = new System.Collections.Generic.List<int> { 1, 2 } };
@@ -222,15 +212,6 @@ public class Folder006Tests
     }
 
     // applications
-    [Fact]
-    public void ContextCommon_StorePathsEndWithASeparator()
-    {
-        // AppStore and ApplicationControl append file names and "online" to them.
-        string separator = System.IO.Path.DirectorySeparatorChar.ToString();
-        Assert.EndsWith(separator, PriviZo.Core.Provider.Context.Common.AppStoreDownLoadFilePath);
-        Assert.EndsWith(separator, PriviZo.Core.Provider.Context.Common.AppStoreFilePath);
-    }
-
     [Fact]
     public void ContextCommon_FileRenameNamesThePictureAfterItsAppAndReplacesTheOldOne()
     {

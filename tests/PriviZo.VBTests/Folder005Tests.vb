@@ -22,7 +22,7 @@ Public Class Folder005Tests
         Dim root As String = Path.Combine(Path.GetTempPath(), "privizo005-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(root, "Library", "SMS"))
         File.WriteAllText(Path.Combine(root, "Library", "SMS", "sms.db"), "x")
-        Dim phone As New LocaliPhoneDevice(root, "iPhone1,2", "SERIAL1", "1.1.2")
+        Dim phone As New LocaliPhoneDevice(root, "1.1.2")
         Dim events As New List(Of String)
         AddHandler phone.Connect, Sub() events.Add("connect")
         AddHandler phone.Disconnect, Sub() events.Add("disconnect")

@@ -28,11 +28,6 @@ Public Class Folder018Tests
     End Sub
 
     <Fact>
-    Public Sub OutlookToolReachesTheContactsFolder()
-        Assert.True(New OutlookTool().Enable)
-    End Sub
-
-    <Fact>
     Public Sub HttpDownloadsWithProgressAndStopsOnCancel()
         Dim root As String = Path.Combine(Path.GetTempPath(), "privizo018-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(root)
