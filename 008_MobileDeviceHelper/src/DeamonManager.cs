@@ -59,7 +59,7 @@ namespace MobileDeviceHelper
         /// <summary>Tells the suites that the helper closes, stops the downloads and closes the port.</summary>
         public void Close()
         {
-            Raise(DeamonClosing, EventArgs.Empty);
+            Raise(DeamonClosing, this, EventArgs.Empty);
             DownloadManager.Stop();
             RemotingServices.Disconnect(DownloadManager);
             RemotingServices.Disconnect(this);
@@ -83,13 +83,13 @@ namespace MobileDeviceHelper
                 else { mDevices[processId] = deviceProxy; mOrder.Add(processId); }
             }
             if (old != null)
-                Raise(DeviceUnActived, new DeviceActivedEventArgs { ProcessId = processId, SerialNo = old.DisplayName });
+                Raise(DeviceUnActived, this, new DeviceActivedEventArgs { ProcessId = processId, SerialNo = old.DisplayName });
             if (deviceProxy == null)
                 return;
             // A phone that is not ready yet is announced when it tells so.
             deviceProxy.OnDeviceReady += Device_OnDeviceReady;
             if (deviceProxy.IsDeviceReady)
-                Raise(DeviceActived, new DeviceActivedEventArgs { ProcessId = processId, SerialNo = deviceProxy.DisplayName });
+                Raise(DeviceActived, this, new DeviceActivedEventArgs { ProcessId = processId, SerialNo = deviceProxy.DisplayName });
         }
 
         public void Device_OnDeviceReady(object sender, EventArgs e)
@@ -97,7 +97,7 @@ namespace MobileDeviceHelper
             IDeviceProxy proxy = (IDeviceProxy)sender;
             foreach (KeyValuePair<int, IDeviceProxy> device in Devices)
                 if (device.Value.Equals(proxy))
-                    Raise(DeviceActived, new DeviceActivedEventArgs { ProcessId = device.Key, SerialNo = proxy.DisplayName });
+                    Raise(DeviceActived, this, new DeviceActivedEventArgs { ProcessId = device.Key, SerialNo = proxy.DisplayName });
         }
 
         /// <summary>UNKNOW means the suite has closed: its phone is forgotten.</summary>
@@ -109,7 +109,7 @@ namespace MobileDeviceHelper
 
         public void SendInstallInfo(int processId, string fileName, Catagory resourceCatagory, ResourcesAction resourceAction, bool installed)
         {
-            Raise(ResourcesActived, new ResourcesActivedEventArgs(processId, fileName, resourceCatagory, resourceAction) { Installed = installed });
+            Raise(ResourcesActived, this, new ResourcesActivedEventArgs(processId, fileName, resourceCatagory, resourceAction) { Installed = installed });
         }
 
         /// <summary>
@@ -121,7 +121,7 @@ namespace MobileDeviceHelper
             switch ((MessageId)id)
             {
                 case MessageId.Register:
-                    Raise(SuiteActived, new SuiteActivedEventArgs((int)ht["ProcessId"]));
+                    Raise(SuiteActived, this, new SuiteActivedEventArgs((int)ht["ProcessId"]));
                     break;
                 case MessageId.InstallOrSettingOrUpload:
                     SendResource((string)ht["FileName"], (Catagory)ht["Catagory"], (ResourcesAction)ht["ResourcesAction"]);
@@ -164,7 +164,7 @@ namespace MobileDeviceHelper
         }
 
         /// <summary>Calls each subscriber in turn; one that has gone away is logged and the rest still hear of it.</summary>
-        private void Raise(Delegate handlers, EventArgs e)
+        internal static void Raise(Delegate handlers, object sender, object e)
         {
             if (handlers == null)
                 return;
@@ -172,7 +172,7 @@ namespace MobileDeviceHelper
             {
                 try
                 {
-                    handler.DynamicInvoke(this, e);
+                    handler.DynamicInvoke(sender, e);
                 }
                 catch (Exception ex)
                 {

@@ -55,8 +55,8 @@ namespace MobileDeviceHelper.DownloadCenter
             set
             {
                 mState = value;
-                if (!isEdit && StateChanged != null)
-                    Raise(StateChanged, new DownloadTaskEventArgs(ID, value, Progress, Rate, FileSize, FullPath, CompletedTime));
+                if (!isEdit)
+                    DeamonManager.Raise(StateChanged, this, new DownloadTaskEventArgs(ID, value, Progress, Rate, FileSize, FullPath, CompletedTime));
             }
         }
 
@@ -66,8 +66,8 @@ namespace MobileDeviceHelper.DownloadCenter
             set
             {
                 mPriority = value;
-                if (!isEdit && PriorityChanged != null)
-                    Raise(PriorityChanged, new DownloadTaskEventArgs(ID, value));
+                if (!isEdit)
+                    DeamonManager.Raise(PriorityChanged, this, new DownloadTaskEventArgs(ID, value));
             }
         }
 
@@ -213,24 +213,7 @@ namespace MobileDeviceHelper.DownloadCenter
             lastUpdateProgress = DateTime.Now;
             Rate = seconds > 0 ? received / seconds : 0;
             Progress = FileSize > 0 ? completedSize * 100.0 / FileSize : 0;
-            if (ProgressChanged != null)
-                Raise(ProgressChanged, new DownloadTaskEventArgs(ID, State, Progress, Rate));
-        }
-
-        /// <summary>Calls each subscriber in turn; one that has gone away is logged and the rest still hear of it.</summary>
-        private void Raise(DownloadTaskChangedEventHandler handlers, DownloadTaskEventArgs e)
-        {
-            foreach (DownloadTaskChangedEventHandler handler in handlers.GetInvocationList())
-            {
-                try
-                {
-                    handler(this, e);
-                }
-                catch (Exception ex)
-                {
-                    LogHelper.WriteLog(ex);
-                }
-            }
+            DeamonManager.Raise(ProgressChanged, this, new DownloadTaskEventArgs(ID, State, Progress, Rate));
         }
     }
 }
