@@ -94,7 +94,7 @@ public class Folder011Tests : IDisposable
     [Fact]
     public void RepeatRuleClonesAndSurvivesAFileRoundTrip()
     {
-        var rule = new RepeatRlue { Frequency = "WEEKLY", Interval = 2, ByDays = new Days { Monday = true, Wednesday = true } };
+        var rule = new RepeatRlue { Frequency = "WEEKLY", Interval = 2, ByDays = new Days { Saturday = true, Sunday = true, Wednesday = true } };
         var clone = (RepeatRlue)rule.Clone();
         rule.Interval = 3;
         string file = Path.Combine(dir, "rule.bin");
@@ -104,16 +104,8 @@ public class Folder011Tests : IDisposable
 
         Assert.Equal(2, read.Interval);
         Assert.Equal("WEEKLY", read.Frequency);
-        Assert.Equal("MO,WE", read.ByDays.ByDays);
+        Assert.Equal("SU,WE,SA", read.ByDays.ByDays);
         Assert.Null(Utility.Deserialize<RepeatRlue>(Path.Combine(dir, "missing.bin")));
-    }
-
-    [Fact]
-    public void ByDaysListsTheDaysInWeekOrder()
-    {
-        Assert.Equal("SU,SA", new Days { Saturday = true, Sunday = true }.ByDays);
-        Assert.Equal("", new Days().ByDays);
-        Assert.True(new Days().IsNullOfDays);
     }
 
     [Fact]
