@@ -110,6 +110,11 @@ Public Class plistNode
                             m_Keys.Add(key)
                             isKey = False
                         End If
+                    ElseIf isKey Then
+                        ' integer, real, date, data, dict or array: the value is its inner xml
+                        key.Value = childNode.InnerXML
+                        m_Keys.Add(key)
+                        isKey = False
                     End If
                 End If
             Loop While ss.GetNextElement.Length <> 0 AndAlso ss.GetNextElement.Trim().ToLower() <> "</" + m_Name.Trim().ToLower() + ">"

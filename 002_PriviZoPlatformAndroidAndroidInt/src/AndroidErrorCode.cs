@@ -52,7 +52,7 @@ namespace PriviZo.Platform.Android.AndroidInterface
         /// <summary>
         /// 不能写文件
         /// </summary>
-        CantWriteFile = 1400,
+        CantWriteFile = 1500,
         /// <summary>
         /// 没有足够的存储空间
         /// </summary>

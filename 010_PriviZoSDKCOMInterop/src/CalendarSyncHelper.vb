@@ -205,15 +205,13 @@ Public Class CalendarSyncHelper
                             Rpt.StartTime = evt.Start
                             Rpt.EndTime = evt.End
 
-                            ' AlertBefore and ReAlertBefore are carried in Occurrences and
-                            ' Duration. A value of -1 leaves the pattern value unchanged. Abs
-                            ' undoes the negation applied in GetFolderCalendar.
+                            ' AlertBefore is carried in the appointment's reminder; Outlook keeps no
+                            ' second reminder, so ReAlertBefore is not written. A value of -1 leaves
+                            ' the reminder unchanged. Abs undoes the negation applied in GetFolderCalendar.
                             If evt.Alert Then
                                 If evt.AlertBefore <> -1 Then
-                                    Rpt.Occurrences = Math.Abs(evt.AlertBefore)
-                                End If
-                                If evt.ReAlertBefore <> -1 Then
-                                    Rpt.Duration = Math.Abs(evt.ReAlertBefore)
+                                    item.ReminderSet = True
+                                    item.ReminderMinutesBeforeStart = Math.Abs(evt.AlertBefore)
                                 End If
                             End If
 
@@ -278,11 +276,11 @@ Public Class CalendarSyncHelper
                     evt.RepeatForever = rpt.NoEndDate
                     evt.EndRepeatDate = rpt.PatternEndDate
 
-                    ' An alert time kept in Occurrences is what counts as an alert here. It is
-                    ' the counterpart of the Abs mapping in iPhone2Outlook.
-                    evt.Alert = rpt.Occurrences > 0
-                    evt.AlertBefore = rpt.Occurrences * -1 'Outlook of Ring Number = -Item Occurrence Number
-                    evt.ReAlertBefore = rpt.Duration * -1 'Outlook of ReMind Times ( minutes) = -Item Duration
+                    ' A set reminder is what counts as an alert here. It is the counterpart of
+                    ' the Abs mapping in iPhone2Outlook.
+                    evt.Alert = item.ReminderSet
+                    evt.AlertBefore = item.ReminderMinutesBeforeStart * -1 'Outlook of Ring Number = -Item Reminder minutes
+                    evt.ReAlertBefore = -1 'Outlook keeps no second reminder
 
                 Else
                     evt.Repeat = RepeatTypes.None

@@ -100,6 +100,8 @@ namespace Outlook
         public DateTime Start { get; set; }
         public DateTime End { get; set; }
         public bool AllDayEvent { get; set; }
+        public bool ReminderSet { get; set; }
+        public int ReminderMinutesBeforeStart { get; set; }
         public bool IsRecurring { get { return pattern != null; } }
 
         /// <summary>As in Outlook, asking for the pattern makes the appointment recurring.</summary>
@@ -136,7 +138,5 @@ namespace Outlook
         public bool NoEndDate { get; set; }
         public DateTime StartTime { get; set; }
         public DateTime EndTime { get; set; }
-        public int Occurrences { get; set; }
-        public int Duration { get; set; }
     }
 }

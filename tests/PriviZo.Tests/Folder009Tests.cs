@@ -62,12 +62,15 @@ public class Folder009Tests
         context.GeneralSettings["AutoStart"].Value = "false";
         context.GeneralSettings.Add(new Setting("ExitType", "1"));
         context.NetLinks.Add(new NetLink("Help", "help", "http://127.0.0.1/help"));
+        context.Devices.Add(new Device("WM", "WMInterface.dll", "WMProvider.dll", "WMUI.dll", null, null, "WMDevice.config"));
         config.Save();
 
         context = (ConfigContext)Open(path).GetSection("ConfigContext");
         Assert.Equal("false", context.GeneralSettings["AutoStart"].Value);
         Assert.Equal("1", context.GeneralSettings["ExitType"].Value);
         Assert.Equal("http://127.0.0.1/help", context.NetLinks["help"].Url);
+        Assert.Equal("WMProvider.dll", context.Devices["wm"].Provider);
+        Assert.Equal("WMUI.dll", context.Devices["wm"].UI);
     }
 
     [Fact]

@@ -24,7 +24,8 @@ public class Folder012Tests
     public void CreateInstanceMakesTheFirstCreatableTypeImplementingT()
     {
         var dll = BuildPlugin(
-            "public abstract class Base : PriviZo.Core.Framework.IProvider { }\n" +
+            "public interface IMore : PriviZo.Core.Framework.IProvider { }\n" +
+            "public abstract class Base : IMore { }\n" +
             "public class Other { }\n" +
             "public class Plugin : Base { public string Name; public Plugin(string name) { Name = name; } }");
 

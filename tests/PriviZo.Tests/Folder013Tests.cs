@@ -22,6 +22,7 @@ public class Folder013Tests
         Assert.Equal(3, item.NumFiles);
         Assert.Equal(0, item.NumDirs);
         Assert.Equal("Path", item.UnRegistryCollection.Single().ValueCollection[0]);
+        Assert.Equal("HKLM\\Software\\Acme", item.UnRegistryCollection.Single().Key);
         Assert.Equal("\\Program Files\\Acme", item.UnFileOperationCollection.Single().Path);
     }
 

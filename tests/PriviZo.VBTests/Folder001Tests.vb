@@ -27,7 +27,9 @@ Public Class Folder001Tests
         Assert.Equal("uninstall", args.ChildNodes()(1).InnerXML)
         Assert.Equal("true", root.ChildNodes("RunAtLoad").Name)
         Assert.Null(root.ChildNodes("Missing"))
-        Assert.Equal({"Label=ndPickup.app.scripts.Info-Mitm", "RunAtLoad=True"}, root.Keys.Select(Function(k) k.Name & "=" & k.Value))
+        Assert.Equal({"Label", "ProgramArguments", "RunAtLoad"}, root.Keys.Select(Function(k) k.Name))
+        Assert.Equal({"ndPickup.app.scripts.Info-Mitm", "True"}, {root.Keys(0).Value, root.Keys(2).Value})
+        Assert.Contains("<string>uninstall</string>", root.Keys(1).Value)
         IO.File.Delete(file)
 
         Dim binary As String = TempFile("bplist00")

@@ -58,7 +58,7 @@ Public Class Folder010Tests
         Assert.Equal(#6/30/2024#, standup.EndRepeatDate)
         Assert.False(standup.RepeatForever)
         Assert.True(standup.Alert)
-        Assert.Equal({-10, -5}, {standup.AlertBefore, standup.ReAlertBefore})
+        Assert.Equal({-10, -1}, {standup.AlertBefore, standup.ReAlertBefore})
         Assert.Equal(RepeatTypes.None, back(0).EventList(before).Repeat)
         Assert.False(back(0).EventList(before).Alert)
     End Sub

@@ -104,11 +104,12 @@ namespace PriviZo.Platform.Android.AndroidProvider.Calendar
             {
                 System.Runtime.Serialization.IFormatter formatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
 
-                System.IO.Stream stream = new System.IO.FileStream(file, System.IO.FileMode.Create, System.IO.FileAccess.Write, System.IO.FileShare.None);
+                using (System.IO.Stream stream = new System.IO.FileStream(file, System.IO.FileMode.Create, System.IO.FileAccess.Write, System.IO.FileShare.None))
+                {
+                    formatter.Serialize(stream, tObj);
 
-                formatter.Serialize(stream, tObj);
-
-                stream.Close();
+                    stream.Close();
+                }
                 return file;
             }
             catch

@@ -11,13 +11,13 @@ namespace PriviZo.Platform.Android.AndroidProvider.Voice
         public string Title
         {
             get { return _title; }
-            set { _title = value; }
+            set { _title = value; if (PropertyChanged != null) PropertyChanged(this, new PropertyChangedEventArgs("Title")); }
         }
 
         public string Art
         {
             get { return _art; }
-            set { _art = value; }
+            set { _art = value; if (PropertyChanged != null) PropertyChanged(this, new PropertyChangedEventArgs("Art")); }
         }
 
         [field: NonSerialized]

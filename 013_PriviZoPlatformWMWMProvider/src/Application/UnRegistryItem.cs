@@ -14,6 +14,7 @@ namespace PriviZo.Platform.WM.WMProvider.Application
 
         public string Key 
         { 
+            get{ return key;} 
             set{ key = value;} 
         }
         public StringCollection ValueCollection

@@ -1403,9 +1403,10 @@ namespace PriviZo.Core.RemotingIpc{
 		/// </summary>
 		/// <param name="name">元素的名称</param>
 		public Device(string name, string inter, string provider, string ui, string wifi, string usb, string deviceconfig):base(name){
-			// Only Interface and CurrentDeviceConfig are stored; the provider, ui, wifi and usb
-			// arguments are accepted but not kept.
+			// The wifi and usb arguments are accepted but not kept (a Device has no such values).
 			Interface          = inter;
+			Provider           = provider;
+			UI                 = ui;
 			CurrentDeviceConfig= deviceconfig; 
 		}
 
