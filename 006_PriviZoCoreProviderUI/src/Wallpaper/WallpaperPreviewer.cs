@@ -227,13 +227,18 @@ namespace PriviZo.Core.Provider.UI.Wallpaper
         }
 
         /// <summary>
-        /// Same sizing and placing as the wallpaper, but with no null check: a null ForeImage fails
-        /// when its Width is read.
+        /// Same sizing and placing as the wallpaper. A null ForeImage clears the image and leaves
+        /// size and position as they were.
         /// </summary>
         private static void ForeImageChanged(DependencyObject sender, DependencyPropertyChangedEventArgs e)
         {
             var control = sender as WallpaperPreviewer;
             var image = e.NewValue as ImageSource;
+            if (image == null)
+            {
+                control.imageForeImage.Source = null;
+                return;
+            }
             Size original = new Size(image.Width, image.Height);
             Size target = new Size(control.Width, control.Height);
             Size targetCanvasSize = ScaleSize(original, target);
