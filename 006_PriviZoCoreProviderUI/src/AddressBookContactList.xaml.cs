@@ -126,11 +126,13 @@ namespace PriviZo.Core.Provider.UI
         private ContextMenu _contextMenu;
         public ContextMenu ContextMenu
         {
+            get { return this._contextMenu; }
             set { this._contextMenu = value; }
         }
         private ContextMenuEventArgs _sourceEventArgs;
         public ContextMenuEventArgs SourceEventArgs
         {
+            get { return this._sourceEventArgs; }
             set { this._sourceEventArgs = value; }
         }
     }

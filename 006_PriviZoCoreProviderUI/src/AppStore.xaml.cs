@@ -251,6 +251,7 @@ namespace PriviZo.Core.Provider.UI
             }
             catch
             {
+                System.Windows.MessageBox.Show(ParsingModel.Language.Resources.Application_Install_Failed);
                 return false;
             }
         }

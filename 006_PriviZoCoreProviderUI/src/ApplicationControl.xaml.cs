@@ -174,8 +174,8 @@ namespace PriviZo.Core.Provider.UI
                 // Otherwise the host is asked to download it again.
                 if (isDownloadCenterInstall == true)
                 {
-                    // InstallApp is a delegate. When it is unset, no install takes place.
-                    if(null!= ResourceServices.InstallApp)
+                    // InstallApp is a delegate. When it is unset, or no row is selected, no install takes place.
+                    if(null!= ResourceServices.InstallApp && item != null)
                     {
                         ResourceServices.InstallApp(item as ApplicationItem, item.Filepath);
                     }
@@ -342,9 +342,8 @@ namespace PriviZo.Core.Provider.UI
                     if (fileName.Contains(file.Name.Substring(0, file.Name.Length - 5)))
                     {
                         str = targetPath + "\\" + file.Name;
-                        // File.Copy does not overwrite here. If a copy already exists in online,
-                        // it throws and the catch ends the whole pass.
-                        File.Copy(file.FullName, str);
+                        // A copy left in online by an earlier pass is overwritten.
+                        File.Copy(file.FullName, str, true);
 
                         // .lnk copies and all other copies go into separate lists, which are
                         // paired by index below.
@@ -357,8 +356,8 @@ namespace PriviZo.Core.Provider.UI
 
                 // The i-th other copy is renamed after the i-th .lnk minus its last five
                 // characters. For example, "C:\dl\online\game1.lnk" gives "C:\dl\online\game".
-                // listImage needs at least as many entries as listLnk.
-                for (int i = 0; i < listLnk.Count; i++)
+                // A .lnk without an other copy at its index is left as it is.
+                for (int i = 0; i < listLnk.Count && i < listImage.Count; i++)
                 {
                     string lnkFile = listLnk[i];
                     string imageFile = listImage[i];

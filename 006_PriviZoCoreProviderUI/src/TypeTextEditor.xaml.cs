@@ -33,10 +33,14 @@ namespace PriviZo.Core.Provider.UI
         public bool IsNumber
         {
             get { return _isNumber; }
-            // Setting true attaches the number key filter to all four text boxes.
+            // Setting true attaches the number key filter to all four text boxes (once); false takes it off.
             set
             {
                 _isNumber = value;
+                txt1.PreviewKeyDown -= txt_number_PreviewKeyDown;
+                txt2.PreviewKeyDown -= txt_number_PreviewKeyDown;
+                txt3.PreviewKeyDown -= txt_number_PreviewKeyDown;
+                txt4.PreviewKeyDown -= txt_number_PreviewKeyDown;
                 if (value)
                 {
                     txt1.PreviewKeyDown += txt_number_PreviewKeyDown;

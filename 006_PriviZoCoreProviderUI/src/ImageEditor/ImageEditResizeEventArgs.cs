@@ -16,12 +16,12 @@ namespace PriviZo.Core.Provider.UI.ImageEditor
         private Point _mouseStartPoint;
         private Point _mousePoint;
 
-        public ResizeDirection Direction { set { _direction = value; } }
-        public UIElement ResizeElement { set { _resizeElement = value; } }
-        public Point ElementStartPoint { set { _elementStartPoint = value; } }
-        public Point ElementStartSize { set { _elementStartSize = value; } }
-        public Point MouseStartPoint { set { _mouseStartPoint = value; } }
-        public Point MousePoint { set { _mousePoint = value; } }
+        public ResizeDirection Direction { get { return _direction; } set { _direction = value; } }
+        public UIElement ResizeElement { get { return _resizeElement; } set { _resizeElement = value; } }
+        public Point ElementStartPoint { get { return _elementStartPoint; } set { _elementStartPoint = value; } }
+        public Point ElementStartSize { get { return _elementStartSize; } set { _elementStartSize = value; } }
+        public Point MouseStartPoint { get { return _mouseStartPoint; } set { _mouseStartPoint = value; } }
+        public Point MousePoint { get { return _mousePoint; } set { _mousePoint = value; } }
 
         /// <summary>
         /// The element's new bounds: the edges the direction names follow the mouse (All moves

@@ -93,7 +93,7 @@ namespace PriviZo.Core.Provider.UI.ProgressReporter
         }
 
         /// <summary>
-        /// Write-only through the interface; it forwards to the window title.
+        /// Read and written through the interface; it forwards to the window title.
         /// </summary>
         string IProgressReporter.Title
         {
