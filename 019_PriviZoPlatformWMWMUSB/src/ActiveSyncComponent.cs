@@ -200,6 +200,7 @@ namespace PriviZo.Platform.WM.WMUSB
                 {
                     p.WaitForExit();
                 }
+                p.Dispose();
                 if (InstallComplate != null)
                 {
                     InstallComplate(this, EventArgs.Empty);

@@ -106,15 +106,21 @@ namespace PriviZo.Platform.WM.WMUSB
                 {
                     // The loop works on a copy because accept callbacks add to the list on other
                     // threads.
-                    List<SocketClient> tempLstSocketClient = new List<SocketClient>(mLstSocketClient);
+                    List<SocketClient> tempLstSocketClient;
+                    lock (mLstSocketClient)
+                        tempLstSocketClient = new List<SocketClient>(mLstSocketClient);
                     foreach (var item in tempLstSocketClient)
                     {
-                        // A client that stays in the list while not connected is raised again on
-                        // every pass, about every 100 ms.
+                        // A client that is not connected is taken out of the list, raised once and
+                        // closed, unless its receive loop has already taken it out.
                         if (item.workSocket != null && !item.workSocket.Connected ) 
                         {
+                            lock (mLstSocketClient)
+                                if (!mLstSocketClient.Remove(item))
+                                    continue;
                             if (null != OnClientDisconnected)
                                 OnClientDisconnected(item, EventArgs.Empty);
+                            item.workSocket.Close();
                         }
                     }
                 }
@@ -137,18 +143,21 @@ namespace PriviZo.Platform.WM.WMUSB
             }
             mListener = new Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp);
             
-            foreach (var item in mLstSocketClient)
+            lock (mLstSocketClient)
             {
-                if (item != null)
+                foreach (var item in mLstSocketClient)
                 {
-                    if (item.workSocket.Connected)
+                    if (item != null)
                     {
-                        item.workSocket.Shutdown(SocketShutdown.Both);
+                        if (item.workSocket.Connected)
+                        {
+                            item.workSocket.Shutdown(SocketShutdown.Both);
+                        }
                         item.workSocket.Close();
                     }
                 }
+                mLstSocketClient.Clear();
             }
-            mLstSocketClient.Clear();
             // There are up to six bind attempts; a failure is logged and the next port is tried.
             for (int i = 0; i <= 5; i++)
             {
@@ -187,18 +196,21 @@ namespace PriviZo.Platform.WM.WMUSB
             }
             if (!isKeepExistConnect)
             {
-                foreach (var item in mLstSocketClient)
+                lock (mLstSocketClient)
                 {
-                    if (item != null)
+                    foreach (var item in mLstSocketClient)
                     {
-                        if (item.workSocket.Connected)
+                        if (item != null)
                         {
-                            item.workSocket.Shutdown(SocketShutdown.Both);
+                            if (item.workSocket.Connected)
+                            {
+                                item.workSocket.Shutdown(SocketShutdown.Both);
+                            }
                             item.workSocket.Close();
                         }
                     }
+                    mLstSocketClient.Clear();
                 }
-                mLstSocketClient.Clear();
             }
         }
         #region Event
@@ -260,7 +272,8 @@ namespace PriviZo.Platform.WM.WMUSB
             {
                 Socket tempSocket = listener.EndAccept(result);
                 client.workSocket = tempSocket;
-                mLstSocketClient.Add(client);
+                lock (mLstSocketClient)
+                    mLstSocketClient.Add(client);
                 if (null != OnAcceptConnected)
                     OnAcceptConnected(client, new ConnectArgs(listener.LocalEndPoint as IPEndPoint, client.workSocket.RemoteEndPoint as IPEndPoint));
                 if (null != Connceted)
@@ -315,10 +328,10 @@ namespace PriviZo.Platform.WM.WMUSB
                                 }
                                 else
                                 {//包过大
-                                    // An out-of-range length reads only the bytes available at
-                                    // this moment, not the declared body size.
-                                    byte[] abBody = new byte[client.workSocket.Available];
-                                    client.workSocket.Receive(abBody);
+                                    // An out-of-range length is read to the end of its declared
+                                    // body and dropped.
+                                    byte[] abBody = new byte[Math.Max(nbodySize, 0)];
+                                    ReceiveFully(client.workSocket, abBody);
                                 }
                             }
                             else
@@ -334,11 +347,17 @@ namespace PriviZo.Platform.WM.WMUSB
 
                     }
                 }
-                // Both disconnect events are raised with null arguments on this callback's thread.
-                if (null != OnClientDisconnected)
+                // The client is taken out of the list, both disconnect events are raised with null
+                // arguments on this callback's thread (OnClientDisconnected only if the watcher has
+                // not already taken it out and raised it), and the socket is closed.
+                bool listed;
+                lock (mLstSocketClient)
+                    listed = mLstSocketClient.Remove(client);
+                if (null != OnClientDisconnected && listed)
                     OnClientDisconnected(client, null);
                 if (null != DisConnceted)
                     DisConnceted(client, null);
+                client.workSocket.Close();
             }
             catch (SocketException se)
             {

@@ -35,10 +35,38 @@ public class Folder019Tests
                 agentPort = ((IPEndPoint)agent.Client.LocalEndPoint).Port;
             }
             Assert.True(gone.WaitOne(5000));
+            Assert.Empty(server.LstSocketClient);
             Assert.Equal(agentPort, connect.RemoteEndPoint.Port);
             Assert.Equal(new[] { 5, 6 }, frames.Select(f => f.Command));
             Assert.Equal(new byte[] { 1, 2, 3 }, frames[0].Body);
             Assert.Empty(frames[1].Body);
+        }
+        finally { server.StopListen(); }
+    }
+
+    [Fact]
+    public void SocketServerSkipsABodyLongerThanItsBuffer()
+    {
+        int port = Folder008Tests.FreePort();
+        var server = SocketServer.Instance;
+        var frames = new List<SocketArgs>();
+        var gone = new ManualResetEvent(false);
+        server.OnReceiveCompleted += (s, e) => frames.Add(e);
+        server.DisConnceted += (s, e) => gone.Set();
+        server.Port = port;
+        server.StartListen();
+        try
+        {
+            using (var agent = new TcpClient("127.0.0.1", port))
+            {
+                // Command 5 with a 300000-byte body, then command 6 with one byte.
+                var frame = new List<byte> { 5, 0, 0, 0, 0xE0, 0x93, 0x04, 0 };
+                frame.AddRange(Enumerable.Repeat((byte)1, 300000));
+                frame.AddRange(new byte[] { 6, 0, 0, 0, 1, 0, 0, 0, 9 });
+                agent.GetStream().Write(frame.ToArray(), 0, frame.Count);
+            }
+            Assert.True(gone.WaitOne(5000));
+            Assert.Equal(new[] { 6 }, frames.Select(f => f.Command));
         }
         finally { server.StopListen(); }
     }
