@@ -30,8 +30,12 @@ public class Folder019Tests
             int agentPort;
             using (var agent = new TcpClient("127.0.0.1", port))
             {
-                byte[] frame = new byte[] { 5, 0, 0, 0, 3, 0, 0, 0, 1, 2, 3, 6, 0, 0, 0, 0, 0, 0, 0 };
-                agent.GetStream().Write(frame, 0, frame.Length);
+                var frame = new List<byte> { 5, 0, 0, 0, 3, 0, 0, 0, 1, 2, 3 };
+                // Command 7 with a 300000-byte body, longer than the buffer: read to its end and dropped.
+                frame.AddRange(new byte[] { 7, 0, 0, 0, 0xE0, 0x93, 0x04, 0 });
+                frame.AddRange(new byte[300000]);
+                frame.AddRange(new byte[] { 6, 0, 0, 0, 0, 0, 0, 0 });
+                agent.GetStream().Write(frame.ToArray(), 0, frame.Count);
                 agentPort = ((IPEndPoint)agent.Client.LocalEndPoint).Port;
             }
             Assert.True(gone.WaitOne(5000));
@@ -40,33 +44,6 @@ public class Folder019Tests
             Assert.Equal(new[] { 5, 6 }, frames.Select(f => f.Command));
             Assert.Equal(new byte[] { 1, 2, 3 }, frames[0].Body);
             Assert.Empty(frames[1].Body);
-        }
-        finally { server.StopListen(); }
-    }
-
-    [Fact]
-    public void SocketServerSkipsABodyLongerThanItsBuffer()
-    {
-        int port = Folder008Tests.FreePort();
-        var server = SocketServer.Instance;
-        var frames = new List<SocketArgs>();
-        var gone = new ManualResetEvent(false);
-        server.OnReceiveCompleted += (s, e) => frames.Add(e);
-        server.DisConnceted += (s, e) => gone.Set();
-        server.Port = port;
-        server.StartListen();
-        try
-        {
-            using (var agent = new TcpClient("127.0.0.1", port))
-            {
-                // Command 5 with a 300000-byte body, then command 6 with one byte.
-                var frame = new List<byte> { 5, 0, 0, 0, 0xE0, 0x93, 0x04, 0 };
-                frame.AddRange(Enumerable.Repeat((byte)1, 300000));
-                frame.AddRange(new byte[] { 6, 0, 0, 0, 1, 0, 0, 0, 9 });
-                agent.GetStream().Write(frame.ToArray(), 0, frame.Count);
-            }
-            Assert.True(gone.WaitOne(5000));
-            Assert.Equal(new[] { 6 }, frames.Select(f => f.Command));
         }
         finally { server.StopListen(); }
     }
