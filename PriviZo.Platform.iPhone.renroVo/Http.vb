@@ -39,7 +39,7 @@ Public Class Http
 
     Private mReferer As [String] = "http://portal.example"
 
-    Private mUserReferer As [Boolean] = True
+    Private mUseReferer As [Boolean] = True
 
 #End Region
 
@@ -51,7 +51,7 @@ Public Class Http
     ''' The default constructor passes True.
     ''' </summary>
     Public Sub New(ByVal use91Referer As [Boolean])
-        mUserReferer = use91Referer
+        mUseReferer = use91Referer
     End Sub
 
     ''' <summary>
@@ -59,7 +59,7 @@ Public Class Http
     ''' each block. A handler that sets Cancel stops it. True once the whole file has arrived.
     ''' </summary>
     Public Function DownLoad(ByVal url As [String], ByVal fullFilePath As [String]) As [Boolean]
-        Dim loader As New PriviZo.Misc.Foundation.Http(mUserReferer)
+        Dim loader As New PriviZo.Misc.Foundation.Http(mUseReferer)
         AddHandler loader.ProgressChanged, Sub(sender, e)
                                                Dim args As New DownLoadEventArgs(e.RequestUrl, e.FullFilePath, e.FileName, e.Length, e.ReceiveLength)
                                                RaiseEvent ProgressChanged(Me, args)
