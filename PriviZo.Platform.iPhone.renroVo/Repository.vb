@@ -9,9 +9,9 @@ Public Class Repository
     ''' All properties below are write-only. Booleans start False, and Type and RowID start at 0,
     ''' until they are set.
     ''' </summary>
-    Private m_aPTCachedPackagesURL As [String]
-    Private m_aPTCachedReleaseURL As [String]
-    Private m_aPTDownloadBaseURL As [String]
+    Private m_aptCachedPackagesURL As [String]
+    Private m_aptCachedReleaseURL As [String]
+    Private m_aptDownloadBaseURL As [String]
     Private m_category As [String]
     Private m_contact As [String]
     Private m_description As [String]
@@ -26,21 +26,21 @@ Public Class Repository
     Private m_name As [String]
     Private m_type As Integer
     Private m_rowid As Long
-    Private m_uRL As [String]
+    Private m_url As [String]
 
     Public WriteOnly Property APTCachedPackagesURL() As [String]
         Set
-            m_aPTCachedPackagesURL = Value
+            m_aptCachedPackagesURL = Value
         End Set
     End Property
     Public WriteOnly Property APTCachedReleaseURL() As [String]
         Set
-            m_aPTCachedReleaseURL = Value
+            m_aptCachedReleaseURL = Value
         End Set
     End Property
     Public WriteOnly Property APTDownloadBaseURL() As [String]
         Set
-            m_aPTDownloadBaseURL = Value
+            m_aptDownloadBaseURL = Value
         End Set
     End Property
     Public WriteOnly Property Category() As [String]
@@ -103,7 +103,7 @@ Public Class Repository
     End Property
     Public WriteOnly Property URL() As [String]
         Set
-            m_uRL = Value
+            m_url = Value
         End Set
     End Property
 End Class
