@@ -55,7 +55,7 @@ Public Class plistNode
 
                 ' 检索与当前标签相同标签的个数
                 Dim tagName As [String] = ""
-                Dim _num As Integer = 0
+                Dim depth As Integer = 0
                 Dim curIndex As Integer = ss.SeekPosition
                 Dim nextIndex As Integer = 0
 
@@ -69,15 +69,15 @@ Public Class plistNode
                     End If
                     If tagName.ToLower().EndsWith("/>") Then
                         ' 更新一行，直接跳过，不进行检索
-                        _num = 0
+                        depth = 0
                     ElseIf value.ToLower() = tagName.ToLower() Then
                         ' 找到了一次
-                        _num += 1
+                        depth += 1
                     ElseIf value.ToLower() = "</" + tagName.TrimStart(New Char() {"<"c}).ToLower() Then
                         ' 找到结束标志一次
-                        _num -= 1
+                        depth -= 1
                     End If
-                Loop While _num <> 0 AndAlso ss.GetNextElement.Length <> 0
+                Loop While depth <> 0 AndAlso ss.GetNextElement.Length <> 0
                 nextIndex = ss.SeekPosition
 
                 ' 如果不是最后一个元素
