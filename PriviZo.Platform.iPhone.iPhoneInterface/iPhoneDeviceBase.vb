@@ -648,7 +648,7 @@ Public MustInherit Class iPhoneDeviceBase
             Return Me.m_CommonPath
         End Get
     End Property
-    Private iphoneCurrentLLang As String
+    Private iphoneCurrentLang As String
     ''' <summary>
     ''' A constant that is the same for every device, so it cannot be used to tell two phones
     ''' apart.
