@@ -127,7 +127,7 @@ namespace PriviZo.Core.Provider.UI
         }
 
         public event ResourceActiveDelegate OnResourceActive;
-        void IsSoftExist_PriviZo_UnsafeNativeMethodsByHandle(string application)
+        void RunApplication(string application)
         {
             if(OnResourceActive!=null)
             {
@@ -177,12 +177,12 @@ namespace PriviZo.Core.Provider.UI
                     // InstallApp is a delegate. When it is unset, or no row is selected, no install takes place.
                     if(null!= ResourceServices.InstallApp && item != null)
                     {
-                        ResourceServices.InstallApp(item as ApplicationItem, item.Filepath);
+                        ResourceServices.InstallApp(item, item.Filepath);
                     }
                 }
                 else
                 {
-                    OnResourceActive(item as ApplicationItem, ApplicationOperateKind.ReDownload);
+                    OnResourceActive(item, ApplicationOperateKind.ReDownload);
                 }
             }
         }
@@ -320,10 +320,9 @@ namespace PriviZo.Core.Provider.UI
                 }
 
 
-                string sourcePath = installPath;
-                DirectoryInfo info_Source = new DirectoryInfo(sourcePath);
+                DirectoryInfo info_Source = new DirectoryInfo(installPath);
 
-                string targetPath = downLoadPath.Insert(downLoadPath.Length, "online");
+                string targetPath = downLoadPath + "online";
                 List<FileInfo> files = info_Source.GetFiles().ToList();
 
                 if (!Directory.Exists(targetPath))
