@@ -90,11 +90,11 @@ namespace PriviZo.Core.Provider.UI
             string url = string.Format("{0}", e.Url);
 
             // The URL must be at least six characters long, or Substring throws. file:/ links are
-            // cancelled and handed to indentityOfCut instead of being loaded.
+            // cancelled and handed to RunLinkCommand instead of being loaded.
             if (url.Substring(0, 6).Equals("file:/"))
             {
                 e.Cancel = true;
-                indentityOfCut(url);
+                RunLinkCommand(url);
 
             }
         }
@@ -357,7 +357,7 @@ namespace PriviZo.Core.Provider.UI
         /// A store page link file:///Command?Key=Value&amp;... as an XML command. Web_AppInstall with a
         /// FileName installs a downloaded app; without one it updates the installed app.
         /// </summary>
-        private void indentityOfCut(string url)
+        private void RunLinkCommand(string url)
         {
             string[] parts = url.Substring(6).Split('?');
             string name = parts[0].TrimEnd('/');
