@@ -11,8 +11,7 @@ namespace PriviZo.Core.Provider.UI
     public partial class BackupAndRestore : System.Windows.Controls.UserControl
     {
         /// <summary>
-        /// The close button is not wired up here, unlike the four action buttons; it must be hooked
-        /// up elsewhere for btnClose_Click to run.
+        /// The close button is wired in the XAML, the four action buttons here.
         /// </summary>
         public BackupAndRestore()
         {
@@ -54,9 +53,8 @@ namespace PriviZo.Core.Provider.UI
 
         private void btnClose_Click(object sender, RoutedEventArgs e)
         {
-            FrameworkElement fm = this as FrameworkElement;
             // Closes the form that hosts this control; it fails if the control is not inside one.
-            WPFBaseForm.FindOwnerForm(fm).Close();
+            WPFBaseForm.FindOwnerForm(this).Close();
         }
     }
 }

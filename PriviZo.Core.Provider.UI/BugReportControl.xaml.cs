@@ -42,8 +42,7 @@ namespace PriviZo.Core.Provider.UI
         private void Button_Cancel_Click(object sender, RoutedEventArgs e)
         {
             // Closes the whole hosting window, not just this control.
-            var window = WPFBaseForm.FindOwnerForm(this) as WPFBaseForm;
-            window.Close();
+            WPFBaseForm.FindOwnerForm(this).Close();
         }
 
         private void mLanguageService_LanguageChanged(object sender, EventArgs e)
