@@ -32,7 +32,7 @@ namespace PriviZo.Core.Provider.UI
         {
             mCallRecordProvider = application.GetProvider<ICallRecordProvider>();
             mLanguageService = application.GetService<LanguageService>();
-            mLanguageService.LanguageChanged += CallHistoryControl_LanguageChanged;
+            mLanguageService.LanguageChanged += CallerLocControl_LanguageChanged;
             SetInterface();
         }
         #endregion
@@ -47,7 +47,7 @@ namespace PriviZo.Core.Provider.UI
         /// </summary>
         /// <param name="sender"></param>
         /// <param name="e"></param>
-        private void CallHistoryControl_LanguageChanged(object sender, EventArgs e)
+        private void CallerLocControl_LanguageChanged(object sender, EventArgs e)
         {
             // The language-change handler rebuilds the interface text through SetInterface.
             SetInterface();
