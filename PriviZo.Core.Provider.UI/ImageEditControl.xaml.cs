@@ -116,7 +116,7 @@ namespace PriviZo.Core.Provider.UI
             // Size = base size × zoom, truncated to an integer; for example, 300 × 1.5 = 450, and
             // 201.7 becomes 201.
             int width = (int)((double)e.NewValue * ctrl.ImageZoomValue);
-            int height = (int)((double)ctrl.ImageHeight * ctrl.ImageZoomValue);
+            int height = (int)(ctrl.ImageHeight * ctrl.ImageZoomValue);
             ctrl.image_Real.Width = width;
             ctrl.image_Real.Height = height;
             ctrl.image_Real.Source = ctrl.ReSizeImage(ctrl.imgPhoto_tmp, width, height);
