@@ -1,4 +1,3 @@
-using System.Text;
 using System.Windows.Media.Imaging;
 using System.ComponentModel;
 using System.Globalization;
@@ -12,10 +11,6 @@ namespace PriviZo.Core.Provider.UI
     /// </summary>
     public class CallHistoryItemViewModel : INotifyPropertyChanged
     {
-        private BitmapImage _CallType;
-        private string _CallTime;
-        private StringBuilder _Duration;
-
         public BitmapImage CallType { get;  }
         public string Name { get;  }
         public string CallTime { get;  }
@@ -31,13 +26,10 @@ namespace PriviZo.Core.Provider.UI
         public CallHistoryItemViewModel(CallRecordInfo record, string location)
         {
             Record = record;
-            _CallType = (BitmapImage)new CallHistoryTypeToImageSourceConverter().Convert(record.Type, typeof(BitmapImage), null, CultureInfo.CurrentCulture);
-            _CallTime = (string)new DateTimeConverter().Convert(record.StartTime, typeof(string), null, CultureInfo.CurrentCulture);
-            _Duration = new StringBuilder((string)DurationConverter.Instance.Convert(record.Duration, typeof(string), null, CultureInfo.CurrentCulture));
-            CallType = _CallType;
+            CallType = (BitmapImage)new CallHistoryTypeToImageSourceConverter().Convert(record.Type, typeof(BitmapImage), null, CultureInfo.CurrentCulture);
             Name = string.IsNullOrEmpty(record.Name) ? record.Number : record.Name;
-            CallTime = _CallTime;
-            Duration = _Duration.ToString();
+            CallTime = (string)new DateTimeConverter().Convert(record.StartTime, typeof(string), null, CultureInfo.CurrentCulture);
+            Duration = (string)DurationConverter.Instance.Convert(record.Duration, typeof(string), null, CultureInfo.CurrentCulture);
             Number = record.Number;
             Location = location;
         }
