@@ -27,15 +27,6 @@ namespace PriviZo.Core.Provider.UI
         private ContextMenu _contactMenu = null;
         #endregion
 
-        /// <summary>
-        /// Private fields that shadow the public events; raising these fields does not notify
-        /// subscribers of the events.
-        /// </summary>
-        private EventHandler<GroupListSelectionChanged> mSelectionChanged = null;
-        private EventHandler<SendSmsEventArgs> mSendSmsEvent = null;
-        private EventHandler<MenuOpeningEventArgs> mGroupMenuContextOpening = null;
-        private EventHandler<MenuOpeningEventArgs> mContactMenuContextOpening = null;
-        private EventHandler mDeleteContactKeyDown = null;
         #region Fields
         /// <summary>
         /// Flag used to skip a handler pass.
