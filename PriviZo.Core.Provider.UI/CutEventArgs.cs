@@ -4,8 +4,7 @@ using System.Drawing;
 namespace PriviZo.Core.Provider.UI
 {
   /// <summary>
-  /// Carries the cut image, or a cancel flag when the cut is aborted. Both properties are
-  /// write-only here.
+  /// Carries the cut image, or a cancel flag when the cut is aborted.
   /// </summary>
   public class CutEventArgs : EventArgs
   {
