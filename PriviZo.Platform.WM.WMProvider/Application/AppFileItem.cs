@@ -71,7 +71,6 @@ namespace PriviZo.Platform.WM.WMProvider.Application
 			string strQuery=url.ToLower();
 			strQuery = strQuery.Substring(strQuery.IndexOf("&f_id=")+1);
 			string[] strQueryParam=strQuery.Split(new char[]{'&'},StringSplitOptions.RemoveEmptyEntries);
-			AppFileItem file = this;
 			foreach (string getparam in strQueryParam)
 			{
 				// Splits on every '='. A value that itself holds '=' gives more than two parts and
@@ -83,32 +82,32 @@ namespace PriviZo.Platform.WM.WMProvider.Application
 					case "f_id":
 						// A non-numeric f_id or timestamp makes Convert throw out of the
 						// constructor.
-						file.ID = Convert.ToInt32(sub[1]);
+						ID = Convert.ToInt32(sub[1]);
 						break;
 					case "f_name":
-						file.Name = System.Web.HttpUtility.UrlDecode(sub[1]);
+						Name = System.Web.HttpUtility.UrlDecode(sub[1]);
 						break;
 					case "f_identifier":
-						file.Identifier = System.Web.HttpUtility.UrlDecode(sub[1]);
+						Identifier = System.Web.HttpUtility.UrlDecode(sub[1]);
 						break;
 					case "f_version":
-						file.Version = System.Web.HttpUtility.UrlDecode(sub[1]);
+						Version = System.Web.HttpUtility.UrlDecode(sub[1]);
 						break;
 					case "f_psys":
-						file.Param = sub[1];
+						Param = sub[1];
 						break;
 					case "timestamp":
-						file.UpdateTime = Convert.ToInt32(sub[1]);
+						UpdateTime = Convert.ToInt32(sub[1]);
 						break;
 					case "ext":
-						file.Ext = sub[1];
+						Ext = sub[1];
 						break;
 				}//switch
 			}//for
             // When Name or Ext was never given, this still yields names like "." or "name." in the
             // temp folder.
-            file.FileName = file.Name + "." + file.Ext;
-            file.FilePath = System.IO.Path.GetTempPath() + file.FileName;
+            FileName = Name + "." + Ext;
+            FilePath = System.IO.Path.GetTempPath() + FileName;
 			// Only set once the query has been walked; it does not check that any field was
 			// actually found.
 			urlcorrect = true;
