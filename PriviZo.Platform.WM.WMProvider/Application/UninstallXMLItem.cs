@@ -94,7 +94,7 @@ namespace PriviZo.Platform.WM.WMProvider.Application
                                     case "SetupDLL":
                                         // Any value other than the exact string "0" counts as
                                         // true, including an empty value.
-                                        bSetupDll = strValue != "0" ? true : false;
+                                        bSetupDll = strValue != "0";
                                         break;
                                     case "SetupPath":
                                         strSetupPath = strValue;
