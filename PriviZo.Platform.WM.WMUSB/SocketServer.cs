@@ -308,7 +308,7 @@ namespace PriviZo.Platform.WM.WMUSB
                             if (vBuffer.GetLength(0) == headLength)
                             {
                                 ByteReader vReader = new ByteReader(vBuffer);
-                                int nParama = vReader.ReadInt32();
+                                int nCommand = vReader.ReadInt32();
                                 int nbodySize = vReader.ReadInt32();
                                 // Only bodies from 0 up to ReceiveBufferSize (94208, set above)
                                 // are read in full and raised to OnReceiveCompleted.
@@ -319,7 +319,7 @@ namespace PriviZo.Platform.WM.WMUSB
                                     if (nReadCount == nbodySize)
                                     {
                                         if (null != OnReceiveCompleted)
-                                            OnReceiveCompleted(client, new SocketArgs(nParama, nbodySize, abBody));
+                                            OnReceiveCompleted(client, new SocketArgs(nCommand, nbodySize, abBody));
                                     }
                                     else
                                     {
