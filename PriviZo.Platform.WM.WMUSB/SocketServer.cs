@@ -263,15 +263,14 @@ namespace PriviZo.Platform.WM.WMUSB
             }
             catch (ObjectDisposedException e)
             {
-                Console.WriteLine(e.Message.ToString());
+                Console.WriteLine(e.Message);
                 return;
             }
 
             SocketClient client = new SocketClient();
             try
             {
-                Socket tempSocket = listener.EndAccept(result);
-                client.workSocket = tempSocket;
+                client.workSocket = listener.EndAccept(result);
                 lock (mLstSocketClient)
                     mLstSocketClient.Add(client);
                 if (null != OnAcceptConnected)
@@ -368,7 +367,7 @@ namespace PriviZo.Platform.WM.WMUSB
             }
             catch (ObjectDisposedException e)
             {
-                Console.WriteLine(e.Message.ToString());
+                Console.WriteLine(e.Message);
             }
             eventConnect.WaitOne(); // 等待ManualResetEvent的信号。
         }
