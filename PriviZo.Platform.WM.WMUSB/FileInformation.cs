@@ -19,9 +19,7 @@ namespace PriviZo.Platform.WM.WMUSB
         {
             get
             {
-                long time = BitConverter.ToInt64(data, 4);
-                return DateTime.FromFileTime(time);
-
+                return DateTime.FromFileTime(BitConverter.ToInt64(data, 4));
             }
         }
 
@@ -29,8 +27,7 @@ namespace PriviZo.Platform.WM.WMUSB
         {
             get
             {
-                long time = BitConverter.ToInt64(data, 12);
-                return DateTime.FromFileTime(time);
+                return DateTime.FromFileTime(BitConverter.ToInt64(data, 12));
             }
         }
 
@@ -38,8 +35,7 @@ namespace PriviZo.Platform.WM.WMUSB
         {
             get
             {
-                long time = BitConverter.ToInt64(data, 20);
-                return DateTime.FromFileTime(time);
+                return DateTime.FromFileTime(BitConverter.ToInt64(data, 20));
             }
         }
 
@@ -55,8 +51,7 @@ namespace PriviZo.Platform.WM.WMUSB
         {
             get
             {
-                string temp = Encoding.Unicode.GetString(data, 6+34, 256);
-                return temp.TrimEnd('\0');
+                return Encoding.Unicode.GetString(data, 40, 256).TrimEnd('\0');
             }
         }
 
