@@ -74,9 +74,9 @@ namespace PriviZo.Core.CoreService
         {
             // Each handler is disposed before the table is emptied, so no bound delegate survives
             // in a handler that was removed.
-            foreach (BroadCastHandler en in this)
+            foreach (BroadCastHandler handler in this)
             {
-                en.Dispose();
+                handler.Dispose();
             }
             mInvokeTable.Clear();
         }
