@@ -263,15 +263,14 @@ namespace PriviZo.Platform.WM.WMUSB
             }
             catch (ObjectDisposedException e)
             {
-                Console.WriteLine(e.Message.ToString());
+                Console.WriteLine(e.Message);
                 return;
             }
 
             SocketClient client = new SocketClient();
             try
             {
-                Socket tempSocket = listener.EndAccept(result);
-                client.workSocket = tempSocket;
+                client.workSocket = listener.EndAccept(result);
                 lock (mLstSocketClient)
                     mLstSocketClient.Add(client);
                 if (null != OnAcceptConnected)
@@ -308,7 +307,7 @@ namespace PriviZo.Platform.WM.WMUSB
                             if (vBuffer.GetLength(0) == headLength)
                             {
                                 ByteReader vReader = new ByteReader(vBuffer);
-                                int nParama = vReader.ReadInt32();
+                                int nCommand = vReader.ReadInt32();
                                 int nbodySize = vReader.ReadInt32();
                                 // Only bodies from 0 up to ReceiveBufferSize (94208, set above)
                                 // are read in full and raised to OnReceiveCompleted.
@@ -319,7 +318,7 @@ namespace PriviZo.Platform.WM.WMUSB
                                     if (nReadCount == nbodySize)
                                     {
                                         if (null != OnReceiveCompleted)
-                                            OnReceiveCompleted(client, new SocketArgs(nParama, nbodySize, abBody));
+                                            OnReceiveCompleted(client, new SocketArgs(nCommand, nbodySize, abBody));
                                     }
                                     else
                                     {
@@ -368,7 +367,7 @@ namespace PriviZo.Platform.WM.WMUSB
             }
             catch (ObjectDisposedException e)
             {
-                Console.WriteLine(e.Message.ToString());
+                Console.WriteLine(e.Message);
             }
             eventConnect.WaitOne(); // 等待ManualResetEvent的信号。
         }
