@@ -24,9 +24,6 @@ namespace PriviZo.Core.RemotingIpc
 		void Import(string path, Functions funcs);
 		/// <summary>显示名称</summary>
 		string DisplayName{get;}
-        /// <summary>
-        /// Text with no summary; the shown code does not say what it contains.
-        /// </summary>
         string Message { get; }
 	}
 }
