@@ -51,14 +51,14 @@ namespace PriviZo.Core.Framework {
 		/// 开启一个后台线程执行任务, its result goes to callback
 		/// </summary>
 		public static void StartThreadTask(ThreadTask task, object param, ThreadCallback callback) {
-			new Thread(m) { IsBackground = true }.Start(new object[] { task, param, callback });
+			new Thread(runTask) { IsBackground = true }.Start(new object[] { task, param, callback });
 		}
 
 		/// <summary>
 		/// Expects a three-item array of task, parameter, callback; other shapes throw on the
 		/// casts. The callback is optional and gets the task result only if not null.
 		/// </summary>
-		static ParameterizedThreadStart m = delegate (object args) {
+		static ParameterizedThreadStart runTask = delegate (object args) {
 			var arr = (object[])args;
 			var task = (ThreadTask)arr[0];
 			var param = arr[1];
