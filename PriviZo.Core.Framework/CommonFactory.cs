@@ -18,8 +18,7 @@ namespace PriviZo.Core.Framework {
 					if (!type.IsAbstract && null != type.GetInterface(typeof(T).Name)) {
 						// args must fit a constructor of that type, or the call throws and falls
 						// through to default.
-						T provider = (T)Activator.CreateInstance(type, args);
-						return provider; // 退出                        
+						return (T)Activator.CreateInstance(type, args); // 退出
 					}
 				}
 			} catch (System.Reflection.ReflectionTypeLoadException) {
