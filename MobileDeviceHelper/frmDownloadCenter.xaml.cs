@@ -64,7 +64,7 @@ namespace MobileDeviceHelper
             {
                 NdTaskItem row = mlstInfo.FirstOrDefault(r => r.ID == task.ID);
                 if (row != null) Fill(row, task);
-                UpdateCategoryCountCallback();
+                UpdateCategoryCountHandler();
             }));
         }
 
@@ -279,15 +279,6 @@ namespace MobileDeviceHelper
         }
 
         private void UpdateCategoryCountHandler()
-        {
-            this.UpdateCatagoryCount();
-        }
-
-        /// <summary>
-        /// Same body as UpdateCategoryCountHandler, so either hook refreshes the counts the same
-        /// way.
-        /// </summary>
-        private void UpdateCategoryCountCallback()
         {
             this.UpdateCatagoryCount();
         }
