@@ -7,7 +7,7 @@ using Xunit;
 
 public class Folder009Tests
 {
-    private const string File =
+    private const string ConfigText =
         "<?xml version=\"1.0\" encoding=\"utf-8\"?>\n<configuration>\n<configSections>\n" +
         "<section name=\"ConfigContext\" type=\"PriviZo.Core.RemotingIpc.ConfigContext, PriviZo.Core.RemotingIpc\" />\n" +
         "<section name=\"IconContext\" type=\"PriviZo.Core.RemotingIpc.IconContext, PriviZo.Core.RemotingIpc\" />\n" +
@@ -30,7 +30,7 @@ public class Folder009Tests
     private static string Write()
     {
         var path = Path.Combine(Path.GetTempPath(), "privizo" + Guid.NewGuid().ToString("N") + ".config");
-        System.IO.File.WriteAllText(path, File);
+        File.WriteAllText(path, ConfigText);
         return path;
     }
 
