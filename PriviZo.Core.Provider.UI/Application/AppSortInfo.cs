@@ -8,19 +8,19 @@ namespace PriviZo.Core.Provider.UI.Application
         /// <summary>
         /// The header sorted last and the arrow drawn on it, so the next sort can clear them.
         /// </summary>
-        private GridViewColumnHeader m_yPreLastSortColumn;
-        private AppUIElementAdorner m_yCurrentAdorner;
+        private GridViewColumnHeader lastSortColumn;
+        private AppUIElementAdorner currentAdorner;
 
         public GridViewColumnHeader LastSortColumn
         {
-            get { return m_yPreLastSortColumn; }
-            set { m_yPreLastSortColumn = value; }
+            get { return lastSortColumn; }
+            set { lastSortColumn = value; }
         }
 
         public AppUIElementAdorner CurrentAdorner
         {
-            get { return m_yCurrentAdorner; }
-            set { m_yCurrentAdorner = value; }
+            get { return currentAdorner; }
+            set { currentAdorner = value; }
         }
     }
 }
