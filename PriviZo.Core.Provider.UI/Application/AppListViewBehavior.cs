@@ -18,11 +18,11 @@ namespace PriviZo.Core.Provider.UI.Application
         /// Only the key can set a read-only attached property, and the key is internal, so only
         /// this assembly can change the sort info.
         /// </summary>
-        internal static readonly DependencyPropertyKey SortInfoProperty = DependencyProperty.RegisterAttachedReadOnly("SortInfo", typeof(AppSortInfo), typeof(AppListViewBehavior), new UIPropertyMetadata(null));
+        internal static readonly DependencyPropertyKey SortInfoPropertyKey = DependencyProperty.RegisterAttachedReadOnly("SortInfo", typeof(AppSortInfo), typeof(AppListViewBehavior), new UIPropertyMetadata(null));
         /// <summary>
         /// The public read-only identifier that other code uses to get the sort info.
         /// </summary>
-        public static readonly DependencyProperty SortFieldProperty = SortInfoProperty.DependencyProperty;
+        public static readonly DependencyProperty SortInfoProperty = SortInfoPropertyKey.DependencyProperty;
 
         public static bool GetHeaderSort(DependencyObject obj)
         {
@@ -42,7 +42,7 @@ namespace PriviZo.Core.Provider.UI.Application
             list.RemoveHandler(GridViewColumnHeader.ClickEvent, new RoutedEventHandler(Header_Click));
             if ((bool)e.NewValue)
             {
-                list.SetValue(SortInfoProperty, new AppSortInfo());
+                list.SetValue(SortInfoPropertyKey, new AppSortInfo());
                 list.AddHandler(GridViewColumnHeader.ClickEvent, new RoutedEventHandler(Header_Click));
             }
         }
@@ -58,7 +58,7 @@ namespace PriviZo.Core.Provider.UI.Application
             Binding binding = header == null || header.Column == null ? null : header.Column.DisplayMemberBinding as Binding;
             if (binding == null)
                 return;
-            AppSortInfo info = (AppSortInfo)list.GetValue(SortFieldProperty);
+            AppSortInfo info = (AppSortInfo)list.GetValue(SortInfoProperty);
             ListSortDirection direction = ListSortDirection.Ascending;
             if (info.CurrentAdorner != null)
             {
