@@ -11,7 +11,7 @@ namespace PriviZo.Core.Provider.UI.Bookmark
     /// A node of BookmarkSelector's check-box tree: a folder or a bookmark. The parent link is
     /// settable only within the assembly.
     /// </summary>
-    private bool _isChekced;
+    private bool _isChecked;
 
     private List<BookmarkTreeNode> _nodes;
 
@@ -111,13 +111,13 @@ namespace PriviZo.Core.Provider.UI.Bookmark
     {
       get
       {
-        return this._isChekced;
+        return this._isChecked;
       }
       set
       {
         this.SetChecked(value);
         for (BookmarkTreeNode parent = this._parent; parent != null; parent = parent._parent)
-          parent.SetOwnChecked(parent._nodes.TrueForAll(node => node._isChekced));
+          parent.SetOwnChecked(parent._nodes.TrueForAll(node => node._isChecked));
       }
     }
 
@@ -146,9 +146,9 @@ namespace PriviZo.Core.Provider.UI.Bookmark
 
     private void SetOwnChecked(bool value)
     {
-      if (this._isChekced == value)
+      if (this._isChecked == value)
         return;
-      this._isChekced = value;
+      this._isChecked = value;
       if (this._nodeType == 1)
         this.Root.SelectedCount += value ? 1 : -1;
       this.OnPropertyChanged("IsChecked");
