@@ -20,7 +20,7 @@ namespace PriviZo.Core.Provider.UI.Photo
         private BackgroundWorker worker;
         private bool waitingForNextLoad;
         private StringBuilder sbNullImage;
-        private StringBuilder sbInvaildImage;
+        private StringBuilder sbInvalidImage;
         private double targetAngle;
         private double targetScale;
         private List<string> mPhotos = new List<string>();
@@ -33,7 +33,7 @@ namespace PriviZo.Core.Provider.UI.Photo
         {
             InitializeComponent();
             sbNullImage = new StringBuilder(global::Language.Resources.Scanner_NoImage);
-            sbInvaildImage = new StringBuilder(global::Language.Resources.Scanner_InvalidImage);
+            sbInvalidImage = new StringBuilder(global::Language.Resources.Scanner_InvalidImage);
             targetScale = 1;
             controlBar.btnPrev.Click += btnPrev_Click;
             controlBar.btnNext.Click += btnNext_Click;
@@ -128,7 +128,7 @@ namespace PriviZo.Core.Provider.UI.Photo
             }
             if (e.Error != null)
             {
-                txtNoneImage.Text = sbInvaildImage.ToString();
+                txtNoneImage.Text = sbInvalidImage.ToString();
                 return;
             }
             imageControl.Source = (BitmapImage)e.Result;
