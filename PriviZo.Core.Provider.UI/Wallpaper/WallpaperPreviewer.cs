@@ -68,7 +68,7 @@ namespace PriviZo.Core.Provider.UI.Wallpaper
         /// <summary>
         /// An arrow shows where there is a screen on its side to turn to.
         /// </summary>
-        private void InvailidateArrowButton()
+        private void InvalidateArrowButton()
         {
             imageLeftArrow.Visibility = CanDrag && CurrentScreen > 0 ? Visibility.Visible : Visibility.Hidden;
             imageRightArrow.Visibility = CanDrag && CurrentScreen < Screens - 1 ? Visibility.Visible : Visibility.Hidden;
@@ -89,7 +89,7 @@ namespace PriviZo.Core.Provider.UI.Wallpaper
             EnsureForeImagePosition();
             animation = new DoubleAnimation(0, 1, new Duration(TimeSpan.FromMilliseconds(300))).CreateClock();
             ApplyAnimationClock(AnimationProgressProperty, animation);
-            InvailidateArrowButton();
+            InvalidateArrowButton();
         }
 
         /// <summary>
@@ -167,7 +167,7 @@ namespace PriviZo.Core.Provider.UI.Wallpaper
 
         void WallpaperPreviewer_MouseEnter(object sender, MouseEventArgs e)
         {
-            this.InvailidateArrowButton();
+            this.InvalidateArrowButton();
         }
 
         /// <summary>
@@ -280,12 +280,12 @@ namespace PriviZo.Core.Provider.UI.Wallpaper
         {
             var control = sender as WallpaperPreviewer;
             double progress = (double)e.NewValue;
-            double distX = control.originalFIX + (control.targetFIX - control.originalFIX) * progress;
-            double distY = control.originalFIY + (control.targetFIY - control.originalFIY) * progress;
+            double fiX = control.originalFIX + (control.targetFIX - control.originalFIX) * progress;
+            double fiY = control.originalFIY + (control.targetFIY - control.originalFIY) * progress;
             double wpX = control.originalWPX + (control.targetWPX - control.originalWPX) * progress;
             double wpY = control.originalWPY + (control.targetWPY - control.originalWPY) * progress;
-            Canvas.SetLeft(control.imageForeImage, distX);
-            Canvas.SetTop(control.imageForeImage, distY);
+            Canvas.SetLeft(control.imageForeImage, fiX);
+            Canvas.SetTop(control.imageForeImage, fiY);
             Canvas.SetLeft(control.imageWallpaper, wpX);
             Canvas.SetTop(control.imageWallpaper, wpY);
         }
