@@ -63,7 +63,7 @@ namespace PriviZo.Core.Provider.UI.ConnetionGuide
           _isDownloading = false;
           string file = e.Error == null ? e.Result as string : null;
           if (string.IsNullOrEmpty(file))
-            OnDownFail();
+            DoDownFail();
           else
             DoInstallComponent(file);
         };
@@ -111,11 +111,6 @@ namespace PriviZo.Core.Provider.UI.ConnetionGuide
     private void DoInstallComponent()
     {
       this.DoInstallComponent(string.Empty);
-    }
-
-    private void OnDownFail()
-    {
-      this.DoDownFail();
     }
   }
 }
