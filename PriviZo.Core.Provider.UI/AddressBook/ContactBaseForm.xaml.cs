@@ -298,7 +298,7 @@ namespace PriviZo.Core.Provider.UI.AddressBook
         /// </summary>
         bool? mImportFromOutlookSuccess = null;
         /// <summary>
-        /// Set while the import waits for the user to choose which source to read from.
+        /// Set while OutLookSelector waits for the user to choose the contacts to import.
         /// </summary>
         bool mImportFromOutlookWaitingSelect = false;
       
