@@ -21,10 +21,10 @@ namespace PriviZo.Platform.Android.AndroidInterface {
             for(int i=0; i < len; i++) {
               // T must have a public parameterless constructor, or this throws
               // MissingMethodException.
-              IStreamData data = Activator.CreateInstance<T>();
+              T data = Activator.CreateInstance<T>();
               if ( data != null) {
                   data.FromStream(reader);
-                  this.Add( (T) data);
+                  this.Add(data);
               }
               
             }
