@@ -22,9 +22,9 @@ public class Folder002Tests
     [Fact]
     public void NotifyEventArgsParsesAnErrorReply()
     {
-        var args = new NotifyEventArgs(SocketError.Success, Written(new ChannelException(1400, "cannot write")));
+        var args = new NotifyEventArgs(SocketError.Success, Written(new ChannelException((int)AndroidErrorCode.CantWriteFile, "cannot write")));
 
-        Assert.Equal(1400, args.ChannelError.ErrorCode);
+        Assert.Equal((int)AndroidErrorCode.CantWriteFile, args.ChannelError.ErrorCode);
         Assert.Equal("cannot write", args.ChannelError.Message);
         Assert.Equal(0, args.Reader.Available);
     }
