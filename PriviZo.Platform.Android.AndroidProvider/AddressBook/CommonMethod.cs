@@ -14,7 +14,6 @@ namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
         {
             // The list is created here, so Add can be called right after construction. Entries are
             // not checked for null or duplicates.
-            _emails = null;
             _emails = new List<Email>();
         }
 

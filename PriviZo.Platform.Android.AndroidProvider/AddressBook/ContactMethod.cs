@@ -52,7 +52,6 @@ namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
         public PhoneCollection()
         {
             // The list is ready after construction. Add accepts null and duplicate entries.
-            _phones = null;
             _phones = new List<PhoneInfo>();
         }
 
@@ -78,7 +77,6 @@ namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
         public AddressCollection()
         {
             // The list is created here, so Add can be called right after construction.
-            _addrs = new List<PostalAddress>();
             _addrs = new List<PostalAddress>();
         }
 
@@ -167,7 +165,6 @@ namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
         public IMCollection()
         {
             // The list is created here, so Add and Remove work right after construction.
-            _ims = null;
             _ims = new List<IM>();
         }
 
@@ -264,7 +261,6 @@ namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
         public OrganizationCollection()
         {
             // The list is created here, so Add and Remove work right after construction.
-            _organizations = null;
             _organizations = new List<OrganizationInfo>();
         }
 
