@@ -8,7 +8,7 @@ namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
         string group;
         string groupKey;
         string type;
-        string v;
+        string value;
         object tag;
 
         public string Group
@@ -28,7 +28,7 @@ namespace PriviZo.Platform.Android.AndroidProvider.AddressBook
 
         public string Value
         {
-            set { v = value; }
+            set { this.value = value; }
         }
 
         public object Tag
