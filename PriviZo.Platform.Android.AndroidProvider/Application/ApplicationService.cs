@@ -24,7 +24,7 @@ namespace PriviZo.Platform.Android.AndroidProvider.Application
             List<PackageInfo> all = m_provider.ListPackages();
             mAppInfos = all.FindAll(p => !p.IsSystem);
             mSystemAppInfos = all.FindAll(p => p.IsSystem);
-            mAppCount = mSystemAppInfos.Count;
+            mSystemAppCount = mSystemAppInfos.Count;
         }
 
 
@@ -47,12 +47,12 @@ namespace PriviZo.Platform.Android.AndroidProvider.Application
 
         public int SystemAppCount
         {
-            get { return mAppCount; }
+            get { return mSystemAppCount; }
         }
         private List<PackageInfo> mAppInfos;
         private List<PackageInfo> mSystemAppInfos;
 
 
-        private int mAppCount;
+        private int mSystemAppCount;
     }
 }
