@@ -7,7 +7,7 @@ namespace PriviZo.Platform.Android.AndroidProvider.Bookmark
     {
         private List<BookMarkCategory> _categorys;
         private string systemFavName;
-        private int tmpCatID;
+        private int nextCatID;
         private int _favoriteCatID;
 
         public List<BookMarkCategory> Categories

@@ -22,7 +22,7 @@ namespace PriviZo.Platform.Android.AndroidProvider.Bookmark
             IAndroidChannel channel = m_manager.CreateChannel(BusinessType.BOOKMARK);
             StreamDataList<BookMarksInfo> marks = channel.QueryEntities<StreamDataList<BookMarksInfo>>("bookmarks", BookMarksInfo.COLUMNS, "bookmark=1", "title");
             _categorys = new List<BookMarkCategory>();
-            tmpCatID = 0;
+            nextCatID = 0;
             _favoriteCatID = -1;
             foreach (BookMarksInfo mark in marks)
             {
@@ -31,7 +31,7 @@ namespace PriviZo.Platform.Android.AndroidProvider.Bookmark
                 if (category == null)
                 {
                     category = new BookMarkCategory();
-                    category.ID = tmpCatID++;
+                    category.ID = nextCatID++;
                     category.Name = folder;
                     if (folder == systemFavName) _favoriteCatID = category.ID;
                     _categorys.Add(category);
