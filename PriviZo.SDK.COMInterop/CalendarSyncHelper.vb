@@ -17,10 +17,10 @@ Public Class CalendarSyncHelper
                 mOutlookNamespace = mOutlookApp.GetNamespace("mapi")
             End If
             If mOutlookNamespace IsNot Nothing Then
-                ' GetDefaultFolder(9) is olFolderCalendar. Enable turns True only once this
+                ' Enable turns True only once the default calendar
                 ' folder is obtained. If Outlook cannot be started, Enable stays False, and
                 ' every public method then returns False or an empty list.
-                mCalendarFolders = mOutlookNamespace.Session.GetDefaultFolder(9)
+                mCalendarFolders = mOutlookNamespace.Session.GetDefaultFolder(OlDefaultFolders.olFolderCalendar)
                 m_enable = True
             End If
         Catch ex As Exception
@@ -45,8 +45,8 @@ Public Class CalendarSyncHelper
                 ' overwritten, not duplicated.
                 Dim item As Object = GetItemIfExist(entity.Summary, entity.Location)
                 If item Is Nothing Then
-                    ' CreateItem(1) is olAppointmentItem. It goes to the default calendar.
-                    item = mOutlookApp.CreateItem(1)
+                    ' A new appointment goes to the default calendar.
+                    item = mOutlookApp.CreateItem(OlItemType.olAppointmentItem)
                 End If
                 item.AllDayEvent = entity.IsAllDay
                 item.Subject = entity.Summary
