@@ -172,10 +172,10 @@ Public Class CalendarSyncHelper
                     ' Each event has its own Try, so one failing event does not stop the
                     ' others.
                     Try
-                        item = GetItemIfExist(CObj(folder), evt.Name, evt.Location)
+                        item = GetItemIfExist(folder, evt.Name, evt.Location)
                         ' Adding through folder.Items places the item in the target folder
                         ' rather than the default calendar.
-                        If item Is Nothing Then item = CObj(folder.Items).Add(OlItemType.olAppointmentItem)
+                        If item Is Nothing Then item = folder.Items.Add(OlItemType.olAppointmentItem)
 
                         item.Subject = evt.Name
                         item.Location = evt.Location
@@ -253,7 +253,7 @@ Public Class CalendarSyncHelper
         Dim entity As New CalendarEntity
         Try
             entity.Title = folder.Name
-            Dim args As New ImOrExportEventArgs(0, CType(folder.Items, Object).Count, entity.Title, False)
+            Dim args As New ImOrExportEventArgs(0, folder.Items.Count, entity.Title, False)
             For Each item As Object In folder.Items
                 args.Current += 1
                 args.StateText = item.Subject
