@@ -2,7 +2,8 @@ Imports System.IO
 Imports System.Net
 
 ''' <summary>
-''' The handler of Http.ProgressChanged, as 001's Http declares its ProgressChanged event.
+''' The handler of Http.ProgressChanged, as PriviZo.Platform.iPhone.renroVo's Http declares its
+''' ProgressChanged event.
 ''' </summary>
 Public Delegate Sub ProgressChangedEventHandler(ByVal sender As Object, ByVal e As DownLoadEventArgs)
 
