@@ -20,12 +20,6 @@ Public Class DownLoadEventArgs
     End Sub
 
     Public Sub New(ByVal requestUrlValue As String, ByVal fullFilePathValue As String, ByVal fileNameValue As String, ByVal lengthValue As Long, ByVal receiveLengthValue As Long, ByVal speedValue As Long)
-        Me.m_RequestUrl = ""
-        Me.m_FullFilePath = ""
-        Me.m_FileName = ""
-        Me.m_Length = 0
-        Me.m_ReceiveLength = 0
-        Me.m_Speed = 0
         ' Cancel is not a constructor argument and always starts False.
         Me.m_Cancel = False
         Me.m_RequestUrl = requestUrlValue

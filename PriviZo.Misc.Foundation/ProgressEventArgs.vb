@@ -12,7 +12,6 @@ Public Class ProgressEventArgs
     End Sub
 
     Public Sub New(ByVal stepValue As Integer, ByVal totalValue As Integer, ByVal textValue As String, ByVal interruptValue As Boolean)
-        Me.[Step] = 0
         Me.[Step] = stepValue
         Me.Total = totalValue
         Me.Text = textValue
