@@ -11,16 +11,16 @@ Public Class CompletedEventArgs
         Me.New(String.Empty, cancelValue, Nothing)
     End Sub
 
-    Public Sub New(ByVal mtext As String)
+    Public Sub New(ByVal textValue As String)
         ' Reports completion with a message, not cancelled and with no exception.
-        Me.New(mtext, False, Nothing)
+        Me.New(textValue, False, Nothing)
     End Sub
 
     ''' <summary>
     ''' Pass Nothing for ex when the task ended without an error.
     ''' </summary>
-    Public Sub New(ByVal mtext As String, ByVal cancelValue As Boolean, ByVal ex As Exception)
-        m_text = mtext
+    Public Sub New(ByVal textValue As String, ByVal cancelValue As Boolean, ByVal ex As Exception)
+        m_text = textValue
         m_cancel = cancelValue
         m_lastErr = ex
     End Sub

@@ -11,8 +11,8 @@ Partial Public Class Http
     ''' The argument sets the referer flag; True gives the same state as the parameterless
     ''' constructor.
     ''' </summary>
-    Public Sub New(ByVal bln As Boolean)
-        Me.referer = bln
+    Public Sub New(ByVal referer As Boolean)
+        Me.referer = referer
     End Sub
 
     Public Sub New()
