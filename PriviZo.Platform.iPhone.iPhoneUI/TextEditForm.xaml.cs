@@ -13,9 +13,9 @@ namespace PriviZo.Platform.iPhone.iPhoneUI
     public partial class TextEditForm : WPFBaseForm
     {
         /// <summary>
-        /// Path is kept as filePath; text becomes the initial fileText.
+        /// The path is kept as filePath; text becomes the initial fileText.
         /// </summary>
-        public TextEditForm(string Path, string text)
+        public TextEditForm(string path, string text)
         {
             fileText = string.Empty;
             filePath = string.Empty;
@@ -36,7 +36,7 @@ namespace PriviZo.Platform.iPhone.iPhoneUI
             // Every field is reset before InitializeComponent, so the path and text arguments are
             // applied only after the designer controls exist.
             InitializeComponent();
-            filePath = Path;
+            filePath = path;
             fileText = text;
 
         }
