@@ -17,10 +17,10 @@ Public Class CalendarSyncHelper
                 mOutlookNamespace = mOutlookApp.GetNamespace("mapi")
             End If
             If mOutlookNamespace IsNot Nothing Then
-                ' GetDefaultFolder(9) is olFolderCalendar. Enable turns True only once this
+                ' Enable turns True only once the default calendar
                 ' folder is obtained. If Outlook cannot be started, Enable stays False, and
                 ' every public method then returns False or an empty list.
-                mCalendarFolders = mOutlookNamespace.Session.GetDefaultFolder(9)
+                mCalendarFolders = mOutlookNamespace.Session.GetDefaultFolder(OlDefaultFolders.olFolderCalendar)
                 m_enable = True
             End If
         Catch ex As Exception
@@ -45,8 +45,8 @@ Public Class CalendarSyncHelper
                 ' overwritten, not duplicated.
                 Dim item As Object = GetItemIfExist(entity.Summary, entity.Location)
                 If item Is Nothing Then
-                    ' CreateItem(1) is olAppointmentItem. It goes to the default calendar.
-                    item = mOutlookApp.CreateItem(1)
+                    ' A new appointment goes to the default calendar.
+                    item = mOutlookApp.CreateItem(OlItemType.olAppointmentItem)
                 End If
                 item.AllDayEvent = entity.IsAllDay
                 item.Subject = entity.Summary
@@ -172,10 +172,10 @@ Public Class CalendarSyncHelper
                     ' Each event has its own Try, so one failing event does not stop the
                     ' others.
                     Try
-                        item = GetItemIfExist(CObj(folder), evt.Name, evt.Location)
+                        item = GetItemIfExist(folder, evt.Name, evt.Location)
                         ' Adding through folder.Items places the item in the target folder
                         ' rather than the default calendar.
-                        If item Is Nothing Then item = CObj(folder.Items).Add(OlItemType.olAppointmentItem)
+                        If item Is Nothing Then item = folder.Items.Add(OlItemType.olAppointmentItem)
 
                         item.Subject = evt.Name
                         item.Location = evt.Location
@@ -253,7 +253,7 @@ Public Class CalendarSyncHelper
         Dim entity As New CalendarEntity
         Try
             entity.Title = folder.Name
-            Dim args As New ImOrExportEventArgs(0, CType(folder.Items, Object).Count, entity.Title, False)
+            Dim args As New ImOrExportEventArgs(0, folder.Items.Count, entity.Title, False)
             For Each item As Object In folder.Items
                 args.Current += 1
                 args.StateText = item.Subject
