@@ -79,7 +79,7 @@ namespace PriviZo.Core.Provider.UI
         BackgroundWorker mLoadingDataWorker; //加载联系人数据的线程
 
         private IApplication mApplication;
-        private ISMSProvider mSMSPrivater;
+        private ISMSProvider mSMSProvider;
         private IAddressBookProvider mAddressBookProvider;
         private LanguageService mLanguageService;
       
@@ -103,7 +103,7 @@ namespace PriviZo.Core.Provider.UI
             : this()
         {
             mApplication = application;
-            mSMSPrivater = mApplication.GetProvider<ISMSProvider>();
+            mSMSProvider = mApplication.GetProvider<ISMSProvider>();
             mAddressBookProvider = mApplication.GetProvider<IAddressBookProvider>();
             mLanguageService = mApplication.GetService<LanguageService>();
             mLanguageService.LanguageChanged += delegate { SetInterface(); };
@@ -171,7 +171,7 @@ namespace PriviZo.Core.Provider.UI
             string content = txtContent.Text;
             List<string> numbers = joinContacts.Select(c => c.Number).ToList();
             BackgroundWorker worker = new BackgroundWorker();
-            worker.DoWork += delegate(object s, DoWorkEventArgs args) { args.Result = numbers.Where(n => !mSMSPrivater.SendSMS(n, content)).ToList(); };
+            worker.DoWork += delegate(object s, DoWorkEventArgs args) { args.Result = numbers.Where(n => !mSMSProvider.SendSMS(n, content)).ToList(); };
             worker.RunWorkerCompleted += delegate(object s, RunWorkerCompletedEventArgs args)
             {
                 mIsSending = false;

@@ -27,7 +27,7 @@ namespace PriviZo.Core.Provider.UI
         private LanguageService mLanguageService;
         private IService mLogService;
         private IService _DeviceService;
-        private ISMSProvider mSMSPrivater;
+        private ISMSProvider mSMSProvider;
         private IAddressBookProvider mAddressBookProvider;
         private IProgressReporter mProgressReporter;
         private List<SMS> mlstSMS;
@@ -42,7 +42,7 @@ namespace PriviZo.Core.Provider.UI
             : this()
         {
             mApplication = application;
-            mSMSPrivater = mApplication.GetProvider<ISMSProvider>();
+            mSMSProvider = mApplication.GetProvider<ISMSProvider>();
             mAddressBookProvider = mApplication.GetProvider<IAddressBookProvider>();
             mLanguageService = mApplication.GetService<LanguageService>();
             mLanguageService.LanguageChanged += delegate { SetInterface(); };
@@ -160,9 +160,9 @@ namespace PriviZo.Core.Provider.UI
                 e.Result = mlstSMS;
                 return;
             }
-            List<SMS> list = mSMSPrivater.GetSMS();
+            List<SMS> list = mSMSProvider.GetSMS();
             SMSHelper.FillNames(list, mAddressBookProvider.GetContacts());
-            mlstSMSFolder = mSMSPrivater.GetFolders();
+            mlstSMSFolder = mSMSProvider.GetFolders();
             e.Result = list;
         }
 
@@ -275,7 +275,7 @@ namespace PriviZo.Core.Provider.UI
                 foreach (SMS sms in CurrentSMS().Where(s => !s.IsRead))
                 {
                     sms.IsRead = true;
-                    mSMSPrivater.UpdateSMS(sms);
+                    mSMSProvider.UpdateSMS(sms);
                 }
                 if (_currentListBox.SelectedItem is SMSUIContactItem)
                     ((SMSUIContactItem)_currentListBox.SelectedItem).HasUnReadSMS = false;
@@ -365,7 +365,7 @@ namespace PriviZo.Core.Provider.UI
         private void EditSubmit()
         {
             mEditingSMS.Content = sms_EditorTextBox.Text;
-            if (!mSMSPrivater.UpdateSMS(mEditingSMS))
+            if (!mSMSProvider.UpdateSMS(mEditingSMS))
                 MessageBox.Show(LanguageResources.SMS_Failed, LanguageResources.SMS_Title);
             EndEdit();
             ShowSMS();
@@ -396,7 +396,7 @@ namespace PriviZo.Core.Provider.UI
 
         private void mDeleteBackgroundWorker_DoWork(object sender, DoWorkEventArgs e)
         {
-            Run((BackgroundWorker)sender, e, (List<SMS>)e.Argument, mSMSPrivater.DeleteSMS);
+            Run((BackgroundWorker)sender, e, (List<SMS>)e.Argument, mSMSProvider.DeleteSMS);
         }
 
         private void Import()
@@ -411,7 +411,7 @@ namespace PriviZo.Core.Provider.UI
 
         private void mImportBackgroundWorker_DoWork(object sender, DoWorkEventArgs e)
         {
-            Run((BackgroundWorker)sender, e, SMSHelper.Import((string)e.Argument, mlstSMSFolder), mSMSPrivater.AddSMS);
+            Run((BackgroundWorker)sender, e, SMSHelper.Import((string)e.Argument, mlstSMSFolder), mSMSProvider.AddSMS);
         }
 
         /// <summary>
@@ -501,7 +501,7 @@ namespace PriviZo.Core.Provider.UI
                 }));
             };
             SMSHelper helper = _smsHelper;
-            ThreadPool.QueueUserWorkItem(delegate { helper.Sync(mSMSPrivater, file); });
+            ThreadPool.QueueUserWorkItem(delegate { helper.Sync(mSMSProvider, file); });
         }
 
         private void ShowProgressReporter(string title, string header, bool canCancel)

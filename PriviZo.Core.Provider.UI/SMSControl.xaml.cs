@@ -30,7 +30,7 @@ namespace PriviZo.Core.Provider.UI
             mLanguageService = null;
             mLogService = null;
             _DeviceService = null;
-            mSMSPrivater = null;
+            mSMSProvider = null;
             mAddressBookProvider = null;
             mProgressReporter = null;
             mlstContact = null;

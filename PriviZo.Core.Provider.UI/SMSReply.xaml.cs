@@ -52,7 +52,7 @@ namespace PriviZo.Core.Provider.UI
     }
 
     private IApplication mApplication;
-    private ISMSProvider mSMSPrivater;
+    private ISMSProvider mSMSProvider;
     private LanguageService mLanguageService;
     private string mNumber;
 
@@ -69,7 +69,7 @@ namespace PriviZo.Core.Provider.UI
     {
       mApplication = application;
       mNumber = number;
-      mSMSPrivater = mApplication.GetProvider<ISMSProvider>();
+      mSMSProvider = mApplication.GetProvider<ISMSProvider>();
       mLanguageService = mApplication.GetService<LanguageService>();
       mLanguageService.LanguageChanged += delegate { SetInterface(); };
       SetInterface();
@@ -111,7 +111,7 @@ namespace PriviZo.Core.Provider.UI
       mIsSending = true;
       string content = SMSContent;
       BackgroundWorker worker = new BackgroundWorker();
-      worker.DoWork += delegate(object s, DoWorkEventArgs args) { args.Result = mSMSPrivater.SendSMS(mNumber, content); };
+      worker.DoWork += delegate(object s, DoWorkEventArgs args) { args.Result = mSMSProvider.SendSMS(mNumber, content); };
       worker.RunWorkerCompleted += delegate(object s, RunWorkerCompletedEventArgs args)
       {
         mIsSending = false;
