@@ -59,7 +59,7 @@ namespace PriviZo.Core.Provider.UI
             btn_Export.Command += delegate { Export(); };
             btn_AddContact.Command += delegate { AddContact(); };
             btn_Sync.Command += delegate { Sync(); };
-            btn_SMSReply.Click += mniSMSReplay_Click;
+            btn_SMSReply.Click += mniSMSReply_Click;
             btn_SMSTransmit.Click += mniSMSTranmit_Click;
             btn_SMSDelete.Click += mniSMSDelete_Click;
             btn_SMSEdit.Click += delegate { Edit(); };
@@ -94,7 +94,7 @@ namespace PriviZo.Core.Provider.UI
             btn_Export.Content = LanguageResources.SMS_Export;
             btn_AddContact.Content = mniContactAddContact.Header = mniSMSAdd.Header = LanguageResources.SMS_AddContact;
             btn_Sync.Content = LanguageResources.SMS_Sync;
-            btn_SMSReply.Content = mniContactReplay.Header = mniSMSReplay.Header = LanguageResources.SMS_Reply;
+            btn_SMSReply.Content = mniContactReply.Header = mniSMSReply.Header = LanguageResources.SMS_Reply;
             btn_SMSTransmit.Content = mniSMSTranmit.Header = LanguageResources.SMS_Transmit;
             btn_SMSEdit.Content = LanguageResources.SMS_Edit;
             btn_SMSDelete.Content = mniContactDelete.Header = mniSMSDelete.Header = LanguageResources.SMS_Delete;
@@ -111,8 +111,8 @@ namespace PriviZo.Core.Provider.UI
 
         private void InitContextMenu()
         {
-            mniContactReplay = new MenuItem();
-            mniContactReplay.Click += mniSMSReplay_Click;
+            mniContactReply = new MenuItem();
+            mniContactReply.Click += mniSMSReply_Click;
             mniContactAddContact = new MenuItem();
             mniContactAddContact.Click += mniAddContact_Click;
             mniContactAdd = new MenuItem();
@@ -121,12 +121,12 @@ namespace PriviZo.Core.Provider.UI
             // From the contact's menu, all of the contact's messages go.
             mniContactDelete.Click += delegate { smsRichList.UnselectAll(); Delete(); };
             mContactContextMenu = new ContextMenu();
-            foreach (MenuItem item in new[] { mniContactReplay, mniContactAddContact, mniContactAdd, mniContactDelete })
+            foreach (MenuItem item in new[] { mniContactReply, mniContactAddContact, mniContactAdd, mniContactDelete })
                 mContactContextMenu.Items.Add(item);
             smsContactList.ContextMenu = mContactContextMenu;
 
-            mniSMSReplay = new MenuItem();
-            mniSMSReplay.Click += mniSMSReplay_Click;
+            mniSMSReply = new MenuItem();
+            mniSMSReply.Click += mniSMSReply_Click;
             mniSMSTranmit = new MenuItem();
             mniSMSTranmit.Click += mniSMSTranmit_Click;
             mniSMSDelete = new MenuItem();
@@ -134,7 +134,7 @@ namespace PriviZo.Core.Provider.UI
             mniSMSAdd = new MenuItem();
             mniSMSAdd.Click += mniAddContact_Click;
             mSMSContextMenu = new ContextMenu();
-            foreach (MenuItem item in new[] { mniSMSReplay, mniSMSTranmit, mniSMSDelete, mniSMSAdd })
+            foreach (MenuItem item in new[] { mniSMSReply, mniSMSTranmit, mniSMSDelete, mniSMSAdd })
                 mSMSContextMenu.Items.Add(item);
             smsRichList.ContextMenu = mSMSContextMenu;
             smsNormalList.ContextMenu = mSMSContextMenu;
@@ -306,7 +306,7 @@ namespace PriviZo.Core.Provider.UI
             return tctlType.SelectedItem == tbiContact && mCurrentContact != null ? mCurrentContact.Number : null;
         }
 
-        private void Replay()
+        private void Reply()
         {
             string number = SelectedNumber();
             if (string.IsNullOrEmpty(number))

@@ -45,12 +45,12 @@ namespace PriviZo.Core.Provider.UI
             mLoadingBackgroundWorker = null;
             mImportBackgroundWorker = null;
             mContactContextMenu = null;
-            mniContactReplay = null;
+            mniContactReply = null;
             mniContactAddContact = null;
             mniContactAdd = null;
             mniContactDelete = null;
             mSMSContextMenu = null;
-            mniSMSReplay = null;
+            mniSMSReply = null;
             mniSMSTranmit = null;
             mniSMSDelete = null;
             mniSMSAdd = null;
@@ -89,13 +89,13 @@ namespace PriviZo.Core.Provider.UI
         private BackgroundWorker mImportBackgroundWorker;
 
         private ContextMenu mContactContextMenu;
-        private MenuItem mniContactReplay;
+        private MenuItem mniContactReply;
         private MenuItem mniContactAddContact;
         private MenuItem mniContactAdd;
         private MenuItem mniContactDelete;
 
         private ContextMenu mSMSContextMenu;
-        private MenuItem mniSMSReplay;
+        private MenuItem mniSMSReply;
         private MenuItem mniSMSTranmit;
         private MenuItem mniSMSDelete;
         private MenuItem mniSMSAdd;
@@ -174,9 +174,9 @@ namespace PriviZo.Core.Provider.UI
             ShowProgressReporter(title, header, true);
         }
 
-        private void mniSMSReplay_Click(object sender, RoutedEventArgs e)
+        private void mniSMSReply_Click(object sender, RoutedEventArgs e)
         {
-            Replay();
+            Reply();
         }
 
         private void mniSMSTranmit_Click(object sender, RoutedEventArgs e)
