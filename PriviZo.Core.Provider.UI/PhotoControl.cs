@@ -102,15 +102,8 @@ namespace PriviZo.Core.Provider.UI
                 mWallpaperSize = value;
             }
         }
-        /// <summary>
-        /// The three service fields are cleared before InitializeComponent, so nothing triggered
-        /// during XAML loading sees earlier values.
-        /// </summary>
         public PhotoControl()
         {
-            mApplication = null;
-            mLanguageService = null;
-            mPhotoProvider = null;
             InitializeComponent();
 
             // Enables the attached selection behaviour on the inner list view before the loader

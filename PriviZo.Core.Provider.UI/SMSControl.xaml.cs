@@ -26,34 +26,8 @@ namespace PriviZo.Core.Provider.UI
     {
         public SMSControl()
         {
-            mApplication = null;
-            mLanguageService = null;
-            mLogService = null;
-            _DeviceService = null;
-            mSMSProvider = null;
-            mAddressBookProvider = null;
-            mProgressReporter = null;
-            mlstContact = null;
-            mlstFolder = null;
-            mlstSMS = null;
             mCurrentKeyword = string.Empty;
-            mCurrentFolder = null;
-            mCurrentContact = null;
             _operationType = SMSOperationType.Normal;
-            mFlagTimer = null;
-            mDeleteBackgroundWorker = null;
-            mLoadingBackgroundWorker = null;
-            mImportBackgroundWorker = null;
-            mContactContextMenu = null;
-            mniContactReply = null;
-            mniContactAddContact = null;
-            mniContactAdd = null;
-            mniContactDelete = null;
-            mSMSContextMenu = null;
-            mniSMSReply = null;
-            mniSMSTranmit = null;
-            mniSMSDelete = null;
-            mniSMSAdd = null;
 
             // The XAML must be loaded first, because the context menus are built after the named
             // elements exist.

@@ -13,11 +13,6 @@ namespace PriviZo.Core.Provider.UI
     {
         public SaveAsContact()
         {
-            mApplication = null;
-            mAddressBookProvider = null;
-
-            mLanguageService = null;
-
             InitializeComponent();
         }
 
