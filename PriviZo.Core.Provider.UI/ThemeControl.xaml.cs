@@ -308,8 +308,7 @@ namespace PriviZo.Core.Provider.UI
         /// </summary>
         private void CloseOwnerForm()
         {
-            WPFBaseForm ownerForm = WPFBaseForm.FindOwnerForm(this);
-            ownerForm.Close();
+            WPFBaseForm.FindOwnerForm(this).Close();
         }
 
         /// <summary>
@@ -318,8 +317,7 @@ namespace PriviZo.Core.Provider.UI
         /// </summary>
         private void WaitFinished()
         {
-            WPFBaseForm ownerForm = WPFBaseForm.FindOwnerForm(this);
-            ownerForm.CloseWaitingForm();
+            WPFBaseForm.FindOwnerForm(this).CloseWaitingForm();
         }
     }
 }
