@@ -27,7 +27,7 @@ namespace PriviZo.Core.Provider.UI
         private LanguageService mLanguageService;
         private IService mLogService;
         private IService _DeviceService;
-        private ISMSProvider mSMSPrivater;
+        private ISMSProvider mSMSProvider;
         private IAddressBookProvider mAddressBookProvider;
         private IProgressReporter mProgressReporter;
         private List<SMS> mlstSMS;
@@ -42,7 +42,7 @@ namespace PriviZo.Core.Provider.UI
             : this()
         {
             mApplication = application;
-            mSMSPrivater = mApplication.GetProvider<ISMSProvider>();
+            mSMSProvider = mApplication.GetProvider<ISMSProvider>();
             mAddressBookProvider = mApplication.GetProvider<IAddressBookProvider>();
             mLanguageService = mApplication.GetService<LanguageService>();
             mLanguageService.LanguageChanged += delegate { SetInterface(); };
@@ -59,7 +59,7 @@ namespace PriviZo.Core.Provider.UI
             btn_Export.Command += delegate { Export(); };
             btn_AddContact.Command += delegate { AddContact(); };
             btn_Sync.Command += delegate { Sync(); };
-            btn_SMSReply.Click += mniSMSReplay_Click;
+            btn_SMSReply.Click += mniSMSReply_Click;
             btn_SMSTransmit.Click += mniSMSTranmit_Click;
             btn_SMSDelete.Click += mniSMSDelete_Click;
             btn_SMSEdit.Click += delegate { Edit(); };
@@ -94,7 +94,7 @@ namespace PriviZo.Core.Provider.UI
             btn_Export.Content = LanguageResources.SMS_Export;
             btn_AddContact.Content = mniContactAddContact.Header = mniSMSAdd.Header = LanguageResources.SMS_AddContact;
             btn_Sync.Content = LanguageResources.SMS_Sync;
-            btn_SMSReply.Content = mniContactReplay.Header = mniSMSReplay.Header = LanguageResources.SMS_Reply;
+            btn_SMSReply.Content = mniContactReply.Header = mniSMSReply.Header = LanguageResources.SMS_Reply;
             btn_SMSTransmit.Content = mniSMSTranmit.Header = LanguageResources.SMS_Transmit;
             btn_SMSEdit.Content = LanguageResources.SMS_Edit;
             btn_SMSDelete.Content = mniContactDelete.Header = mniSMSDelete.Header = LanguageResources.SMS_Delete;
@@ -111,8 +111,8 @@ namespace PriviZo.Core.Provider.UI
 
         private void InitContextMenu()
         {
-            mniContactReplay = new MenuItem();
-            mniContactReplay.Click += mniSMSReplay_Click;
+            mniContactReply = new MenuItem();
+            mniContactReply.Click += mniSMSReply_Click;
             mniContactAddContact = new MenuItem();
             mniContactAddContact.Click += mniAddContact_Click;
             mniContactAdd = new MenuItem();
@@ -121,12 +121,12 @@ namespace PriviZo.Core.Provider.UI
             // From the contact's menu, all of the contact's messages go.
             mniContactDelete.Click += delegate { smsRichList.UnselectAll(); Delete(); };
             mContactContextMenu = new ContextMenu();
-            foreach (MenuItem item in new[] { mniContactReplay, mniContactAddContact, mniContactAdd, mniContactDelete })
+            foreach (MenuItem item in new[] { mniContactReply, mniContactAddContact, mniContactAdd, mniContactDelete })
                 mContactContextMenu.Items.Add(item);
             smsContactList.ContextMenu = mContactContextMenu;
 
-            mniSMSReplay = new MenuItem();
-            mniSMSReplay.Click += mniSMSReplay_Click;
+            mniSMSReply = new MenuItem();
+            mniSMSReply.Click += mniSMSReply_Click;
             mniSMSTranmit = new MenuItem();
             mniSMSTranmit.Click += mniSMSTranmit_Click;
             mniSMSDelete = new MenuItem();
@@ -134,7 +134,7 @@ namespace PriviZo.Core.Provider.UI
             mniSMSAdd = new MenuItem();
             mniSMSAdd.Click += mniAddContact_Click;
             mSMSContextMenu = new ContextMenu();
-            foreach (MenuItem item in new[] { mniSMSReplay, mniSMSTranmit, mniSMSDelete, mniSMSAdd })
+            foreach (MenuItem item in new[] { mniSMSReply, mniSMSTranmit, mniSMSDelete, mniSMSAdd })
                 mSMSContextMenu.Items.Add(item);
             smsRichList.ContextMenu = mSMSContextMenu;
             smsNormalList.ContextMenu = mSMSContextMenu;
@@ -160,9 +160,9 @@ namespace PriviZo.Core.Provider.UI
                 e.Result = mlstSMS;
                 return;
             }
-            List<SMS> list = mSMSPrivater.GetSMS();
+            List<SMS> list = mSMSProvider.GetSMS();
             SMSHelper.FillNames(list, mAddressBookProvider.GetContacts());
-            mlstSMSFolder = mSMSPrivater.GetFolders();
+            mlstSMSFolder = mSMSProvider.GetFolders();
             e.Result = list;
         }
 
@@ -275,7 +275,7 @@ namespace PriviZo.Core.Provider.UI
                 foreach (SMS sms in CurrentSMS().Where(s => !s.IsRead))
                 {
                     sms.IsRead = true;
-                    mSMSPrivater.UpdateSMS(sms);
+                    mSMSProvider.UpdateSMS(sms);
                 }
                 if (_currentListBox.SelectedItem is SMSUIContactItem)
                     ((SMSUIContactItem)_currentListBox.SelectedItem).HasUnReadSMS = false;
@@ -306,7 +306,7 @@ namespace PriviZo.Core.Provider.UI
             return tctlType.SelectedItem == tbiContact && mCurrentContact != null ? mCurrentContact.Number : null;
         }
 
-        private void Replay()
+        private void Reply()
         {
             string number = SelectedNumber();
             if (string.IsNullOrEmpty(number))
@@ -365,7 +365,7 @@ namespace PriviZo.Core.Provider.UI
         private void EditSubmit()
         {
             mEditingSMS.Content = sms_EditorTextBox.Text;
-            if (!mSMSPrivater.UpdateSMS(mEditingSMS))
+            if (!mSMSProvider.UpdateSMS(mEditingSMS))
                 MessageBox.Show(LanguageResources.SMS_Failed, LanguageResources.SMS_Title);
             EndEdit();
             ShowSMS();
@@ -396,7 +396,7 @@ namespace PriviZo.Core.Provider.UI
 
         private void mDeleteBackgroundWorker_DoWork(object sender, DoWorkEventArgs e)
         {
-            Run((BackgroundWorker)sender, e, (List<SMS>)e.Argument, mSMSPrivater.DeleteSMS);
+            Run((BackgroundWorker)sender, e, (List<SMS>)e.Argument, mSMSProvider.DeleteSMS);
         }
 
         private void Import()
@@ -411,7 +411,7 @@ namespace PriviZo.Core.Provider.UI
 
         private void mImportBackgroundWorker_DoWork(object sender, DoWorkEventArgs e)
         {
-            Run((BackgroundWorker)sender, e, SMSHelper.Import((string)e.Argument, mlstSMSFolder), mSMSPrivater.AddSMS);
+            Run((BackgroundWorker)sender, e, SMSHelper.Import((string)e.Argument, mlstSMSFolder), mSMSProvider.AddSMS);
         }
 
         /// <summary>
@@ -501,7 +501,7 @@ namespace PriviZo.Core.Provider.UI
                 }));
             };
             SMSHelper helper = _smsHelper;
-            ThreadPool.QueueUserWorkItem(delegate { helper.Sync(mSMSPrivater, file); });
+            ThreadPool.QueueUserWorkItem(delegate { helper.Sync(mSMSProvider, file); });
         }
 
         private void ShowProgressReporter(string title, string header, bool canCancel)

@@ -26,34 +26,8 @@ namespace PriviZo.Core.Provider.UI
     {
         public SMSControl()
         {
-            mApplication = null;
-            mLanguageService = null;
-            mLogService = null;
-            _DeviceService = null;
-            mSMSPrivater = null;
-            mAddressBookProvider = null;
-            mProgressReporter = null;
-            mlstContact = null;
-            mlstFolder = null;
-            mlstSMS = null;
             mCurrentKeyword = string.Empty;
-            mCurrentFolder = null;
-            mCurrentContact = null;
             _operationType = SMSOperationType.Normal;
-            mFlagTimer = null;
-            mDeleteBackgroundWorker = null;
-            mLoadingBackgroundWorker = null;
-            mImportBackgroundWorker = null;
-            mContactContextMenu = null;
-            mniContactReplay = null;
-            mniContactAddContact = null;
-            mniContactAdd = null;
-            mniContactDelete = null;
-            mSMSContextMenu = null;
-            mniSMSReplay = null;
-            mniSMSTranmit = null;
-            mniSMSDelete = null;
-            mniSMSAdd = null;
 
             // The XAML must be loaded first, because the context menus are built after the named
             // elements exist.
@@ -89,13 +63,13 @@ namespace PriviZo.Core.Provider.UI
         private BackgroundWorker mImportBackgroundWorker;
 
         private ContextMenu mContactContextMenu;
-        private MenuItem mniContactReplay;
+        private MenuItem mniContactReply;
         private MenuItem mniContactAddContact;
         private MenuItem mniContactAdd;
         private MenuItem mniContactDelete;
 
         private ContextMenu mSMSContextMenu;
-        private MenuItem mniSMSReplay;
+        private MenuItem mniSMSReply;
         private MenuItem mniSMSTranmit;
         private MenuItem mniSMSDelete;
         private MenuItem mniSMSAdd;
@@ -174,9 +148,9 @@ namespace PriviZo.Core.Provider.UI
             ShowProgressReporter(title, header, true);
         }
 
-        private void mniSMSReplay_Click(object sender, RoutedEventArgs e)
+        private void mniSMSReply_Click(object sender, RoutedEventArgs e)
         {
-            Replay();
+            Reply();
         }
 
         private void mniSMSTranmit_Click(object sender, RoutedEventArgs e)
