@@ -1,4 +1,4 @@
-// Tests of 006's logic that is not WPF and loads under Mono, one section a group of screens.
+// Tests of PriviZo.Core.Provider.UI's logic that is not WPF and loads under Mono, one section a group of screens.
 using Xunit;
 
 public class Folder006Tests
@@ -182,7 +182,7 @@ public class Folder006Tests
     static PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode Node(PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode parent, int type)
     {
         var node = new PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode { NodeType = type };
-        // Parent is internal; the 006 assembly names no friend (Mono cannot read friends beside its WPF ThemeInfo).
+        // Parent is internal; the PriviZo.Core.Provider.UI assembly names no friend (Mono cannot read friends beside its WPF ThemeInfo).
         typeof(PriviZo.Core.Provider.UI.Bookmark.BookmarkTreeNode).GetProperty("Parent", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).SetValue(node, parent);
         if (parent != null) parent.Nodes.Add(node);
         return node;

@@ -62,7 +62,7 @@ Public Class Folder001Tests
             Using server As FileServer = Folder018Tests.StartServer(root)
                 Settings.Default("ConnectTestUrl") = server.Url & "Packages"
                 Assert.True(Http.IsConnected)
-                ' Progress and Cancel pass through 018's download (which tests what a cancel leaves).
+                ' Progress and Cancel pass through PriviZo.Misc.Foundation's download (which tests what a cancel leaves).
                 Dim progress As New List(Of Long)
                 Dim client As New Http()
                 AddHandler client.ProgressChanged, Sub(s, e)
