@@ -15,10 +15,10 @@ namespace PriviZo.Core.DownloadCenter
   /// </summary>
   public enum LogLevel
   {
-    Fatal = 110000, // 0x0001AD38
-    Error = 80000, // 0x00013880
-    Warn = 60000, // 0x0000EA60
-    Info = 40000, // 0x00009C40
-    Debug = 30000, // 0x00007530
+    Fatal = 110000,
+    Error = 80000,
+    Warn = 60000,
+    Info = 40000,
+    Debug = 30000,
   }
 }
